@@ -1,0 +1,63 @@
+Partial Class FrmItem
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents Ts_Tab_General As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents MastToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents TxtItemPrintName As Relax_Dll.Bp_TextBox
+    Friend WithEvents CmbItemType As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel_General As System.Windows.Forms.Panel
+    Friend WithEvents TxtItemName As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblName As System.Windows.Forms.Label
+    Friend WithEvents LblType As System.Windows.Forms.Label
+    Friend WithEvents TxtItemId As Relax_Dll.Bp_TextBox
+    Friend WithEvents ChkItemStatus As System.Windows.Forms.CheckBox
+    Friend WithEvents LblActive As System.Windows.Forms.Label
+    Friend WithEvents LblPrintName As System.Windows.Forms.Label
+    Friend WithEvents TxtItemCode As System.Windows.Forms.TextBox
+    Friend WithEvents LblUdId As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Ts_Tab_Search As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LblTitle_General As CButtonLib.CButton
+    Friend WithEvents Ts As System.Windows.Forms.ToolStrip
+    Friend WithEvents Panel_Tab_General As System.Windows.Forms.Panel
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents TxtItemLngPrintName As Relax_Dll.Bp_TextBox
+    Friend WithEvents TxtItemAliasCode As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblAliasCode As System.Windows.Forms.Label
+    Friend WithEvents TxtItemStock As Relax_Dll.Bp_TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TxtItemWs_2 As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblItemMrp As System.Windows.Forms.Label
+    Friend WithEvents TxtItemWs_1 As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblItemNetCost As System.Windows.Forms.Label
+    Friend WithEvents TxtItemBasicCost As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblItemBasicCost As System.Windows.Forms.Label
+    Friend WithEvents TxtItemSelling As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblItemSelling As System.Windows.Forms.Label
+    Friend WithEvents TxtItemDecimal As Relax_Dll.Bp_TextBox
+    Friend WithEvents LblItemDecimal As System.Windows.Forms.Label
+    Friend WithEvents ChkItemVeg As System.Windows.Forms.CheckBox
+    Friend WithEvents LblItemVeg As System.Windows.Forms.Label
+    Friend WithEvents CmbItemSalTax As System.Windows.Forms.ComboBox
+    Friend WithEvents LblItemSalTax As System.Windows.Forms.Label
+    Friend WithEvents CmbItemPurTax As System.Windows.Forms.ComboBox
+    Friend WithEvents LblItemPurTax As System.Windows.Forms.Label
+    Friend WithEvents ChkItemTaxInclusive As System.Windows.Forms.CheckBox
+    Friend WithEvents LblItemTaxInclusive As System.Windows.Forms.Label
+End Class
