@@ -403,3 +403,37 @@ Public Class Bp_dataGridViewTotal
 #End Region
 
 End Class
+
+''' <summary>PLACEHOLDER: filled by the purchase work.</summary>
+Public Enum Enum_TotalRow
+    DISC_PERC
+    DISC
+    LESS
+    LESS_INVOICDE
+    LESS_INVOICDE_PERC
+    AGENCY
+    AGENCY_INVOICDE
+    AGENCY_INVOICDE_PERC
+    SERVICE
+    SERVICE_PERC
+    SERVICE_INVOICDE_PERC
+    EXTRA_SERVICE
+    EXTRA_SERVICE_PERC
+    EXTRA_SERVICE_INVOICDE_PERC
+    RATES
+    RATES_PERC
+    RATES_INVOICDE_PERC
+    EXTRA_RATES
+    EXTRA_RATES_INVOICDE_PERC
+    VAT_AFTER_DISC_PERC
+    EXTRA_VAT
+    EXTRA_VAT_PRECENT
+    INVOICE_TOTAL
+End Enum
+
+''' <summary>Column indexes of the totals grid.</summary>
+Public Enum Enum_SelectGridCol
+    Caption = 0
+    Perc = 1
+    Amount = 2
+End Enum

@@ -222,9 +222,9 @@ Public Class Cls_Button
                             .Height = Me.ClientSize.Height * 0.6
                         ElseIf Prop_Button_Type = Enum_ButtonType.Tender_Type Then
                             .Text = Prop_DView(0)("Description") & ""
-                            If Val(Prop_DView(0)("Tid_Pk") & "") = Enum_Tender_Type.Cash Then
+                            If Val(Prop_DView(0)("Tid_Pk") & "") = TenderType.Cash Then
                                 .Text = "F8 " & .Text
-                            ElseIf Val(Prop_DView(0)("Tid_Pk") & "") = Enum_Tender_Type.Credit_Card Then
+                            ElseIf Val(Prop_DView(0)("Tid_Pk") & "") = TenderType.CreditCard Then
                                 .Text = "F9 " & .Text
                             End If
                             .Height = Me.ClientSize.Height * 0.4
@@ -682,7 +682,7 @@ Public Class Cls_Button
                 ' With no row the time label stays blank and the colours are left as they are.
                 If Prop_DView.Count = 0 Then _Timer_Running = False : Exit Sub
                 '******Detect if Table is Reserved******
-                If Val(Prop_DView(0)("Bill_Status") & "") > Enum_TableStatus.AvailableTable Then
+                If Val(Prop_DView(0)("Bill_Status") & "") > Enum_Table_Status.Active Then
                     Dim Cur_Date As Date = GetSqlDateTime()
                     ' The round trip through a string drops fractional seconds.
                     Dim CurrentTime As DateTime = Date.Parse(Cur_Date.ToString)
@@ -702,22 +702,22 @@ Public Class Cls_Button
             Prop_Ticket_Status = Val(Prop_DView(0)("Bill_Status") & "")
             Prop_Ticket_Count = Val(Prop_DView(0)("Bill_Count") & "")
             With Lbl_Selling : .Text = ""
-                If Val(Prop_DView(0)("Bill_Status") & "") = Enum_TableStatus.OccupiedTable Then
+                If Val(Prop_DView(0)("Bill_Status") & "") = Enum_Table_Status.Occupied Then
                     .Text = "Occupied"
-                ElseIf Val(Prop_DView(0)("Bill_Status") & "") = Enum_TableStatus.PaymentTable Then
+                ElseIf Val(Prop_DView(0)("Bill_Status") & "") = Enum_Table_Status.Printed Then
                     .Text = "Pending"
                 End If
                 ' A count above 1 is appended, as in "Occupied (3)".
                 If .Text <> "" And Val(Prop_DView(0)("Bill_Count") & "") > 1 Then .Text = .Text & " (" & Val(Prop_DView(0)("Bill_Count") & "") & ")"
             End With
-            If Val(Prop_DView(0)("Bill_Status") & "") = Enum_TableStatus.OccupiedTable Then
+            If Val(Prop_DView(0)("Bill_Status") & "") = Enum_Table_Status.Occupied Then
                 ' The Prop_ colours are updated too, so the press toggle and Set_Colour_OnOff keep
                 ' the status colours.
                 Prop_BackColour_1 = MyTheme.UserColourTableOcuBackColor1
                 Prop_BackColour_2 = MyTheme.UserColourTableOcuBackColor2
                 Prop_ForeColour = MyTheme.UserColourTableOcuForeColor
                 BackColour1 = Prop_BackColour_1 : BackColour2 = Prop_BackColour_2 : Me.ForeColor = Prop_ForeColour
-            ElseIf Val(Prop_DView(0)("Bill_Status") & "") = Enum_TableStatus.PaymentTable Then
+            ElseIf Val(Prop_DView(0)("Bill_Status") & "") = Enum_Table_Status.Printed Then
                 Prop_BackColour_1 = MyTheme.UserColourTablePaymBackColor1
                 Prop_BackColour_2 = MyTheme.UserColourTablePaymBackColor2
                 Prop_ForeColour = MyTheme.UserColourTablePaymForeColor

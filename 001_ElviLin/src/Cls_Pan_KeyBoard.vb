@@ -70,7 +70,7 @@ Public Class Cls_Pan_KeyBoard
     ''' Reads and writes the inner text box, which exists only after On_CreateControl; before that
     ''' Txt_Search is Nothing.
     ''' </summary>
-    Public Property Set_Text() As String
+    Public Shadows Property Set_Text() As String
         Get
             Return Txt_Search.Text
         End Get

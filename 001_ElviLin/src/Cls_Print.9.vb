@@ -240,7 +240,7 @@ Partial Public Class Cls_Print
 
             'Custom Print
             With Sales_Print_Ini
-                If Val(.Item(.Print)) = 1 Then Print_Desc = New Rectangle(Val(.Item(.Left)), I1, Val(.Item(.Width)), R)
+                If Val(.Print_Item_Desc(.Print)) = 1 Then Print_Desc = New Rectangle(Val(.Print_Item_Desc(.Left)), I1, Val(.Print_Item_Desc(.Width)), R)
                 If Val(.Print_Item_Rate(.Print)) = 1 Then Print_Rate = New Rectangle(Val(.Print_Item_Rate(.Left)), I1, Val(.Print_Item_Rate(.Width)), R)
                 If Val(.Print_Item_MRP(.Print)) = 1 Then Print_MRP = New Rectangle(Val(.Print_Item_MRP(.Left)), I1, Val(.Print_Item_MRP(.Width)), R)
                 If Val(.Print_Item_Qty(.Print)) = 1 Then Print_Qty = New Rectangle(Val(.Print_Item_Qty(.Left)), I1, Val(.Print_Item_Qty(.Width)), R)
@@ -379,17 +379,17 @@ Partial Public Class Cls_Print
 
                         'Custom Print
                         With Sales_Print_Ini
-                            If Val(.Item(.Print)) = 1 Then
+                            If Val(.Print_Item_Desc(.Print)) = 1 Then
                                 ' In item rows the custom height is also applied. A blank font
                                 ' name falls back to F1, a size of 0 or less falls back to 8, and
                                 ' any non-zero FontBold means bold. Fractional sizes are rounded
                                 ' to whole points.
-                                Print_Desc = New Rectangle(Val(.Item(.Left)), I1, Val(.Item(.Width)), Val(.Item(.Height)))
-                                _Font_Name = .Item(.FontName)
+                                Print_Desc = New Rectangle(Val(.Print_Item_Desc(.Left)), I1, Val(.Print_Item_Desc(.Width)), Val(.Print_Item_Desc(.Height)))
+                                _Font_Name = .Print_Item_Desc(.FontName)
                                 If _Font_Name = String.Empty Then _Font_Name = F1
-                                _Font_Size = Val(.Item(.FontSize))
+                                _Font_Size = Val(.Print_Item_Desc(.FontSize))
                                 If _Font_Size <= 0 Then _Font_Size = 8
-                                _Font_Bold = Not (Val(.Item(.FontBold)) = 0)
+                                _Font_Bold = Not (Val(.Print_Item_Desc(.FontBold)) = 0)
                                 _Font_Style = FontStyle.Regular
                                 If _Font_Bold Then _Font_Style = FontStyle.Bold
                                 Print_Font_Item_Desc = New Font(_Font_Name, _Font_Size, _Font_Style)

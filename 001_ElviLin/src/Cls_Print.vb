@@ -27,10 +27,10 @@ Partial Public Class Cls_Print
     Private More_Page_Sno As Integer
     Private CmdPromopt_Process As New Process
 
-    Private ReadOnly Kot_Head_Name As String = "Tran_Ticket_Head"
-    Private ReadOnly Kot_Dtl_Name As String = "Tran_Ticket_Dtl"
-    Private ReadOnly Kot_Head_Note_Name As String = "Tran_Ticket_Head_Note"
-    Private ReadOnly Kot_Dtl_Note_Name As String = "Tran_Ticket_Dtl_Note"
+    Private Kot_Head_Name As String = "Tran_Ticket_Head"
+    Private Kot_Dtl_Name As String = "Tran_Ticket_Dtl"
+    Private Kot_Head_Note_Name As String = "Tran_Ticket_Head_Note"
+    Private Kot_Dtl_Note_Name As String = "Tran_Ticket_Dtl_Note"
 
     Private Dv_Item As DataView
     Private Dv_Batch As DataView

@@ -22,7 +22,7 @@ Partial Public Class FrmCustomer
                 ' Edit mode is set before any field is filled, so a later failure leaves the form
                 ' in Edit with only some fields updated.
                 ActionType = "Edit"
-                Call ModCommon.Set_FormHead_Text(Lblformhead, ActionType, ClsTransaction.Transaction_Type.Trans_None, ModCommon.Enum_Purchase_Type.PT_Local, ClsTransaction.FromTransaction.Nt_None, False)
+                Call ModCommon.Set_FormHead_Text(Lblformhead, ActionType, ClsTransaction.Transaction.Nt_None, ModCommon.Enum_Purchase_Type.PT_Local, ClsTransaction.FromTransaction.Nt_None, False)
 
                 ' Val makes the code numeric: "007" shows as 7, and an empty or non-numeric value
                 ' shows as 0.

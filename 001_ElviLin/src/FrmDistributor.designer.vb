@@ -1313,4 +1313,45 @@ Partial Class FrmDistributor
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents LblState As System.Windows.Forms.Label
+    Friend WithEvents LblTitle_Address As CButtonLib.CButton
+    Friend WithEvents LblTitle_Contact As CButtonLib.CButton
+    Friend WithEvents LblTitle_General As CButtonLib.CButton
+    Friend WithEvents MastToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents Panel_Address As System.Windows.Forms.Panel
+    Friend WithEvents Panel_Contact As System.Windows.Forms.Panel
+    Friend WithEvents Panel_General As System.Windows.Forms.Panel
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripSeparator
+    Private components As System.ComponentModel.IContainer
 End Class

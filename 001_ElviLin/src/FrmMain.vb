@@ -269,7 +269,7 @@ Partial Public Class FrmMain
 
         ' Display BPS Name in
         ' Status Bar
-        Show_BPS_Name(Application.CompanyName)
+        Show_ELLERA_Name(Application.CompanyName)
 
         Me.CreateItemTable()
         Me.CreateDenomTable()

@@ -13,12 +13,6 @@ Partial Public Class FrmRep_Sales
         This_Year
         Custom
     End Enum
-    Public Enum Report_Sales
-        Bill_Wise
-        Item_Wise
-        SRet_Bill_Wise
-        SRet_Item_Wise
-    End Enum
 
 
     Private Sub Report_SretProdDtl()

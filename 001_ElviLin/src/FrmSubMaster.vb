@@ -65,15 +65,6 @@ Partial Public Class FrmSubMaster
     Dim Prop_FromMaster As Boolean
 
     ''' <summary>
-    ''' Members take the values 0, 1 and 2 in declaration order, so reordering them changes their
-    ''' numbers.
-    ''' </summary>
-    Enum Screen_Type
-        Major_Cat
-        Minor_Cat
-        Season
-    End Enum
-    ''' <summary>
     ''' Until this is changed, the form behaves as the major category screen.
     ''' </summary>
     Dim Prop_Master_Type As Screen_Type = Screen_Type.Major_Cat

@@ -15,6 +15,7 @@ Module ModCommon
         Item_Type_Variant = 7
         Item_Type_Parent = 8
         Item_Type_Child = 9
+        Item_Type_GiftVoucher = 10
     End Enum
     Enum Enum_Purchase_Type
         PT_Local = 1
@@ -205,7 +206,7 @@ Completed:
         Return True
     End Function
 
-    Public Function Get_MCL_Filt(ByVal Query_Where_And As String, ByVal Field_Comp As String, ByVal Value_Comp As Integer, ByVal Field_Loca As String, ByVal Value_Loca As Integer, ByVal Show_Zero_Value As Boolean) As String
+    Public Function Get_MCL_Filt(ByVal Query_Where_And As String, ByVal Field_Comp As String, ByVal Value_Comp As Integer, Optional ByVal Field_Loca As String = "", Optional ByVal Value_Loca As Integer = 0, Optional ByVal Show_Zero_Value As Boolean = False) As String
         Dim Mcl_Filt As String = String.Empty
         Dim tempFilt As String = String.Empty
         Dim Is_Comp_Loca As Boolean = False
@@ -338,7 +339,7 @@ Completed:
         Return "A. Cash" & SeperatorColumn & 0 & "!#%&1!#%&20!#%&1!#%&0!#%&0!#%&0!#%&0!#%&0!#%&!#%&!#%&!#%&!#%&!#%&!#%&!#%&" & 0 & "!#%&!#%&1!#%&0!#%&0!#%&!#%&!#%&!#%&!#%&0!#%&0!#%&0!#%&0!#%&0!#%&!#%&1!#%&0!#%&0!#%&"
     End Function
     Public Sub Show_ELLERA_Name(ByVal MsgStr As String)
-        With FrmMain.MdiStatus_ELLERA
+        With FrmMain.MdiStatus_BPS
             .Text = MsgStr
         End With
     End Sub
@@ -404,10 +405,10 @@ Completed:
             If Home_Delivery Then .Text = .Text & " - Home Delivery"
             If From_Tran_Type <> ClsTransaction.FromTransaction.Nt_None Then
                 Select Case From_Tran_Type
-                    Case ClsTransaction.FromTransaction.Nt_ReceiptNote : .Text = .Text & " from Receipt Note"
-                    Case ClsTransaction.FromTransaction.Nt_PurchaseOrder : .Text = .Text & " from Purchase Order"
-                    Case ClsTransaction.FromTransaction.Nt_Estimate : .Text = .Text & " from Estimate"
-                    Case ClsTransaction.FromTransaction.Nt_DeliveryNote : .Text = .Text & " from Delivery Note"
+                    Case ClsTransaction.FromTransaction.Nt_FromReceiptNote : .Text = .Text & " from Receipt Note"
+                    Case ClsTransaction.FromTransaction.Nt_FromPurchaseOrder : .Text = .Text & " from Purchase Order"
+                    Case ClsTransaction.FromTransaction.Nt_FromEstimate : .Text = .Text & " from Estimate"
+                    Case ClsTransaction.FromTransaction.Nt_FromDeliveryNote : .Text = .Text & " from Delivery Note"
                 End Select
             End If
             If ActionType <> String.Empty Then .Text = .Text & " (" & ActionType & ")"

@@ -790,7 +790,7 @@ Module ModItemGrid_Const
                                         ' A configured precision formats the amount, for example 3
                                         ' as "#0.000". Without one, the raw double is stored.
                                         If Val(TmprsFormula(k).Item("Calc_Cat_precision").ToString & "") <> 0 And isStaySame Then
-                                            Dim formatstr As String = "#0." & StrDup(Val(TmprsFormula(k).Item("Calc_Cat_precision").ToString & ""), "0")
+                                            Dim formatstr As String = "#0." & StrDup(CInt(Val(TmprsFormula(k).Item("Calc_Cat_precision").ToString & "")), "0")
                                             .Item(TmpColIndex, i).Value = Format(FormulaAmt, formatstr)
                                         Else
                                             If ColIndex <> TmpColIndex Then
@@ -1296,7 +1296,7 @@ Module ModItemGrid_Const
                             'Do Not Change Format
 
                         Else
-                            AmtFormat = "#0." & StrDup(Val(Tmprs(i).Item("Calc_Cat_precision").ToString & ""), "0")
+                            AmtFormat = "#0." & StrDup(CInt(Val(Tmprs(i).Item("Calc_Cat_precision").ToString & "")), "0")
                         End If
 
                     End If

@@ -89,3 +89,21 @@ Partial Module ModTransaction
         Return Sql_Str
     End Function
 End Module
+
+''' <summary>PLACEHOLDER: filled by the tender work.</summary>
+Public Enum Card_Type
+    Card_Paym_Amount
+    Card_Paym_TenderType
+    Card_Change_Due
+    Card_Payment
+    Card_Srv_Chg_Amt
+    Card_Conv_Local
+    Card_Currency_Code
+    Card_Base_Amount
+    Card_Paym_TenderCode
+    Card_Paym_Ledger
+    Card_Srv_Chg_Percent
+    Card_Name_On_Card
+    Card_Expire_Date
+    Card_Reference_No
+End Enum

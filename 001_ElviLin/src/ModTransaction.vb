@@ -21,8 +21,8 @@ Partial Module ModTransaction
         Item_Lov_Sql_Query += " FROM [Mast_Item] with (nolock)"
         Item_Lov_Sql_Query += " where [Item_Status] = 1"
         ' Child items are excluded only when Show_Child is False.
-        If Show_Child = False Then Item_Lov_Sql_Query += " and [Item_Type] <> " & EnumItemTypes.Child
-        Item_Lov_Sql_Query += " and [Item_Type] <> " & EnumItemTypes.GiftVoucher
+        If Show_Child = False Then Item_Lov_Sql_Query += " and [Item_Type] <> " & Enum_Item_Type.Item_Type_Child
+        Item_Lov_Sql_Query += " and [Item_Type] <> " & Enum_Item_Type.Item_Type_GiftVoucher
     End Function
     Function Item_Lov_Column_Caption() As String
         ' The leading empty entry gives 13 captions, one per query column. Item_Code has no

@@ -158,7 +158,7 @@ Next_Row:
                         Next
                         Check_Stock_Exist += "</SIZE>"
 
-                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", Dv(0)("Sno").ToString)
+                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", CInt(Dv(0)("Sno")))
 
                         ' Returns on the first failing check, so the parent-item check below does
                         ' not run.
@@ -257,7 +257,7 @@ Next_Row:
                         Next
                         Check_Stock_Exist += "</SIZE>"
 
-                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", Dv(0)("Sno").ToString)
+                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", CInt(Dv(0)("Sno")))
 
                         Exit Function
                     End If
@@ -286,7 +286,7 @@ Next_Row:
                         Next
                         Check_Stock_Exist += "</SIZE>"
 
-                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", Dv(0)("Sno").ToString)
+                        If Check_Stock_Exist <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", CInt(Dv(0)("Sno")))
 
                         Exit Function
                     End If

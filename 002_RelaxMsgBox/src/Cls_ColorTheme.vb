@@ -9,6 +9,384 @@ Imports Relax_Textbox
 ''' </summary>
 Public Class Cls_ColorTheme
 
+    Public Property UserColourButtonBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourButtonBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourButtonBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourButtonBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourButtonBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourButtonBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourButtonForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourButtonForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourButtonForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourCategoryBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourCategoryBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourCategoryBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourCategoryBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourCategoryBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourCategoryBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourCategoryForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourCategoryForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourCategoryForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourDenomBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourDenomBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourDenomBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourDenomBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourDenomBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourDenomBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourDenomForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourDenomForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourDenomForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourFunctionBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourFunctionBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourFunctionBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourFunctionBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourFunctionBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourFunctionBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourFunctionForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourFunctionForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourFunctionForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourKeyNumBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKeyNumBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKeyNumBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourKeyNumBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKeyNumBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKeyNumBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourKeyNumForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKeyNumForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKeyNumForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourKitchenNoteBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKitchenNoteBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKitchenNoteBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourKitchenNoteBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKitchenNoteBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKitchenNoteBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourKitchenNoteForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourKitchenNoteForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourKitchenNoteForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourMenuBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourMenuBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourMenuBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourMenuBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourMenuBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourMenuBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourMenuForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourMenuForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourMenuForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourStewBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourStewBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourStewBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourStewBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourStewBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourStewBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourStewForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourStewForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourStewForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourSubMenuBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourSubMenuBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourSubMenuBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourSubMenuBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourSubMenuBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourSubMenuBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourSubMenuForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourSubMenuForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourSubMenuForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourTableAvailBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableAvailBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableAvailBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourTableAvailBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableAvailBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableAvailBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourTableAvailForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableAvailForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableAvailForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourTableOcuBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableOcuBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableOcuBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourTableOcuBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableOcuBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableOcuBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourTableOcuForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTableOcuForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTableOcuForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourTablePaymBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTablePaymBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTablePaymBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourTablePaymBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTablePaymBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTablePaymBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourTablePaymForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTablePaymForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTablePaymForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourTenderBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTenderBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTenderBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourTenderBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTenderBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTenderBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourTenderForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTenderForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTenderForeColor = value
+        End Set
+    End Property
+
+    Public Property UserColourTicketTopBackColor1() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTicketTopBackColor1
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTicketTopBackColor1 = value
+        End Set
+    End Property
+
+    Public Property UserColourTicketTopBackColor2() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTicketTopBackColor2
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTicketTopBackColor2 = value
+        End Set
+    End Property
+
+    Public Property UserColourTicketTopForeColor() As System.Drawing.Color
+        Get
+            Return Prop_UserColourTicketTopForeColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            Prop_UserColourTicketTopForeColor = value
+        End Set
+    End Property
+
 #Region " Theme "
     ''' <summary>
     ''' Members are numbered 0 to 9 in declaration order. Reordering or inserting members changes
@@ -25,6 +403,9 @@ Public Class Cls_ColorTheme
         Khaki
         Burgundy
         Misc
+        Normal
+        Option_3
+        Pink
 
     End Enum
 
@@ -77,6 +458,51 @@ Public Class Cls_ColorTheme
 
     Private Prop_UserColourStatusBarBackColor As System.Drawing.Color
     Private Prop_UserColourStatusBarForeColor As System.Drawing.Color
+
+    ' Touch-screen POS palettes: each kind of button is drawn as a gradient from BackColor1 to
+    ' BackColor2 with ForeColor text.
+    Private Prop_UserColourButtonBackColor1 As System.Drawing.Color
+    Private Prop_UserColourButtonBackColor2 As System.Drawing.Color
+    Private Prop_UserColourButtonForeColor As System.Drawing.Color
+    Private Prop_UserColourCategoryBackColor1 As System.Drawing.Color
+    Private Prop_UserColourCategoryBackColor2 As System.Drawing.Color
+    Private Prop_UserColourCategoryForeColor As System.Drawing.Color
+    Private Prop_UserColourDenomBackColor1 As System.Drawing.Color
+    Private Prop_UserColourDenomBackColor2 As System.Drawing.Color
+    Private Prop_UserColourDenomForeColor As System.Drawing.Color
+    Private Prop_UserColourFunctionBackColor1 As System.Drawing.Color
+    Private Prop_UserColourFunctionBackColor2 As System.Drawing.Color
+    Private Prop_UserColourFunctionForeColor As System.Drawing.Color
+    Private Prop_UserColourKeyNumBackColor1 As System.Drawing.Color
+    Private Prop_UserColourKeyNumBackColor2 As System.Drawing.Color
+    Private Prop_UserColourKeyNumForeColor As System.Drawing.Color
+    Private Prop_UserColourKitchenNoteBackColor1 As System.Drawing.Color
+    Private Prop_UserColourKitchenNoteBackColor2 As System.Drawing.Color
+    Private Prop_UserColourKitchenNoteForeColor As System.Drawing.Color
+    Private Prop_UserColourMenuBackColor1 As System.Drawing.Color
+    Private Prop_UserColourMenuBackColor2 As System.Drawing.Color
+    Private Prop_UserColourMenuForeColor As System.Drawing.Color
+    Private Prop_UserColourStewBackColor1 As System.Drawing.Color
+    Private Prop_UserColourStewBackColor2 As System.Drawing.Color
+    Private Prop_UserColourStewForeColor As System.Drawing.Color
+    Private Prop_UserColourSubMenuBackColor1 As System.Drawing.Color
+    Private Prop_UserColourSubMenuBackColor2 As System.Drawing.Color
+    Private Prop_UserColourSubMenuForeColor As System.Drawing.Color
+    Private Prop_UserColourTableAvailBackColor1 As System.Drawing.Color
+    Private Prop_UserColourTableAvailBackColor2 As System.Drawing.Color
+    Private Prop_UserColourTableAvailForeColor As System.Drawing.Color
+    Private Prop_UserColourTableOcuBackColor1 As System.Drawing.Color
+    Private Prop_UserColourTableOcuBackColor2 As System.Drawing.Color
+    Private Prop_UserColourTableOcuForeColor As System.Drawing.Color
+    Private Prop_UserColourTablePaymBackColor1 As System.Drawing.Color
+    Private Prop_UserColourTablePaymBackColor2 As System.Drawing.Color
+    Private Prop_UserColourTablePaymForeColor As System.Drawing.Color
+    Private Prop_UserColourTenderBackColor1 As System.Drawing.Color
+    Private Prop_UserColourTenderBackColor2 As System.Drawing.Color
+    Private Prop_UserColourTenderForeColor As System.Drawing.Color
+    Private Prop_UserColourTicketTopBackColor1 As System.Drawing.Color
+    Private Prop_UserColourTicketTopBackColor2 As System.Drawing.Color
+    Private Prop_UserColourTicketTopForeColor As System.Drawing.Color
 
     ''' <summary>
     ''' Setting the theme runs SetColor, which overwrites every palette colour it assigns. A colour
