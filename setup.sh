@@ -21,10 +21,18 @@ pg_ctlcluster "$ver" main start 2>/dev/null || true
 for i in $(seq 30); do pg_isready -q -h 127.0.0.1 && break; sleep 1; done
 psql_su() { su postgres -c "psql -v ON_ERROR_STOP=1 -qX $*"; }
 psql_su "-c \"DO \\\$\\\$BEGIN IF NOT EXISTS (SELECT FROM pg_roles WHERE rolname = 'sa') THEN CREATE ROLE sa LOGIN SUPERUSER PASSWORD 'elvilin'; END IF; END\\\$\\\$\""
+# ELVILIN_DB_RESET=1 drops the database and loads it again from scratch (ends its open sessions).
+if [ "${ELVILIN_DB_RESET:-}" = 1 ]; then
+  psql_su "-c 'DROP DATABASE IF EXISTS \"Elvilin\" WITH (FORCE)'"
+fi
 if ! psql_su "-tAc \"SELECT 1 FROM pg_database WHERE datname = 'Elvilin'\"" | grep -q 1; then
   psql_su "-c 'CREATE DATABASE \"Elvilin\" OWNER sa'"
+  # A load that fails drops the half-loaded database, so the next run loads it again.
   for f in stubs/sql/*.sql 001_ElviLin/db/*.sql; do
-    [ -f "$f" ] && PGPASSWORD=elvilin psql -v ON_ERROR_STOP=1 -qX -h 127.0.0.1 -U sa -d Elvilin -f "$f" >/dev/null
+    [ -f "$f" ] || continue
+    PGPASSWORD=elvilin PGOPTIONS='-c client_min_messages=warning' \
+      psql -v ON_ERROR_STOP=1 -qX -h 127.0.0.1 -U sa -d Elvilin -f "$f" >/dev/null \
+      || { psql_su "-c 'DROP DATABASE \"Elvilin\" WITH (FORCE)'"; echo "setup: loading $f failed" >&2; exit 1; }
   done
 fi
 
