@@ -445,7 +445,8 @@ create table Tran_Ticket_Dtl (
   Bill_Loca int,
   Ts timestamp,
   Bill_SGst_Amt numeric(18,2),
-  Bill_CGst_Amt numeric(18,2)
+  Bill_CGst_Amt numeric(18,2),
+  Bill_split_bno_pk int
 );
 
 create table Tran_Ticket_Head_Note (
@@ -523,7 +524,8 @@ create table Tran_Sales_Dtl (
   Bill_Comp int,
   Bill_Loca int,
   Ts timestamp,
-  Bill_Batch_Code int
+  Bill_Batch_Code int,
+  Bill_split_bno_pk int
 );
 
 create table Tran_Sales_Head_Note (
@@ -793,6 +795,7 @@ create table Tran_Salesret_Dtl (
   SalRet_Item_Disc_Perc numeric(18,4),
   SalRet_Mast_Selling numeric(18,2),
   SalRet_MRP numeric(18,2),
+  SalRet_Net_Amt numeric(18,2),
   SalRet_No int,
   SalRet_Qty numeric(18,3),
   SalRet_Selling numeric(18,2),
@@ -966,7 +969,6 @@ create table Tran_Lr_Head (
   Lr_Date timestamp,
   Lr_Dist_Code int,
   LR_Inv_Amt numeric(18,2),
-  LR_Inv_No citext,
   LR_Lr_No int,
   Lr_No_Of_Packages int,
   Lr_Seq_No int,
@@ -987,12 +989,10 @@ create table Tran_Purack_Dtl (
 );
 
 create table Tran_Purc_Dtl (
-  Ctr_Code citext,
   Purc_AddlCess_Amt numeric(18,2),
   Purc_Basic_Amt numeric(18,2),
   Purc_BatchDtl_Code int,
   Purc_Billed_Qty numeric(18,3),
-  Purc_Book_Type int,
   Purc_Cash_Disc1_Amt numeric(18,2),
   Purc_Cash_Disc2_Amt numeric(18,2),
   Purc_Cess_Amt numeric(18,2),
@@ -1001,7 +1001,6 @@ create table Tran_Purc_Dtl (
   Purc_Conv_Code int,
   Purc_Conv_Qty numeric(18,3),
   Purc_Cost numeric(18,4),
-  Purc_Date timestamp,
   Purc_Formula_Id int,
   Purc_Free_Qty numeric(18,3),
   Purc_Freight_Amt numeric(18,2),
@@ -1017,15 +1016,13 @@ create table Tran_Purc_Dtl (
   Purc_Packing_Amt numeric(18,2),
   Purc_Prev_BatchDtl_Code int,
   Purc_Recd_Qty numeric(18,3),
-  Purc_Ref_No int,
   Purc_Selling numeric(18,2),
   Purc_Sgst_Amt numeric(18,2),
   Purc_Sno int,
   Purc_Taxable_Cost numeric(18,4),
   Purc_Vat_Amt numeric(18,2),
   Purc_Vat_Perc numeric(18,4),
-  Ts timestamp,
-  User_Id citext
+  Ts timestamp
 );
 
 create table Tran_Purc_Head (
@@ -1149,7 +1146,6 @@ create table Tran_PurcRet_Head (
 );
 
 create table Tran_PurcRn_Dtl (
-  Ctr_Code citext,
   PurRn_Basic_Amt numeric(18,2),
   PurRn_BatchDtl_Code int,
   PurRn_Billed_Qty numeric(18,3),
@@ -1178,8 +1174,7 @@ create table Tran_PurcRn_Dtl (
   PurRn_Taxable_Cost numeric(18,4),
   PurRn_Vat_Amt numeric(18,2),
   PurRn_Vat_Perc numeric(18,4),
-  Ts timestamp,
-  User_Id citext
+  Ts timestamp
 );
 
 create table Tran_PurcRn_Head (
@@ -1221,6 +1216,7 @@ create table Tran_Sti_Dtl (
   Sti_BatchDtl_Code int,
   Sti_Cost numeric(18,4),
   Sti_Item_Code int,
+  Sti_Net_Amt numeric(18,2),
   Sti_No int,
   Sti_Qty numeric(18,3),
   Sti_Sno int,
@@ -1245,6 +1241,7 @@ create table Tran_Sto_Dtl (
   Sto_Batch_Code int,
   Sto_Cost numeric(18,4),
   Sto_Item_Code int,
+  Sto_Net_Amt numeric(18,2),
   Sto_No int,
   Sto_Qty numeric(18,3),
   Sto_Sno int,

@@ -52,5 +52,5 @@ from Mast_Item inner join Mast_Kitchen on Kn_Code = Item_Kitchen;
 -- Item variants with their brand (style, colour and size masters are not part of this edition).
 create view View_item_variant_Dtl as
 select Var_Code, Var_Id, Var_Item_Code, Brand_Name, null::citext as Style_Name, Var_Design_Code,
-       null::citext as Colour_Name, null::citext as Size_Name, Var_BatchSum_Code
+       null::citext as Colour_Name, null::citext as Size_Name, Var_BatchSum_Code, Var_BatchDtl_Code
 from Mast_Item_Variant_Dtl left outer join Mast_Brand on Brand_Code = Var_Brand_Code;

@@ -325,7 +325,7 @@ Namespace Relax_Dll
             ' SELECT TOP n ... -> SELECT ... LIMIT n
             Dim Top As Match = Regex.Match(Code, "\bselect(\s+distinct)?\s+top\s*\(?\s*(\d+)\s*\)?", Opt)
             If Top.Success Then
-                Code = Code.Remove(Top.Index, Top.Length).Insert(Top.Index, "select" & Top.Groups(1).Value).TrimEnd(" "c, ";"c, vbCr, vbLf, vbTab) & " limit " & Top.Groups(2).Value
+                Code = Code.Remove(Top.Index, Top.Length).Insert(Top.Index, "select" & Top.Groups(1).Value & " ").TrimEnd(" "c, ";"c, vbCr, vbLf, vbTab) & " limit " & Top.Groups(2).Value
             End If
             ' SELECT list INTO table FROM ... -> CREATE TABLE table AS SELECT list FROM ...
             Code = Regex.Replace(Code, "^\s*select\s+(.*?)\s+into\s+([\w.]+)\s+(from\s.*)$", "create table $2 as select $1 $3", Opt)
