@@ -993,6 +993,7 @@ create table Tran_Purc_Dtl (
   Purc_Basic_Amt numeric(18,2),
   Purc_BatchDtl_Code int,
   Purc_Billed_Qty numeric(18,3),
+  Purc_Book_Type int,
   Purc_Cash_Disc1_Amt numeric(18,2),
   Purc_Cash_Disc2_Amt numeric(18,2),
   Purc_Cess_Amt numeric(18,2),

@@ -107,6 +107,7 @@ begin
     select unnest(p.proargnames) from pg_event_trigger_ddl_commands() c join pg_proc p on p.oid = c.objid
     where c.classid = 'pg_proc'::regclass
   loop
+    continue when col !~ '^\w+$';
     spelled := (regexp_match(current_query(), '\m(' || col || ')\M', 'i'))[1];
     if spelled <> col then
       insert into dbo.column_spelling values (spelled) on conflict do nothing;
