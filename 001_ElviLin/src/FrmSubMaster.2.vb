@@ -456,7 +456,7 @@ Partial Public Class FrmSubMaster
     ''' <summary>
     ''' Runs the program mapped to a function key button for this screen.
     ''' </summary>
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
         Dim Index As Integer
         Try
             ' FuncKey_Type shares this handler but carries no key number.
