@@ -389,7 +389,7 @@ Public Class Cls_ColorTheme
 
 #Region " Theme "
     ''' <summary>
-    ''' Members are numbered 0 to 9 in declaration order. Reordering or inserting members changes
+    ''' Members are numbered 0 to 12 in declaration order. Reordering or inserting members changes
     ''' the number behind each name.
     ''' </summary>
     Public Enum Color_Theme
@@ -822,8 +822,9 @@ Public Class Cls_ColorTheme
     End Property
 
     ''' <summary>
-    ''' Only one branch runs. A Color_Theme value outside the ten members, for example CType(42,
-    ''' Color_Theme), matches none and leaves every colour as it was. No branch assigns the
+    ''' Only one branch runs. A Color_Theme value outside the thirteen members, for example CType(42,
+    ''' Color_Theme), matches none and leaves every theme colour as it was; the POS palettes after
+    ''' the branches are then drawn again from those colours. No branch assigns the
     ''' InvBackFixed, InvForeFixed or status bar pairs. They keep whatever value they had, which is
     ''' Color.Empty if they were never set.
     ''' </summary>
@@ -1258,7 +1259,180 @@ Public Class Cls_ColorTheme
             Prop_UserColourGridLineFixedColor = System.Drawing.ColorTranslator.FromWin32(12632256)
             Prop_UserColourGridAlternateRow1Color = System.Drawing.ColorTranslator.FromWin32(-2147483634)
             Prop_UserColourGridAlternateRow2Color = System.Drawing.ColorTranslator.FromWin32(15465215)
+            '------------------------------------------------------ 
+        ElseIf Prop_UserColourTheme = Color_Theme.Normal Then
+            ' Normal is the program's default theme (ModCommon.Def_MyColour): a slate grey-blue. It and
+            ' the two themes after it follow the Greeny pattern described above.
+            Prop_UserColourBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourCommandBackColor = Color.FromArgb(200, 210, 225)
+
+            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourTextFocusBackColor = Color.FromArgb(146, 218, 170)
+            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourCheckBoxBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourOptionButtonBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourListViewBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourLabelBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourBoldBackColor = Color.FromArgb(52, 73, 94)
+            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
+
+            Prop_UserColourListBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourGridBackColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridBackFixedColor = Color.FromArgb(120, 144, 170)
+            Prop_UserColourGridBackSelectColor = Color.FromArgb(52, 73, 94)
+            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridLineColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourGridLineFixedColor = Color.FromArgb(236, 240, 245)
+            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(236, 240, 245)
+
+            '------------------------------------------------------ 
+        ElseIf Prop_UserColourTheme = Color_Theme.Option_3 Then
+            Prop_UserColourBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourCommandBackColor = Color.FromArgb(178, 223, 219)
+
+            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourTextFocusBackColor = Color.FromArgb(146, 218, 170)
+            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourCheckBoxBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourOptionButtonBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourListViewBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourLabelBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourBoldBackColor = Color.FromArgb(0, 121, 107)
+            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
+
+            Prop_UserColourListBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourGridBackColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridBackFixedColor = Color.FromArgb(77, 182, 172)
+            Prop_UserColourGridBackSelectColor = Color.FromArgb(0, 121, 107)
+            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridLineColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourGridLineFixedColor = Color.FromArgb(224, 242, 241)
+            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(224, 242, 241)
+
+            '------------------------------------------------------ 
+        ElseIf Prop_UserColourTheme = Color_Theme.Pink Then
+            Prop_UserColourBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourCommandBackColor = Color.FromArgb(248, 187, 208)
+
+            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourTextFocusBackColor = Color.FromArgb(146, 218, 170)
+            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourCheckBoxBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourOptionButtonBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourListViewBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourLabelBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourBoldBackColor = Color.FromArgb(194, 24, 91)
+            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
+
+            Prop_UserColourListBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourGridBackColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridBackFixedColor = Color.FromArgb(240, 98, 146)
+            Prop_UserColourGridBackSelectColor = Color.FromArgb(194, 24, 91)
+            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridLineColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourGridLineFixedColor = Color.FromArgb(252, 228, 236)
+            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(252, 228, 236)
+
         End If
+
+        ' Touch-screen POS palettes. Every theme draws them from its own palette above: menus,
+        ' categories and tenders from the bold colour, sub-menus, number keys and plain buttons
+        ' from the command colour, function keys and the ticket header from the fixed grid
+        ' colour. Table states keep one meaning in every theme: green free, red occupied, orange
+        ' printed and waiting for payment.
+        Prop_UserColourMenuBackColor1 = Prop_UserColourBoldBackColor
+        Prop_UserColourMenuBackColor2 = ControlPaint.Dark(Prop_UserColourBoldBackColor)
+        Prop_UserColourMenuForeColor = Prop_UserColourBoldForeColor
+        Prop_UserColourCategoryBackColor1 = Prop_UserColourBoldBackColor
+        Prop_UserColourCategoryBackColor2 = ControlPaint.Dark(Prop_UserColourBoldBackColor)
+        Prop_UserColourCategoryForeColor = Prop_UserColourBoldForeColor
+        Prop_UserColourTenderBackColor1 = Prop_UserColourBoldBackColor
+        Prop_UserColourTenderBackColor2 = ControlPaint.Dark(Prop_UserColourBoldBackColor)
+        Prop_UserColourTenderForeColor = Prop_UserColourBoldForeColor
+
+        Prop_UserColourSubMenuBackColor1 = Prop_UserColourBackColor
+        Prop_UserColourSubMenuBackColor2 = Prop_UserColourCommandBackColor
+        Prop_UserColourSubMenuForeColor = Prop_UserColourLabelForeColor
+        Prop_UserColourKeyNumBackColor1 = Prop_UserColourTextBackColor
+        Prop_UserColourKeyNumBackColor2 = Prop_UserColourCommandBackColor
+        Prop_UserColourKeyNumForeColor = Prop_UserColourTextForeColor
+        Prop_UserColourButtonBackColor1 = Prop_UserColourCommandBackColor
+        Prop_UserColourButtonBackColor2 = ControlPaint.Dark(Prop_UserColourCommandBackColor)
+        Prop_UserColourButtonForeColor = Prop_UserColourLabelForeColor
+        Prop_UserColourDenomBackColor1 = Prop_UserColourTextFocusBackColor
+        Prop_UserColourDenomBackColor2 = Prop_UserColourCommandBackColor
+        Prop_UserColourDenomForeColor = Prop_UserColourTextFocusForeColor
+        Prop_UserColourKitchenNoteBackColor1 = Prop_UserColourCheckBoxBackColor
+        Prop_UserColourKitchenNoteBackColor2 = Prop_UserColourCommandBackColor
+        Prop_UserColourKitchenNoteForeColor = Prop_UserColourCheckBoxForeColor
+        Prop_UserColourStewBackColor1 = Prop_UserColourGridAlternateRow2Color
+        Prop_UserColourStewBackColor2 = Prop_UserColourCommandBackColor
+        Prop_UserColourStewForeColor = Prop_UserColourLabelForeColor
+
+        Prop_UserColourFunctionBackColor1 = Prop_UserColourGridBackFixedColor
+        Prop_UserColourFunctionBackColor2 = ControlPaint.Dark(Prop_UserColourGridBackFixedColor)
+        Prop_UserColourFunctionForeColor = Prop_UserColourGridForeFixedColor
+        Prop_UserColourTicketTopBackColor1 = Prop_UserColourGridBackFixedColor
+        Prop_UserColourTicketTopBackColor2 = ControlPaint.Dark(Prop_UserColourGridBackFixedColor)
+        Prop_UserColourTicketTopForeColor = Prop_UserColourGridForeFixedColor
+
+        Prop_UserColourTableAvailBackColor1 = Color.FromArgb(144, 238, 144)
+        Prop_UserColourTableAvailBackColor2 = Color.FromArgb(60, 179, 113)
+        Prop_UserColourTableAvailForeColor = Color.FromArgb(0, 0, 0)
+        Prop_UserColourTableOcuBackColor1 = Color.FromArgb(240, 90, 90)
+        Prop_UserColourTableOcuBackColor2 = Color.FromArgb(178, 34, 34)
+        Prop_UserColourTableOcuForeColor = Color.FromArgb(255, 255, 255)
+        Prop_UserColourTablePaymBackColor1 = Color.FromArgb(255, 200, 100)
+        Prop_UserColourTablePaymBackColor2 = Color.FromArgb(255, 140, 0)
+        Prop_UserColourTablePaymForeColor = Color.FromArgb(0, 0, 0)
 
     End Sub
 
