@@ -83,7 +83,11 @@ Namespace Relax_Dll
 
 #Region "Connection"
         ''' <summary>The connection handed to ClsConnection.Initiate_Dll_Connetion.</summary>
-        Friend Shared Connection As ClsConnection
+        Private Shared ReadOnly Property Connection As ClsConnection
+            Get
+                Return ClsConnection.Dll_Connection
+            End Get
+        End Property
 #End Region
 
 #Region "Parts"
