@@ -413,7 +413,7 @@ Partial Public Class FrmRep_Sales
         MyTheme.SetThemes(Me, True, False)
         DesignForm()
         If Prop_Tran_Type = Report_Sales.Item_Wise Then
-
+            Designform_Filter()
         End If
         Show_Message_Status("Press Ctrl to toggle filter in reports")
     End Sub
