@@ -399,7 +399,8 @@ Partial Public Class FrmRep_Sales
         Dim Sql As String = String.Empty
         Try
 
-            Sql = Con.GetValue(Query)
+            ' A period with no bill has no band: the list is then empty.
+            Sql = Con.GetValue(Query) & ""
             Sql_Field_List = Sql
             ' When Field_List is False, the raw list comes back unchanged.
             If Field_List = True Then

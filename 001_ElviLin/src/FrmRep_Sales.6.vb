@@ -64,6 +64,8 @@ Partial Public Class FrmRep_Sales
             ' aggregate.
             Sql &= " Group by Bill_Date"
 
+            ' With no bill in the period there is no hour band to pivot on, and the report stays empty.
+            If Get_Time_Filed(Time_Sql, False) = String.Empty Then Sql = "Select Bill_Date from " & TmpSqlTable & " where 1 = 0"
             Con.Remove_DataTable("Sales_TimeDailySum_Report", False)
             Con.Fill_DataSet(Sql, "Sales_TimeDailySum_Report", False)
             ' The view has no row filter and is sorted by date, so the grid and graph run
@@ -92,6 +94,7 @@ Partial Public Class FrmRep_Sales
             ' caption "Hrs 09-10". Field names must match the result column names or the grid
             ' finds no data for them.
             Field = Get_Time_Filed(Time_Sql, False)
+            If Field <> String.Empty Then
             For i As Integer = 0 To Field.Split(",").ToArray.Count - 1
                 Time = Field.Split(",").ToArray()(i)
                 Time = "Hrs_" & Time.Replace("[", "").Replace("]", "")
@@ -99,6 +102,7 @@ Partial Public Class FrmRep_Sales
                 Item_Array = "Hrs " & Item_Array.Replace("[", "").Replace("]", "").Replace("_", "-")
                 MyRep.Add(Time, Item_Array, 100, False, "#0.00", "Sum", "R", False, True, "", 0, False, 0, False, "", False)
             Next i
+            End If
 
             MyRep.Execute()
             MyRep.BringToFront()

@@ -554,6 +554,7 @@ Partial Public Class FrmRep_Sales
             Sql &= " ) piv"
             Sql &= " Group by Month_Bill_Date, Year_Bill_Date"
 
+            If Get_Time_Filed(Time_Sql, False) = String.Empty Then Sql = "Select month(Bill_Date) Month_Bill_Date, year(Bill_Date) Year_Bill_Date, Bill_Date from " & TmpSqlTable & " where 1 = 0"
             Con.Remove_DataTable("Sales_TimeMonSum_Report", False)
             Con.Fill_DataSet(Sql, "Sales_TimeMonSum_Report", False)
             ReportView = New DataView(Con.Con_DataSet.Tables("Sales_TimeMonSum_Report"), "", "Bill_Date", DataViewRowState.CurrentRows)
@@ -568,13 +569,15 @@ Partial Public Class FrmRep_Sales
             MyRep.Add("Bill_Date", "Date", 110, False, "MMMM yyyy", "", "L", True, False, "", 0, False, 0, False, "", False)
 
             Field = Get_Time_Filed(Time_Sql, False)
-            For i As Integer = 0 To Field.Split(",").ToArray.Count - 1
-                Time = Field.Split(",").ToArray()(i)
-                Time = "Hrs_" & Time.Replace("[", "").Replace("]", "")
-                Item_Array = Field.Split(",").ToArray()(i)
-                Item_Array = "Hrs " & Item_Array.Replace("[", "").Replace("]", "").Replace("_", "-")
-                MyRep.Add(Time, Item_Array, 100, False, "#0.00", "Sum", "R", False, True, "", 0, False, 0, False, "", False)
-            Next i
+            If Field <> String.Empty Then
+                For i As Integer = 0 To Field.Split(",").ToArray.Count - 1
+                    Time = Field.Split(",").ToArray()(i)
+                    Time = "Hrs_" & Time.Replace("[", "").Replace("]", "")
+                    Item_Array = Field.Split(",").ToArray()(i)
+                    Item_Array = "Hrs " & Item_Array.Replace("[", "").Replace("]", "").Replace("_", "-")
+                    MyRep.Add(Time, Item_Array, 100, False, "#0.00", "Sum", "R", False, True, "", 0, False, 0, False, "", False)
+                Next i
+            End If
 
             Show_New_Report()
         Catch ex As Exception

@@ -145,6 +145,7 @@ Namespace Relax_Dll
                 With Grid_Col
                     .Name = Col.Field_Name
                     .HeaderText = Col.Caption
+                    .MinimumWidth = 2
                     .Width = Math.Max(Col.Width, 2)
                     .Visible = Not Col.Hidden And Col.Width > 0
                     .SortMode = DataGridViewColumnSortMode.NotSortable
