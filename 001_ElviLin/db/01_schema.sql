@@ -122,7 +122,7 @@ create table Mast_Item (
   Item_Allow_Neg smallint,
   Item_Kitchen int,
   Item_Veg smallint,
-  Item_Receipes smallint,
+  Item_Receipes citext,
   Item_Gst_HSN citext,
   Item_Comp int,
   Item_Brand int,
@@ -746,6 +746,12 @@ create table Mast_Distributor (
   Dist_State int,
   Dist_Status smallint,
   Ts timestamp
+);
+
+-- States of the distributor master (Dist_State), by GST state code.
+create table Mast_State (
+  State_Code int primary key,
+  State_Name citext
 );
 
 create table Mast_Item_Type (

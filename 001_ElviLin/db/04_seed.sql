@@ -122,7 +122,7 @@ insert into Ref_Number (Ref_Type, Ref_Number) values
  ('DUERecpt_Seq Transaction', 0), ('Hold Transaction', 0), ('Ledger Master', 0), ('CatMajor Master', 0),
  ('CatMinor Master', 0), ('CatInter Master', 0), ('Steward Master', 0), ('Area Master', 0),
  ('DeliveryBoy Master', 0), ('Discount Master', 0), ('Table Master', 0), ('KitchenNote Master', 0),
- ('Kitchen Master', 0);
+ ('Kitchen Master', 0), ('Item Master', 0);
 
 -- Document numbering: bills (15), purchases (16), purchase returns (28); series restart each year.
 insert into Tran_Ref_Master (Tran_Ref_Screen_Code, Tran_Ref_Book_Type, Tran_Ref_Tran_Id, Tran_Ref_Ctr_Seq, Tran_Ref_Gen_Seq, Tran_Ref_Desc) values
@@ -146,3 +146,17 @@ insert into Mast_Tax (Tax_Code, Tax_Name, Tax_Perc, Tax_Sc) values
 insert into Mast_PriceLevel (Pl_Code, Pl_Name) values (0, 'Selling price'), (1, 'Price level 1'), (2, 'Price level 2');
 insert into Mast_Item_Type (Item_Type_Code, Item_Type_Name, Item_Type_Status) values
  (1, 'Single item', 1), (2, 'Combo item', 1);
+
+-- Code 0 of areas and discounts means none (the sub-masters list codes above 0); the customer
+-- master offers it first.
+insert into Mast_Area (Area_Code, Area_Id, Area_Name, Area_Status, Ts) values (0, '', 'None', 1, getdate());
+insert into Mast_Discount (Dis_Code, Dis_Id, Dis_Name, Dis_Perc, Dis_Status, Ts) values (0, '', 'No Discount', 0, 1, getdate());
+insert into Mast_State (State_Code, State_Name) values
+ (1, 'Jammu and Kashmir'), (2, 'Himachal Pradesh'), (3, 'Punjab'), (4, 'Chandigarh'), (5, 'Uttarakhand'),
+ (6, 'Haryana'), (7, 'Delhi'), (8, 'Rajasthan'), (9, 'Uttar Pradesh'), (10, 'Bihar'), (11, 'Sikkim'),
+ (12, 'Arunachal Pradesh'), (13, 'Nagaland'), (14, 'Manipur'), (15, 'Mizoram'), (16, 'Tripura'),
+ (17, 'Meghalaya'), (18, 'Assam'), (19, 'West Bengal'), (20, 'Jharkhand'), (21, 'Odisha'),
+ (22, 'Chhattisgarh'), (23, 'Madhya Pradesh'), (24, 'Gujarat'), (26, 'Dadra and Nagar Haveli and Daman and Diu'),
+ (27, 'Maharashtra'), (29, 'Karnataka'), (30, 'Goa'), (31, 'Lakshadweep'), (32, 'Kerala'), (33, 'Tamil Nadu'),
+ (34, 'Puducherry'), (35, 'Andaman and Nicobar Islands'), (36, 'Telangana'), (37, 'Andhra Pradesh'),
+ (38, 'Ladakh'), (97, 'Other Territory');
