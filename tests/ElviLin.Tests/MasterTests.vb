@@ -8,13 +8,28 @@ Imports System.Windows.Forms
 Public Class MasterTests
 
 #Region "Helpers"
-    ''' <summary>Opens a master from a main window logged in as the admin role, and hands it to Use.</summary>
-    Private Shared Sub With_Master(Of T As Form)(ByVal Menu As Action(Of FrmMain), ByVal Use As Action(Of T))
+    ''' <summary>The main window without the start-up work of OnLoad/OnActivated/OnShown (registration, login).</summary>
+    Private Class Main_Window
+        Inherits FrmMain
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnActivated(ByVal e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        End Sub
+    End Class
+
+    ''' <summary>Logs in as the admin role the way FrmMain does after the login screen, clicks the menu and hands the master to Use.</summary>
+    Private Shared Sub With_Master(Of T As Form)(ByVal Menu_Id As Integer, ByVal Use As Action(Of T))
         TestDb.Connect()
         Login_Role = 1
-        Using Main As New FrmMain
-            GetType(FrmMain).GetMethod("Set_Role_Rights", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, Nothing)
-            Menu(Main)
+        Login_Date = Format(Now.Date, "dd/MM/yyyy")
+        Using Main As New Main_Window
+            For Each Name As String In {"Set_Role_Rights", "Set_Menu_Rights"}
+                GetType(FrmMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, Nothing)
+            Next
+            Main.Show()
+            Main.Call_Menu(Menu_Id)
             Dim Frm As T = Main.MdiChildren.OfType(Of T)().Single()
             Try
                 Use(Frm)
@@ -79,7 +94,7 @@ Public Class MasterTests
         Con.Execute("Insert into Mast_Category_Major (Maj_Code, Maj_Id, Maj_Name, Maj_Order, Maj_Status) values (-7101, 'T" & Tag & "', 'Cat " & Tag & "', 1, 1)")
         Con.Execute("Insert into Mast_Kitchen (Kn_Code, Kn_Id, Kn_Name, Kn_Printer_Name, Kn_Status) values (-7101, 'T" & Tag & "', 'Kitchen " & Tag & "', '', 1)")
         Try
-            With_Master(Of FrmItem)(Sub(M) M.Mnu_Item_Master(),
+            With_Master(Of FrmItem)(2001,
                 Sub(F)
                     F.TxtItemName.Text = "Item " & Tag
                     F.TxtItemPrintName.Text = "Print " & Tag
@@ -118,7 +133,7 @@ Public Class MasterTests
         Dim Tag As String = Unique()
         Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status) values (-7102, 'D" & Tag & "', 'Dup " & Tag & "', 0)")
         Try
-            With_Master(Of FrmItem)(Sub(M) M.Mnu_Item_Master(),
+            With_Master(Of FrmItem)(2001,
                 Sub(F)
                     F.TxtItemPrintName.Text = "P"
                     Assert.Equal({"Item Name cannot be empty"}, Press(F, 112))
@@ -143,7 +158,7 @@ Public Class MasterTests
     <Fact>
     Public Sub Customer_Master_Saves_A_Customer_And_Changes_It_Again()
         Dim Tag As String = Unique()
-        With_Master(Of FrmCustomer)(Sub(M) M.Mnu_Customer_Master(),
+        With_Master(Of FrmCustomer)(2007,
             Sub(F)
                 F.TxtCustName.Text = "Cust " & Tag
                 F.TxtCustMobile.Text = "98" & Tag
@@ -167,7 +182,7 @@ Public Class MasterTests
         Dim Tag As String = Unique()
         Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (-7103, 'X" & Tag & "', 'Dup " & Tag & "', 1)")
         Try
-            With_Master(Of FrmCustomer)(Sub(M) M.Mnu_Customer_Master(),
+            With_Master(Of FrmCustomer)(2007,
                 Sub(F)
                     F.TxtCustName.Text = "Dup " & Tag
                     Assert.Equal({"Customer Mobile number cannot be empty"}, Press(F, 72))
@@ -182,7 +197,7 @@ Public Class MasterTests
 
     <Fact>
     Public Sub Customer_Master_Escape_Leaves_The_Search_Tab_Then_Closes()
-        With_Master(Of FrmCustomer)(Sub(M) M.Mnu_Customer_Master(),
+        With_Master(Of FrmCustomer)(2007,
             Sub(F)
                 Assert.Empty(Press(F, 71))
                 Assert.True(F.Panel_Tab_Lov.Visible)
@@ -199,7 +214,7 @@ Public Class MasterTests
     <Fact>
     Public Sub Distributor_Master_Saves_A_Distributor_And_Changes_It_Again()
         Dim Tag As String = Unique()
-        With_Master(Of FrmDistributor)(Sub(M) M.Mnu_Distributor_Master(),
+        With_Master(Of FrmDistributor)(2014,
             Sub(F)
                 Dim Name As String = "Zd " & Tag
                 F.TxtDistName.Text = Name
@@ -226,7 +241,7 @@ Public Class MasterTests
         Dim Tag As String = Unique()
         Con.Execute("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (-7104, 'Y" & Tag & "', 'Dup " & Tag & "', 1)")
         Try
-            With_Master(Of FrmDistributor)(Sub(M) M.Mnu_Distributor_Master(),
+            With_Master(Of FrmDistributor)(2014,
                 Sub(F)
                     F.TxtDistId.Text = "y" & Tag
                     F.TxtDistName.Text = "Other " & Tag
