@@ -91,6 +91,23 @@ Public Class Bp_Dgv
         Next
     End Sub
 
+    ''' <summary>
+    ''' The ValueMember of the list item that Value is, or whose text Value is; Nothing when Value
+    ''' is already an item's value or matches no item.
+    ''' </summary>
+    Private Function List_Value(ByVal Cell As DataGridViewComboBoxCell, ByVal Value As Object) As Object
+        Dim Items As IEnumerable = If(Cell.DataSource, Cell.Items)
+        Dim Found As Object = Nothing
+        For Each List_Item As Object In Items
+            Dim Props = System.ComponentModel.TypeDescriptor.GetProperties(List_Item)
+            Dim Item_Value As Object = Props.Find(Cell.ValueMember & "", True)?.GetValue(List_Item)
+            Dim Item_Text As Object = If(Props.Find(Cell.DisplayMember & "", True)?.GetValue(List_Item), List_Item)
+            If CStr(Item_Value & "") = CStr(Value & "") Then Return Nothing
+            If Found Is Nothing And (List_Item Is Value Or CStr(Item_Text & "") = CStr(Value & "")) Then Found = Item_Value
+        Next
+        Return Found
+    End Function
+
     Private Function Column_Tag(ByVal Column_Index As Integer) As String
         Return UCase(CStr(Columns(Column_Index).Tag) & "")
     End Function
@@ -121,14 +138,47 @@ Public Class Bp_Dgv
         MyBase.OnCellFormatting(e)
     End Sub
 
-    ''' <summary>The typed password is put in the cell's Tag before the form hears of the change.</summary>
+    ''' <summary>
+    ''' A check box cell given a number holds it as True (non-zero) or False, and a list cell given
+    ''' one of its items (as Mono's editor gives it) holds that item's ValueMember; the form then
+    ''' hears of that change. The typed password is put in the cell's Tag before the form hears of it.
+    ''' </summary>
     Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
         If e.ColumnIndex >= 0 And e.RowIndex >= 0 Then
+            With Item(e.ColumnIndex, e.RowIndex)
+                If TypeOf .Value IsNot Boolean And .Value IsNot Nothing And TypeOf Item(e.ColumnIndex, e.RowIndex) Is DataGridViewCheckBoxCell Then
+                    .Value = (Val(.Value & "") <> 0)
+                    Exit Sub
+                End If
+                If .Value IsNot Nothing And TypeOf Item(e.ColumnIndex, e.RowIndex) Is DataGridViewComboBoxCell Then
+                    Dim Item_Value As Object = List_Value(Item(e.ColumnIndex, e.RowIndex), .Value)
+                    If Item_Value IsNot Nothing Then
+                        .Value = Item_Value
+                        Exit Sub
+                    End If
+                End If
+            End With
             If Column_Tag(e.ColumnIndex).Contains("PASSWORD") Then
                 Item(e.ColumnIndex, e.RowIndex).Tag = CStr(Item(e.ColumnIndex, e.RowIndex).Value & "")
             End If
         End If
         MyBase.OnCellValueChanged(e)
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid scrolls to the current cell by its display position and counts hidden columns
+    ''' there, so hidden columns are kept after the shown ones. Mono renumbers the positions after
+    ''' each change, a tie going to the lower column index, so there a column is sent past the last
+    ''' position; .NET takes the last position itself.
+    ''' </summary>
+    Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
+        Dim Hidden = Columns.Cast(Of DataGridViewColumn).Where(Function(Col) Not Col.Visible).OrderBy(Function(Col) Col.DisplayIndex).ToList
+        If Hidden.Any(Function(Col) Col.DisplayIndex < ColumnCount - Hidden.Count) Then
+            For Each Col As DataGridViewColumn In Hidden
+                Col.DisplayIndex = ColumnCount - If(Type.GetType("Mono.Runtime") Is Nothing, 1, 0)
+            Next
+        End If
+        MyBase.OnCurrentCellChanged(e)
     End Sub
 
     Protected Overrides Sub OnRowEnter(ByVal e As DataGridViewCellEventArgs)

@@ -29,6 +29,7 @@ Partial Class FrmRoleRights
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Dim cBlendItems1 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
         Me.Lblformhead = New CButtonLib.CButton
         Me.Pan_Top = New System.Windows.Forms.Panel
         Me.LblRole = New System.Windows.Forms.Label
@@ -49,6 +50,9 @@ Partial Class FrmRoleRights
         'Lblformhead
         '
         Me.Lblformhead.Dock = System.Windows.Forms.DockStyle.Top
+        cBlendItems1.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems1.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.Lblformhead.ColorFillBlend = cBlendItems1
         Me.Lblformhead.Enabled = False
         Me.Lblformhead.LabelType = True
         Me.Lblformhead.Name = "Lblformhead"

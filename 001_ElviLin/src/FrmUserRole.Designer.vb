@@ -46,6 +46,8 @@ Partial Class FrmUserRole
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Dim cBlendItems1 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
+        Dim cBlendItems2 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
         Me.Lblformhead = New CButtonLib.CButton
         Me.LblTitle_General = New CButtonLib.CButton
         Me.Panel1 = New System.Windows.Forms.Panel
@@ -75,6 +77,9 @@ Partial Class FrmUserRole
         '
         'Lblformhead
         '
+        cBlendItems1.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems1.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.Lblformhead.ColorFillBlend = cBlendItems1
         Me.Lblformhead.Enabled = False
         Me.Lblformhead.Font = New System.Drawing.Font("Verdana", 12.0!, System.Drawing.FontStyle.Bold)
         Me.Lblformhead.LabelType = True
@@ -85,6 +90,9 @@ Partial Class FrmUserRole
         '
         'LblTitle_General
         '
+        cBlendItems2.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems2.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.LblTitle_General.ColorFillBlend = cBlendItems2
         Me.LblTitle_General.Corners.UpperLeft = CType(6, Short)
         Me.LblTitle_General.Corners.UpperRight = CType(6, Short)
         Me.LblTitle_General.Enabled = False

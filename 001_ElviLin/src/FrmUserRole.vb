@@ -251,16 +251,18 @@ Partial Public Class FrmUserRole
                 Con.Execute("Update Ref_Number set ref_number = ref_number where Ref_Type = 'Role Master'")
                 Dim IdTxt As Long = Con.GetValue("Select isnull(ref_number, 0) + 1 from Ref_Number where Ref_Type = 'Role Master'")
                 TxtRoleCode.Text = Val(IdTxt)
-                Sql = "Insert into Mast_Role (Role_Code, Role_Name, Role_Status)"
+                Sql = "Insert into Mast_Role (Role_Code, Role_Name, Role_Status, Ts)"
                 Sql &= " values (" & Val(TxtRoleCode.Text)
                 Sql &= ", '" & Trim(TxtRoleName.Text).Replace("'", "''") & "'"
-                Sql &= ", " & Pre_Status & ")"
+                Sql &= ", " & Pre_Status
+                Sql &= ", getdate())"
                 Con.Execute(Sql)
                 Con.Execute("Update Ref_Number set ref_number = " & Val(IdTxt) & " where Ref_Type = 'Role Master'")
             Else
                 Sql = "Update Mast_Role set"
                 Sql &= " Role_Name = '" & Trim(TxtRoleName.Text).Replace("'", "''") & "'"
                 Sql &= ", Role_Status = " & Pre_Status
+                Sql &= ", Ts = Getdate()"
                 Sql &= " where Role_Code = " & Val(TxtRoleCode.Text)
                 Con.Execute(Sql)
             End If
