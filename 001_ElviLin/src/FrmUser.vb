@@ -158,7 +158,7 @@ Partial Public Class FrmUser
                 TxtUserName.Text = .Item(.Columns("Name").Index, .CurrentRow.Index).Value & ""
                 TxtUserPin.Text = .Item(.Columns("Pin").Index, .CurrentRow.Index).Value & ""
                 TxtUserPassword.Text = .Item(.Columns("Password").Index, .CurrentRow.Index).Value & ""
-                CmbUserRole.SelectedValue = Val(.Item(.Columns("Role_Code").Index, .CurrentRow.Index).Value & "")
+                CmbUserRole.SelectedValue = CInt(Val(.Item(.Columns("Role_Code").Index, .CurrentRow.Index).Value & ""))
                 ChkUserAdmin.Checked = Not (Val(.Item(.Columns("Admin").Index, .CurrentRow.Index).Value & "") = 0)
                 ChkUserStatus.Checked = Not (Val(.Item(.Columns("Status").Index, .CurrentRow.Index).Value & "") = 0)
             End With
