@@ -20,6 +20,9 @@ Partial Class FrmDisplayOrder
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
+        Dim cBlendItems1 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
+        Dim cBlendItems2 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
+        Dim cBlendItems3 As CButtonLib.cBlendItems = New CButtonLib.cBlendItems
         Me.Lblformhead = New CButtonLib.CButton
         Me.LblTitle_Category = New CButtonLib.CButton
         Me.LblTitle_Item = New CButtonLib.CButton
@@ -48,6 +51,9 @@ Partial Class FrmDisplayOrder
         '
         'Lblformhead
         '
+        cBlendItems1.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems1.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.Lblformhead.ColorFillBlend = cBlendItems1
         Me.Lblformhead.Enabled = False
         Me.Lblformhead.LabelType = True
         Me.Lblformhead.Location = New System.Drawing.Point(1, 1)
@@ -57,6 +63,9 @@ Partial Class FrmDisplayOrder
         '
         'LblTitle_Category
         '
+        cBlendItems2.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems2.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.LblTitle_Category.ColorFillBlend = cBlendItems2
         Me.LblTitle_Category.Corners.UpperLeft = CType(6, Short)
         Me.LblTitle_Category.Corners.UpperRight = CType(6, Short)
         Me.LblTitle_Category.Enabled = False
@@ -68,6 +77,9 @@ Partial Class FrmDisplayOrder
         '
         'LblTitle_Item
         '
+        cBlendItems3.iColor = New System.Drawing.Color() {System.Drawing.SystemColors.ActiveCaption, System.Drawing.Color.White, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.White}
+        cBlendItems3.iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}
+        Me.LblTitle_Item.ColorFillBlend = cBlendItems3
         Me.LblTitle_Item.Corners.UpperLeft = CType(6, Short)
         Me.LblTitle_Item.Corners.UpperRight = CType(6, Short)
         Me.LblTitle_Item.Enabled = False

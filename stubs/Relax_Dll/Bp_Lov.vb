@@ -9,7 +9,7 @@ Namespace Relax_Dll
         Inherits UserControl
 
         Public Event Selected(ByVal sender As Object, ByVal e As EventArgs)
-        Public Event Scrolling(ByVal sender As Object)
+        Public Event Scrolling(ByVal sender As Object, ByVal e As ScrollEventArgs)
 
         Private ReadOnly Prop_Grid As New DataGridView
         Private ReadOnly Prop_Search As New TextBox
@@ -362,7 +362,7 @@ Namespace Relax_Dll
         End Sub
 
         Private Sub Grid_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs)
-            RaiseEvent Scrolling(Prop_Grid)
+            RaiseEvent Scrolling(Prop_Grid, e)
         End Sub
 
         ''' <summary>A click on a header sorts by that column, and the search follows it.</summary>

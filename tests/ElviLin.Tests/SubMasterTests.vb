@@ -32,8 +32,9 @@ Public Class SubMasterTests
         Con.Remove_DataTable("Test_Menu_Password", False)
         Con.Fill_DataSet("Select Menu_Id, Menu_Password from Mast_Menu", "Test_Menu_Password", False)
         Menu_Rights_Dv = New DataView(Con.Con_DataSet.Tables("Test_Menu_Password"))
+        Main.Size = New Size(1280, 1000)
         Main.Show()
-        Main.Call_Menu(Menu_Id)
+        Assert.Empty(Answering(Sub() Main.Call_Menu(Menu_Id)))
         Return Main.MdiChildren.OfType(Of T).Single
     End Function
 
@@ -57,7 +58,7 @@ Public Class SubMasterTests
                                   For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList
                                       If Frm.Modal Then
                                           Dim Field As FieldInfo = Frm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                                          Seen.Add(If(Field Is Nothing, String.Join(" ", Frm.Controls.Cast(Of Control).Select(Function(C) C.Text)), CStr(Field.GetValue(Frm))))
+                                          Seen.Add(Frm.Text & ": " & If(Field Is Nothing, String.Join(" ", Frm.Controls.Cast(Of Control).Select(Function(C) C.Text)), CStr(Field.GetValue(Frm))))
                                           Frm.Close()
                                       End If
                                   Next
@@ -83,17 +84,17 @@ Public Class SubMasterTests
     ''' Exit closes the screen.
     ''' </summary>
     <Theory>
-    <InlineData(2002, 75, "Mast_Table", "Table_No", "Table_Id", "")>
-    <InlineData(2003, 2, "Mast_Steward", "Stew_Code", "Stew_Id", "Stew_Name")>
-    <InlineData(2004, 3, "Mast_Category_Major", "Maj_Code", "Maj_Id", "Maj_Name")>
-    <InlineData(2005, 4, "Mast_Category_Minor", "Min_Code", "Min_Id", "Min_Name")>
-    <InlineData(2006, 5, "Mast_Category_Inter", "Int_Code", "Int_Id", "Int_Name")>
-    <InlineData(2008, 8, "Mast_Area", "Area_Code", "Area_Id", "Area_Name")>
-    <InlineData(2009, 26, "Mast_Delivery_Boy", "DelBoy_Code", "DelBoy_Id", "DelBoy_Name")>
-    <InlineData(2010, 62, "Mast_Discount", "Dis_Code", "Dis_Id", "Dis_Name")>
-    <InlineData(2012, 79, "Mast_Kitchen_Notes", "Kn_Code", "Kn_Id", "Kn_Name")>
-    <InlineData(2013, 80, "Mast_Kitchen", "Kn_Code", "Kn_Id", "Kn_Name")>
-    Public Sub SubMaster_Saves_Finds_Changes_And_Exits(ByVal Menu_Id As Integer, ByVal Screen As Integer, ByVal Table As String, ByVal Code_Col As String, ByVal Id_Col As String, ByVal Name_Col As String)
+    <InlineData(2002, 75, "Table Master", "Mast_Table", "Table_No", "Table_Id", "")>
+    <InlineData(2003, 2, "Steward Master", "Mast_Steward", "Stew_Code", "Stew_Id", "Stew_Name")>
+    <InlineData(2004, 3, "CatMajor Master", "Mast_Category_Major", "Maj_Code", "Maj_Id", "Maj_Name")>
+    <InlineData(2005, 4, "CatMinor Master", "Mast_Category_Minor", "Min_Code", "Min_Id", "Min_Name")>
+    <InlineData(2006, 5, "CatInter Master", "Mast_Category_Inter", "Int_Code", "Int_Id", "Int_Name")>
+    <InlineData(2008, 8, "Area Master", "Mast_Area", "Area_Code", "Area_Id", "Area_Name")>
+    <InlineData(2009, 26, "DeliveryBoy Master", "Mast_Delivery_Boy", "DelBoy_Code", "DelBoy_Id", "DelBoy_Name")>
+    <InlineData(2010, 62, "Discount Master", "Mast_Discount", "Dis_Code", "Dis_Id", "Dis_Name")>
+    <InlineData(2012, 79, "KitchenNote Master", "Mast_Kitchen_Notes", "Kn_Code", "Kn_Id", "Kn_Name")>
+    <InlineData(2013, 80, "Kitchen Master", "Mast_Kitchen", "Kn_Code", "Kn_Id", "Kn_Name")>
+    Public Sub SubMaster_Saves_Finds_Changes_And_Exits(ByVal Menu_Id As Integer, ByVal Screen As Integer, ByVal Ref_Type As String, ByVal Table As String, ByVal Code_Col As String, ByVal Id_Col As String, ByVal Name_Col As String)
         Using Main As New Main_Window
             Dim Frm As FrmSubMaster = Open_Menu(Of FrmSubMaster)(Main, Menu_Id)
             Dim Id As String = Unique("T")
@@ -103,10 +104,11 @@ Public Class SubMasterTests
             Frm.TxtMajName.Text = Name
             Frm.TxtMajMobile.Text = "9876543210"
             Frm.TxtMajPrintName.Text = "PDF"
-            Dim Next_Code As Integer = CInt(Con.GetValue("Select isnull(max(" & Code_Col & "), 0) from " & Table))
+            Dim Next_Code As Integer = CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")) + 1
             Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
             Dim Code As Integer = CInt(Con.GetValue("Select " & Code_Col & " from " & Table & " where " & Id_Col & " = '" & Id & "'"))
-            Assert.True(Code > Next_Code)
+            Assert.Equal(Next_Code, Code)
+            Assert.Equal(Next_Code, CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")))
             Assert.Equal("", Frm.TxtMajId.Text)
 
             ' Find: the LOV takes the focus, the search keeps the new row, Enter loads it.
@@ -201,7 +203,7 @@ Public Class SubMasterTests
             Assert.Equal(2, Frm.DgvItem.RowCount)
             Frm.DgvItem.Item("Item_Order", 1).Value = 1
             Frm.DgvItem.Item("Item_Order", 0).Value = 2
-            Press(Frm, Key_Of(81, 812))
+            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(81, 812))))
             Press(Frm, Key_Of(81, 814))
             Assert.True(Frm.IsDisposed)
         End Using
