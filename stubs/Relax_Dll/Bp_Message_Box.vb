@@ -84,6 +84,7 @@ Namespace Relax_Dll
             Private Txt_Input As Control
             Private ReadOnly Btn_Timer As New Timer
             Private Next_Top As Integer = 16
+            Private Has_Icon As Boolean
 
             Public Sub New(ByVal Title As String, ByVal Icon As MessageBoxIcon)
                 Name = Dialog_Name
@@ -110,6 +111,7 @@ Namespace Relax_Dll
                     .SizeMode = PictureBoxSizeMode.StretchImage
                     If Img IsNot Nothing Then .Image = Img.ToBitmap
                     .Visible = Img IsNot Nothing
+                    Has_Icon = Img IsNot Nothing
                 End With
                 Controls.Add(Pic_Icon)
             End Sub
@@ -119,13 +121,13 @@ Namespace Relax_Dll
                     .Name = "Lbl_Message"
                     .AutoSize = True
                     .MaximumSize = New Size(560, 0)
-                    .Left = If(Pic_Icon.Visible, 64, 16)
+                    .Left = If(Has_Icon, 64, 16)
                     .Top = Next_Top
                     .Text = Message.Replace(vbCrLf, vbLf)
                     .AccessibleName = .Text
                 End With
                 Controls.Add(Lbl_Message)
-                Next_Top = Math.Max(Lbl_Message.Bottom, Pic_Icon.Bottom) + 16
+                Next_Top = Math.Max(Lbl_Message.Bottom, If(Has_Icon, Pic_Icon.Bottom, 0)) + 16
             End Sub
 
             Public Sub Add_Input(ByVal Txt As Control)
