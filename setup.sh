@@ -6,7 +6,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export DEBIAN_FRONTEND=noninteractive
 
-pkgs="mono-devel xvfb xauth postgresql cups cups-bsd printer-driver-cups-pdf poppler-utils gcc"
+pkgs="mono-devel xvfb xauth matchbox-window-manager postgresql cups cups-bsd printer-driver-cups-pdf poppler-utils gcc"
 missing=""
 for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then

@@ -649,8 +649,9 @@ Partial Public Class FrmMain
 #Region "Initializations"
     ' Set The Forms Design
     Private Sub DesignForm()
-        ' Button positions come from Pan_Main.ClientSize at this moment. The buttons keep the
-        ' default top-left anchor, so a later resize does not move them.
+        ' Button positions come from Pan_Main.ClientSize at this moment. The title buttons are
+        ' anchored to the right, so they follow a window that is maximized after loading (under
+        ' Mono the window manager maximizes it later).
         Try
             With Pan_Main
                 .Parent = Me
@@ -693,6 +694,7 @@ Partial Public Class FrmMain
                 .TextAlign = ContentAlignment.MiddleCenter
                 .Text = "X"
                 .TabStop = False
+                .Anchor = AnchorStyles.Top Or AnchorStyles.Right
                 AddHandler .Click, AddressOf Form_Minimize
             End With
             ' Minimize Button
@@ -713,6 +715,7 @@ Partial Public Class FrmMain
                 .TextAlign = ContentAlignment.MiddleCenter
                 .Text = "_"
                 .TabStop = False
+                .Anchor = BtnClose.Anchor
                 AddHandler .Click, AddressOf Form_Minimize
             End With
 
