@@ -89,6 +89,10 @@ Public Class StartupTests
         Write_Register(Installation_Type)
         Dim Main As FrmMain = ElviLin.My.MyProject.Forms.FrmMain
         Main.Show()
+        ' Under xvfb-run no window manager activates the window; activate it as one does.
+        If Find_Form("MyFrmLogin") Is Nothing Then
+            GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, New Object() {EventArgs.Empty})
+        End If
         Wait_For(Function() Find_Form("MyFrmLogin") IsNot Nothing)
         Return Main
     End Function
@@ -178,7 +182,7 @@ Public Class StartupTests
         ' A Client installation with no other machine connected passes the client count as well.
         Dim Main As Form = Open_Program("Client")
         Try
-            Assert.Equal(Application.CompanyName, ElviLin.My.MyProject.Forms.FrmMain.MdiStatus_BPS.Text)
+            Assert.Equal("ElviLin", ElviLin.My.MyProject.Forms.FrmMain.MdiStatus_BPS.Text)
             Assert.Equal(Exe_Version(), ElviLin.My.MyProject.Forms.FrmMain.MdiStatus_Version.Text)
             Assert.Equal(Version_Convert(""), Version_Convert(Db_Version))
             Assert.True(ElviLin.My.MyProject.Forms.FrmMain.StatusBar.Visible)
