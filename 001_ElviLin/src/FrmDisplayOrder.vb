@@ -29,6 +29,12 @@ Public Class FrmDisplayOrder
         ClearAll()
     End Sub
 
+    '--- Form Shown ---
+    Private Sub FrmDisplayOrder_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' A maximised MDI child has its final size only once shown: lay the form out again for it.
+        DesignForm()
+    End Sub
+
     '--- Form Key Down ---
     Private Sub FrmDisplayOrder_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try

@@ -31,6 +31,12 @@ Partial Class FrmSubMaster
         ClearAll(True)
     End Sub
 
+    '--- Form Shown ---
+    Private Sub FrmSubMaster_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' A maximised MDI child has its final size only once shown: lay the form out again for it.
+        DesignForm()
+    End Sub
+
     '--- Form Key Down ---
     Private Sub FrmSubMaster_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try

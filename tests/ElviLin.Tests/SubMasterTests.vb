@@ -99,33 +99,36 @@ Public Class SubMasterTests
             Dim Frm As FrmSubMaster = Open_Menu(Of FrmSubMaster)(Main, Menu_Id)
             Dim Id As String = Unique("T")
             Dim Name As String = Unique("Name ")
+            Try
+                Frm.TxtMajId.Text = Id
+                Frm.TxtMajName.Text = Name
+                Frm.TxtMajMobile.Text = "9876543210"
+                Frm.TxtMajPrintName.Text = "PDF"
+                Dim Next_Code As Integer = CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")) + 1
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
+                Dim Code As Integer = CInt(Con.GetValue("Select " & Code_Col & " from " & Table & " where " & Id_Col & " = '" & Id & "'"))
+                Assert.Equal(Next_Code, Code)
+                Assert.Equal(Next_Code, CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")))
+                Assert.Equal("", Frm.TxtMajId.Text)
 
-            Frm.TxtMajId.Text = Id
-            Frm.TxtMajName.Text = Name
-            Frm.TxtMajMobile.Text = "9876543210"
-            Frm.TxtMajPrintName.Text = "PDF"
-            Dim Next_Code As Integer = CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")) + 1
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
-            Dim Code As Integer = CInt(Con.GetValue("Select " & Code_Col & " from " & Table & " where " & Id_Col & " = '" & Id & "'"))
-            Assert.Equal(Next_Code, Code)
-            Assert.Equal(Next_Code, CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")))
-            Assert.Equal("", Frm.TxtMajId.Text)
+                ' Find: the LOV takes the focus, the search keeps the new row, Enter loads it.
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 1))))
+                Frm.CatMajor_Lov.TxtSearch.Text = If(Name_Col = "", Id, Name)
+                Assert.Equal(1, Frm.CatMajor_Lov.Get_DataView.Count)
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.CatMajor_Lov.TxtSearch, {New KeyEventArgs(Keys.Enter)})
+                Assert.Equal(CStr(Code), Frm.TxtMajCode.Text)
+                Assert.Equal(Id, Frm.TxtMajId.Text)
 
-            ' Find: the LOV takes the focus, the search keeps the new row, Enter loads it.
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 1))))
-            Frm.CatMajor_Lov.TxtSearch.Text = If(Name_Col = "", Id, Name)
-            Assert.Equal(1, Frm.CatMajor_Lov.Get_DataView.Count)
-            GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.CatMajor_Lov.TxtSearch, {New KeyEventArgs(Keys.Enter)})
-            Assert.Equal(CStr(Code), Frm.TxtMajCode.Text)
-            Assert.Equal(Id, Frm.TxtMajId.Text)
+                Frm.TxtMajId.Text = Id & "X"
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
+                Assert.Equal(Id & "X", CStr(Con.GetValue("Select " & Id_Col & " from " & Table & " where " & Code_Col & " = " & Code)))
+                Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " like '" & Id & "%'")))
 
-            Frm.TxtMajId.Text = Id & "X"
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
-            Assert.Equal(Id & "X", CStr(Con.GetValue("Select " & Id_Col & " from " & Table & " where " & Code_Col & " = " & Code)))
-            Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " like '" & Id & "%'")))
-
-            Press(Frm, Key_Of(Screen, Screen * 10 + 4))
-            Assert.True(Frm.IsDisposed)
+                Press(Frm, Key_Of(Screen, Screen * 10 + 4))
+                Assert.True(Frm.IsDisposed)
+            Finally
+                Con.Execute("Delete from " & Table & " where " & Id_Col & " like '" & Id & "%'")
+            End Try
         End Using
     End Sub
 
@@ -142,15 +145,19 @@ Public Class SubMasterTests
         Using Main As New Main_Window
             Dim Frm As FrmSubMaster = Open_Menu(Of FrmSubMaster)(Main, Menu_Id)
             Dim Id As String = Unique("D"), Name As String = Unique("Dup ")
-            Frm.TxtMajId.Text = Id : Frm.TxtMajName.Text = Name
-            Press(Frm, Key_Of(Screen, Screen * 10 + 2))
+            Try
+                Frm.TxtMajId.Text = Id : Frm.TxtMajName.Text = Name
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
 
-            Frm.TxtMajId.Text = If(Same_Id, Id, Unique("E"))
-            Frm.TxtMajName.Text = If(Same_Id, Unique("Other "), Name.ToLower)
-            Dim Messages As List(Of String) = Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2)))
-            Assert.Contains(Messages, Function(M) M.Contains(Message))
-            Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " in ('" & Id & "', '" & Frm.TxtMajId.Text & "')")))
-            Frm.Dispose()
+                Frm.TxtMajId.Text = If(Same_Id, Id, Unique("E"))
+                Frm.TxtMajName.Text = If(Same_Id, Unique("Other "), Name.ToLower)
+                Dim Messages As List(Of String) = Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2)))
+                Assert.Contains(Messages, Function(M) M.Contains(Message))
+                Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " in ('" & Id & "', '" & Frm.TxtMajId.Text & "')")))
+                Frm.Dispose()
+            Finally
+                Con.Execute("Delete from " & Table & " where " & Id_Col & " = '" & Id & "'")
+            End Try
         End Using
     End Sub
 
@@ -183,8 +190,8 @@ Public Class SubMasterTests
     End Sub
 
     ''' <summary>
-    ''' Display order: an order typed for a category and for one of its items is saved by the Save
-    ''' key, and the POS item table (CreateItemTable's query) sorts by it.
+    ''' Display order: the orders typed for a category and for its two items are saved by the Save
+    ''' key into Maj_Order and Item_Order, which FrmMain.CreateItemTable sorts the POS buttons by.
     ''' </summary>
     <Fact>
     Public Sub Display_Order_Saves_Category_And_Item_Orders()
@@ -195,21 +202,26 @@ Public Class SubMasterTests
         For I As Integer = 0 To 1
             Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Order, Item_Status, Ts) values (" & Item + I & ", '" & Unique("I") & "', '" & Chr(65 + I) & Unique(" ") & "', " & Maj & ", 0, 1, getdate())")
         Next
-        Using Main As New Main_Window
-            Dim Frm As FrmDisplayOrder = Open_Menu(Of FrmDisplayOrder)(Main, 2011)
-            Dim Cat_Row As Integer = Frm.DgvCategory.Rows.Cast(Of DataGridViewRow).First(Function(R) CInt(R.Cells("Maj_Code").Value) = Maj).Index
-            Frm.DgvCategory.CurrentCell = Frm.DgvCategory.Item("Maj_Order", Cat_Row)
-            Frm.DgvCategory.Item("Maj_Order", Cat_Row).Value = 1
-            Assert.Equal(2, Frm.DgvItem.RowCount)
-            Frm.DgvItem.Item("Item_Order", 1).Value = 1
-            Frm.DgvItem.Item("Item_Order", 0).Value = 2
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(81, 812))))
-            Press(Frm, Key_Of(81, 814))
-            Assert.True(Frm.IsDisposed)
-        End Using
-        Assert.Equal(1, CInt(Con.GetValue("Select Maj_Order from Mast_Category_Major where Maj_Code = " & Maj)))
-        Assert.Equal(Item + 1, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 1")))
-        Assert.Equal(Item, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 2")))
+        Try
+            Using Main As New Main_Window
+                Dim Frm As FrmDisplayOrder = Open_Menu(Of FrmDisplayOrder)(Main, 2011)
+                Dim Cat_Row As Integer = Frm.DgvCategory.Rows.Cast(Of DataGridViewRow).First(Function(R) CInt(R.Cells("Maj_Code").Value) = Maj).Index
+                Frm.DgvCategory.CurrentCell = Frm.DgvCategory.Item("Maj_Order", Cat_Row)
+                Frm.DgvCategory.Item("Maj_Order", Cat_Row).Value = 1
+                Assert.Equal(2, Frm.DgvItem.RowCount)
+                Frm.DgvItem.Item("Item_Order", 1).Value = 1
+                Frm.DgvItem.Item("Item_Order", 0).Value = 2
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(81, 812))))
+                Press(Frm, Key_Of(81, 814))
+                Assert.True(Frm.IsDisposed)
+            End Using
+            Assert.Equal(1, CInt(Con.GetValue("Select Maj_Order from Mast_Category_Major where Maj_Code = " & Maj)))
+            Assert.Equal(Item + 1, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 1")))
+            Assert.Equal(Item, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 2")))
+        Finally
+            Con.Execute("Delete from Mast_Item where Item_Cat_Major = " & Maj)
+            Con.Execute("Delete from Mast_Category_Major where Maj_Code = " & Maj)
+        End Try
     End Sub
 
 End Class
