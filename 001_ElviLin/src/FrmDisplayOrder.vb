@@ -25,14 +25,11 @@ Public Class FrmDisplayOrder
     Private Sub FrmDisplayOrder_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyTheme.UserColourTheme = Def_MyColour
         MyTheme.SetThemes(Me, True, False)
+        ' Mono gives a maximized MDI child its maximized size only after Load; the layout in
+        ' DesignForm needs it now, as Windows gives it.
+        If Me.WindowState = FormWindowState.Maximized And Me.IsMdiChild Then Me.ClientSize = Me.Parent.ClientSize
         DesignForm()
         ClearAll()
-    End Sub
-
-    '--- Form Shown ---
-    Private Sub FrmDisplayOrder_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        ' A maximised MDI child has its final size only once shown: lay the form out again for it.
-        DesignForm()
     End Sub
 
     '--- Form Key Down ---

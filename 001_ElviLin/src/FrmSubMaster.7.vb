@@ -27,14 +27,17 @@ Partial Class FrmSubMaster
     Private Sub FrmSubMaster_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyTheme.UserColourTheme = Def_MyColour
         MyTheme.SetThemes(Me, True, False)
+        ' Mono gives a maximized MDI child its maximized size only after Load; the layout in
+        ' DesignForm needs it now, as Windows gives it.
+        If Me.WindowState = FormWindowState.Maximized And Me.IsMdiChild Then Me.ClientSize = Me.Parent.ClientSize
         DesignForm()
         ClearAll(True)
     End Sub
 
     '--- Form Shown ---
     Private Sub FrmSubMaster_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        ' A maximised MDI child has its final size only once shown: lay the form out again for it.
-        DesignForm()
+        ' The focus ClearAll gives during Load does not last until the form shows; give it again.
+        If Prop_Master_Type = Screen_Type.Table Then TxtMajId.Focus() Else TxtMajName.Focus()
     End Sub
 
     '--- Form Key Down ---
