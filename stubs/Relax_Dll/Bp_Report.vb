@@ -28,7 +28,8 @@ Namespace Relax_Dll
 
         Public Event Drill_Down(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
 
-        ''' <summary>The grid; Enter on it drills down like a double-click.</summary>
+        ''' <summary>The grid; Enter on it drills down like a double-click (Mono passes Enter to
+        ''' ProcessDataGridViewKey, .NET to ProcessDialogKey).</summary>
         Private Class Report_Grid
             Inherits DataGridView
 
@@ -40,6 +41,14 @@ Namespace Relax_Dll
                     Return True
                 End If
                 Return MyBase.ProcessDialogKey(keyData)
+            End Function
+
+            Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+                If e.KeyData = Keys.Enter Then
+                    RaiseEvent Enter_Key()
+                    Return True
+                End If
+                Return MyBase.ProcessDataGridViewKey(e)
             End Function
         End Class
 
