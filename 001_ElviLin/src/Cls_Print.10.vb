@@ -285,8 +285,8 @@ Partial Public Class Cls_Print
 
     End Sub
     ''' <summary>
-    ''' Both branches run the same job. After printing, all five views are disposed, so Dv_Tender,
-    ''' Dv_Sales and Dv_Paym must already hold views; a Nothing there throws at Dispose.
+    ''' Both branches run the same job. After printing, the views are disposed; Dv_Tender, Dv_Sales
+    ''' and Dv_Paym only when a settlement print has assigned them.
     ''' </summary>
     Public Sub Print_Session_Item_Report()
 
@@ -308,10 +308,10 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessSettle_Print_Head", False)
         Con.Remove_DataTable("SessSettle_Print_Dtl", False)
         Dv_Head.Dispose()
-        Dv_Tender.Dispose()
+        If Dv_Tender Is Nothing = False Then Dv_Tender.Dispose()
         Dv_Dtl.Dispose()
-        Dv_Sales.Dispose()
-        Dv_Paym.Dispose()
+        If Dv_Sales Is Nothing = False Then Dv_Sales.Dispose()
+        If Dv_Paym Is Nothing = False Then Dv_Paym.Dispose()
 
     End Sub
     Private Function Get_SessSettle_ItemRep_Print_Categ_Dv() As DataView

@@ -114,6 +114,7 @@ Partial Public Class Cls_Print
             CurrentText = PrintersSplit(J)
 
             If CurrentText = "." Then CurrentText = ""
+            Prop_Kitchen_Printer_Name = CurrentText
 
             Ok_to_print = True
             If Prop_Print_Multiple_Kitchen = True Then
@@ -519,8 +520,55 @@ Partial Public Class Cls_Print
 #End Region
 
 #Region "Dos_print"
+    ''' <summary>
+    ''' Writes the bill, or for a KOT or a kitchen token the kitchen order, as 40-column text to
+    ''' BillPrint.txt or KotPrint.txt and, unless previewing, sends it raw to the printer (RawPrint=1)
+    ''' or runs the batch file of the same name.
+    ''' </summary>
     Private Sub Sales_DosPrint_Job_01()
+        Dim Print_Ini As Print_Configuration = Sales_Print_Ini
+        Dim File_Name As String = "BillPrint"
+        Dim dp As New PrintDialog
+        Dim ScriptStr As String = ""
+        Dim I As Integer
 
+        Try
+            If Prop_Kot_Print = True Then Print_Ini = KOT_Print_Ini
+            If Prop_Kot_Print = True Or Prop_Print_Multiple_Kitchen = True Then File_Name = "KotPrint"
+
+            dp.PrinterSettings = New PrinterSettings
+            If Print_Ini.Printer_Name <> String.Empty Then dp.PrinterSettings.PrinterName = Print_Ini.Printer_Name
+            If Prop_Kitchen_Printer_Name <> String.Empty Then dp.PrinterSettings.PrinterName = Prop_Kitchen_Printer_Name
+
+            For I = 1 To Print_Ini.Top_Skip
+                ScriptStr &= vbNewLine
+            Next
+            ScriptStr &= Get_Sales_Print_Text(40)
+            For I = 0 To Print_Ini.Bottom_Skip
+                ScriptStr &= vbNewLine
+            Next
+            If Print_Ini.Auto_Cut <> String.Empty Then ScriptStr &= vbNewLine & Print_Ini.Auto_Cut
+
+            ' Each print overwrites the file of the previous one.
+            Dim Fpath As String = MyappPath & "\" & File_Name & ".txt"
+            Dim sw As IO.StreamWriter = IO.File.CreateText(Fpath)
+            sw.WriteLine(ScriptStr)
+            sw.Close()
+            sw.Dispose()
+
+            If Prop_Preview = False Then
+                If Print_Ini.RawPrint = True Then
+                    DosPrint.SendFileToPrinter(dp.PrinterSettings.PrinterName, Fpath)
+                Else
+                    Print_BatchFile(MyappPath & "\" & File_Name & ".bat")
+                End If
+            End If
+
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Sales_DosPrint_Job_01", ex)
+        Finally
+            dp.Dispose()
+        End Try
     End Sub
 #End Region
 
@@ -532,8 +580,11 @@ Partial Public Class Cls_Print
 
         Dim Doc As New System.Drawing.Printing.PrintDocument
         If Sales_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
+        If Prop_Kitchen_Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = Prop_Kitchen_Printer_Name
         Dim pagearea As RectangleF
         pagearea = Doc.DefaultPageSettings.PrintableArea
+        ' Mono reports no printable area for a CUPS queue; the page bounds stand in for it.
+        If pagearea.IsEmpty Then pagearea = Doc.DefaultPageSettings.Bounds
 
         Dim bi As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(pagearea.Width)), Convert.ToInt32(Math.Floor(pagearea.Height)))
         Dim GrfBuff As Graphics = Graphics.FromImage(bi)

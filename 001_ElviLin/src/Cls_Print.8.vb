@@ -8,7 +8,10 @@ Partial Public Class Cls_Print
         Dim PrintDoc As New PrintDocument
         ' An empty name keeps the system default printer.
         If ModConnect.Sales_Print_Ini.Printer_Name <> String.Empty Then PrintDoc.PrinterSettings.PrinterName = ModConnect.Sales_Print_Ini.Printer_Name
+        If Prop_Kitchen_Printer_Name <> String.Empty Then PrintDoc.PrinterSettings.PrinterName = Prop_Kitchen_Printer_Name
         Dim PrintRct As RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        ' Mono reports no printable area for a CUPS queue; the page bounds stand in for it.
+        If PrintRct.IsEmpty Then PrintRct = PrintDoc.DefaultPageSettings.Bounds
         Prn_Image = New Bitmap(Convert.ToInt32(Math.Floor(PrintRct.Width)), Convert.ToInt32(Math.Floor(PrintRct.Height)))
         Dim PrnGrf As Graphics = Graphics.FromImage(Prn_Image)
         Dim PgBnd As New Rectangle(PrintRct.X, PrintRct.Y, PrintRct.Width, PrintRct.Height)

@@ -90,20 +90,24 @@ Partial Module ModTransaction
     End Function
 End Module
 
-''' <summary>PLACEHOLDER: filled by the tender work.</summary>
+''' <summary>
+''' Field positions of one tender record in the packed payment result (fields joined by "!#%&",
+''' records by "@$^*"), as Cls_Tender.Set_TenderData writes its grid columns and ModTender reads
+''' them through the FlexTender_* numbers. Members follow the field order.
+''' </summary>
 Public Enum Card_Type
-    Card_Paym_Amount
-    Card_Paym_TenderType
-    Card_Change_Due
-    Card_Payment
-    Card_Srv_Chg_Amt
-    Card_Conv_Local
-    Card_Currency_Code
-    Card_Base_Amount
-    Card_Paym_TenderCode
-    Card_Paym_Ledger
-    Card_Srv_Chg_Percent
-    Card_Name_On_Card
-    Card_Expire_Date
-    Card_Reference_No
+    Card_Payment = FlexTender_Amount
+    Card_Paym_TenderType = FlexTender_Type
+    Card_Paym_Ledger = FlexTender_AcctLedger
+    Card_Currency_Code = FlexTender_RefCode
+    Card_Expire_Date = FlexTender_RefDt
+    Card_Reference_No = FlexTender_RefNo
+    Card_Base_Amount = FlexTender_RefAmt
+    Card_Srv_Chg_Percent = FlexTender_RefSerPer
+    Card_Srv_Chg_Amt = FlexTender_RefSerAmt
+    Card_Paym_Amount = FlexTender_RefBasicAmt
+    Card_Paym_TenderCode = FlexTender_Code
+    Card_Conv_Local = FlexTender_RefAutNo
+    Card_Name_On_Card = FlexTender_RefCustName
+    Card_Change_Due = FlexTender_Excess_Recd
 End Enum
