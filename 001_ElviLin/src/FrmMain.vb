@@ -619,11 +619,11 @@ Partial Public Class FrmMain
         Try
             Dim I As Integer
             Dim Open_Form_Count As Integer
-            ' Open_Form_Count works as a flag, 0 or 1. Any listed form other than this one, the
-            ' menu and the login blocks exit.
+            ' Open_Form_Count works as a flag, 0 or 1. Any visible form other than this one, the
+            ' menu and the login blocks exit; the POS forms are hidden, not closed, when left.
             For I = 0 To Application.OpenForms.Count - 1
                 If Application.OpenForms(I).Name = Me.Name Or Application.OpenForms(I).Name.ToUpper = "MyFrmMenu".ToUpper _
-                        Or Application.OpenForms(I).Name.ToUpper = "MyFrmLogin".ToUpper Then
+                        Or Application.OpenForms(I).Name.ToUpper = "MyFrmLogin".ToUpper Or Not Application.OpenForms(I).Visible Then
                 Else
                     Open_Form_Count = 1
                 End If

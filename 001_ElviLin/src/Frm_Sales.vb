@@ -148,8 +148,11 @@ Partial Public Class Frm_Sales
         Panel_Show_Ticket.On_CreateControl()
     End Sub
 
-    Protected Overrides Sub OnCreateControl()
-        MyBase.OnCreateControl()
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        ' FrmMain hides this form and shows it again for the next table, order type, changed table
+        ' or changed customer, so the ticket takes them on every showing, not only the first.
+        If Not Me.Visible Then Exit Sub
         ' This code uses panels created in Load, and the configuration it read.
         With Panel_Ticket
 
