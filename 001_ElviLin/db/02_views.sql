@@ -33,16 +33,17 @@ from Tran_Paym_Dtl
 where Bill_Paym_Tran_Type = 27
 group by Bill_Paym_Tran_No;
 
--- Open tickets and settled bills together (session item report). Pending = 1 for open tickets.
+-- Open tickets and settled bills together (session item report). Pending = 0 marks the open
+-- tickets: the report adds them with "or d.Pending = 0" when it covers the open session.
 create view View_Ticket_Head as
-select Bill_No, Bill_Date, Bill_Order_Type, Bill_Net_Amt, User_Id, Ctr_Code, 1 as Pending from Tran_Ticket_Head
+select Bill_No, Bill_Date, Bill_Order_Type, Bill_Net_Amt, User_Id, Ctr_Code, 0 as Pending from Tran_Ticket_Head
 union all
-select Bill_No, Bill_Date, Bill_Order_Type, Bill_Net_Amt, User_Id, Ctr_Code, 0 from Tran_Sales_Head;
+select Bill_No, Bill_Date, Bill_Order_Type, Bill_Net_Amt, User_Id, Ctr_Code, 1 from Tran_Sales_Head;
 
 create view View_Ticket_Dtl as
-select Bill_No, Bill_Item_Code, Bill_Qty, Bill_Void_Qty, Bill_Selling, Bill_Item_Disc_Perc, Bill_Basic_Amt, Bill_Net_Amt, 1 as Pending from Tran_Ticket_Dtl
+select Bill_No, Bill_Item_Code, Bill_Qty, Bill_Void_Qty, Bill_Selling, Bill_Item_Disc_Perc, Bill_Basic_Amt, Bill_Net_Amt, 0 as Pending from Tran_Ticket_Dtl
 union all
-select Bill_No, Bill_Item_Code, Bill_Qty, Bill_Void_Qty, Bill_Selling, Bill_Item_Disc_Perc, Bill_Basic_Amt, Bill_Net_Amt, 0 from Tran_Sales_Dtl;
+select Bill_No, Bill_Item_Code, Bill_Qty, Bill_Void_Qty, Bill_Selling, Bill_Item_Disc_Perc, Bill_Basic_Amt, Bill_Net_Amt, 1 from Tran_Sales_Dtl;
 
 -- Each item with its kitchen (printer), for kitchen-wise KOT printing.
 create view View_ItemKitchen as
