@@ -239,6 +239,26 @@ Namespace Relax_Dll
             If Dgv_Grid.CurrentCell IsNot Nothing Then Drill_Down_Row(Dgv_Grid.CurrentCell.RowIndex)
         End Sub
 
+        ''' <summary>
+        ''' When the report is hidden or closed with the focus in it, the focus moves on to the next
+        ''' control of the form, as Windows does; Mono would leave it on the closed window, and the
+        ''' form would see no more keys (Escape).
+        ''' </summary>
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            If Not Visible Then Hand_Over_Focus()
+            MyBase.OnVisibleChanged(e)
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then Hand_Over_Focus()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private Sub Hand_Over_Focus()
+            Dim Frm As Form = FindForm()
+            If Frm IsNot Nothing AndAlso (ContainsFocus Or Dgv_Grid.Focused) Then Frm.SelectNextControl(Me, True, True, True, True)
+        End Sub
+
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
             MyBase.OnGotFocus(e)
             Dgv_Grid.Focus()
