@@ -344,8 +344,8 @@ Partial Public Class Cls_Print
         SqlQuery &= ", Sum(d.Bill_Net_Amt) as Bill_Net_Amt"
         ' Sum(Sum(...)) over() is the grand total across all groups, so each category gets its
         ' share of the whole. For example, 30 of 120 units gives 25.00.
-        SqlQuery &= ", round((Sum(d.Bill_Qty) * 100.00) / (Sum(Sum(d.Bill_Qty)) over()), 2) as AmtContPerc"
-        SqlQuery &= ", round((Sum(d.Bill_Net_Amt) * 100.00) / (Sum(Sum(d.Bill_Net_Amt)) over()), 2) as QtyContPerc"
+        SqlQuery &= ", round((Sum(d.Bill_Qty) * 100.00) / (Sum(Sum(d.Bill_Qty)) over()), 2) as QtyContPerc"
+        SqlQuery &= ", round((Sum(d.Bill_Net_Amt) * 100.00) / (Sum(Sum(d.Bill_Net_Amt)) over()), 2) as AmtContPerc"
         SqlQuery &= " from View_Ticket_Dtl d"
         SqlQuery &= " inner join Mast_Item on Item_Code = Bill_Item_Code"
         SqlQuery &= " inner join Mast_Category_Major on Maj_Code = Item_Cat_Major"

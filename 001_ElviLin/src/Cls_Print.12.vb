@@ -39,6 +39,8 @@ Partial Class Cls_Print
             ' A ticket already settled has no ticket row left, and so no KOT.
             If Dv_Head.Count = 0 Then Exit Sub
 
+            ' The kitchen gets the lines as ordered, without the bill's inter-group headings.
+            Prop_Print_Inter_GroupSummary = False
             Dv_Dtl = Get_Sales_Print_Dtl_Dv()
             Dv_Item = Get_Item_Master_Print_Dv()
             Dv_Cust = Get_Cust_Master_Print_Dv(Val(Dv_Head.Item(0).Item("Bill_Cust_Code").ToString))

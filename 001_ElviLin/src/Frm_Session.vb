@@ -340,8 +340,6 @@ Public Class Frm_Session
     End Sub
 
     Private Sub Frm_Session_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        MyBase.OnCreateControl()
-
         MyTheme.UserColourTheme = Def_MyColour
 
         Me.BackColor = MyTheme.UserColourTextBackColor
