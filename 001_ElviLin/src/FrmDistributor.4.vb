@@ -165,7 +165,7 @@ Partial Class FrmDistributor
             AddHandler Ts_Tab_General.Click, AddressOf ToolStripButton1_Click
             AddHandler Ts_Tab_Search.Click, AddressOf ToolStripButton1_Click
             AddHandler Dist_Lov.Selected, AddressOf Dist_Lov_Selected
-            AddHandler Dist_Lov.Scrolling, AddressOf Dist_Lov_Scrolling
+            AddHandler Dist_Lov.Scrolling, Sub() Dist_Lov_Scrolling(Dist_Lov.Mast_Lov)
             For Each FuncKey As Control In GrpFuncKey.Controls
                 AddHandler FuncKey.Click, AddressOf FuncKey_Click
             Next

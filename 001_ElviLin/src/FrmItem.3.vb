@@ -31,7 +31,7 @@ Partial Class FrmItem
     End Sub
 
     ' Nothing follows the list while it scrolls, as in the customer and distributor masters.
-    Private Sub Item_Lov_Scrolling(ByVal sender As Object) Handles Item_Lov.Scrolling
+    Private Sub Item_Lov_Scrolling() Handles Item_Lov.Scrolling
     End Sub
 
     ''' <summary>
