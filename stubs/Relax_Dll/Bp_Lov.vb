@@ -74,6 +74,7 @@ Namespace Relax_Dll
             AddHandler Prop_Grid.Scroll, AddressOf Grid_Scroll
             AddHandler Prop_Grid.Sorted, AddressOf Grid_Sorted
             AddHandler Prop_Grid.Resize, AddressOf Grid_Resize
+            AddHandler Prop_Grid.DataBindingComplete, AddressOf Grid_DataBindingComplete
         End Sub
 
         Public Sub New(ByVal Theme As Relax_MsgBox.Cls_ColorTheme.Color_Theme)
@@ -226,11 +227,8 @@ Namespace Relax_Dll
             With Prop_Grid
                 .MultiSelect = Column_MultiSelect & "" <> ""
                 .DataSource = Prop_View
-                Dim Captions() As String = (Column_Caption & "").Split(","c)
-                For Each Col As DataGridViewColumn In .Columns
-                    If Col.Index < Captions.Length And Column_Caption & "" <> "" Then Col.HeaderText = Captions(Col.Index).Trim
-                Next
             End With
+            Set_Captions()
             Size_Columns()
             Show_Sort_Caption()
             Show_NotFound()
@@ -240,6 +238,13 @@ Namespace Relax_Dll
             If DataTableName & "" <> "" Then Return DataTableName
             Return "Lov_" & Me.Name
         End Function
+
+        Private Sub Set_Captions()
+            Dim Captions() As String = (Column_Caption & "").Split(","c)
+            For Each Col As DataGridViewColumn In Prop_Grid.Columns
+                If Col.Index < Captions.Length And Column_Caption & "" <> "" Then Col.HeaderText = Captions(Col.Index).Trim
+            Next
+        End Sub
 
         ''' <summary>Gives each column its part of the grid's width; a width of 0 hides it.</summary>
         Private Sub Size_Columns()
@@ -369,6 +374,13 @@ Namespace Relax_Dll
         Private Sub Grid_Sorted(ByVal sender As Object, ByVal e As EventArgs)
             Show_Sort_Caption()
             Search_TextChanged(Prop_Search, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>Mono builds the columns again when a list filled while hidden is first shown
+        ''' (the masters' search tab); captions and widths go on again.</summary>
+        Private Sub Grid_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs)
+            Set_Captions()
+            Size_Columns()
         End Sub
 
         Private Sub Grid_Resize(ByVal sender As Object, ByVal e As EventArgs)
