@@ -16,9 +16,9 @@ Namespace Relax_Dll
 
         Public Enum Bp_Text_Format
             Others_Format
-            Alpha_Numeric
             Numeric
             [DECIMAL]
+            Alpha_Numeric
             NEGATIVE_NUMERIC
             Amount_Format
             Title_Case
