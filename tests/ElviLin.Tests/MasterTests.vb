@@ -112,6 +112,9 @@ Public Class MasterTests
                     Assert.Equal("I" & Format(Code, "000"), Value("Select Item_Id from Mast_Item where Item_Code = " & Code))
                     Assert.Equal("3/-7101/-7101/2/45.50", Value("Select concat(Item_Type, '/', Item_Cat_Major, '/', Item_Kitchen, '/', Item_Sal_TaxCode, '/', Item_Selling) from Mast_Item where Item_Code = " & Code))
                     Assert.Equal("", F.TxtItemName.Text)
+                    ' The POS buttons come from FrmMain.CreateItemTable's cache, built at the next start.
+                    GetType(FrmMain).GetMethod("CreateItemTable", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.MdiParent, Nothing)
+                    Assert.Equal("Item " & Tag & "/5.0000", String.Join("", Con.Con_DataSet.Tables("Item_Master").Select("Item_Code = " & Code).Select(Function(R) R("Item_Name") & "/" & R("Sal_Tax_Perc"))))
 
                     Find(F, 111, F.Item_Lov, "Item " & Tag)
                     Assert.Equal("Print " & Tag, F.TxtItemPrintName.Text)
@@ -123,6 +126,7 @@ Public Class MasterTests
                     Assert.Equal(1L, CLng(Value("Select count(*) from Mast_Item where Item_Name = 'Item " & Tag & "'")))
                 End Sub)
         Finally
+            Con.Execute("Delete from Mast_Item where Item_Name = 'Item " & Tag & "'")
             Con.Execute("Delete from Mast_Category_Major where Maj_Code = -7101")
             Con.Execute("Delete from Mast_Kitchen where Kn_Code = -7101")
         End Try
@@ -158,23 +162,27 @@ Public Class MasterTests
     <Fact>
     Public Sub Customer_Master_Saves_A_Customer_And_Changes_It_Again()
         Dim Tag As String = Unique()
-        With_Master(Of FrmCustomer)(2007,
-            Sub(F)
-                F.TxtCustName.Text = "Cust " & Tag
-                F.TxtCustMobile.Text = "98" & Tag
-                F.CmbCustType.SelectedIndex = 1
-                Dim Saved As List(Of String) = Press(F, 72)
-                Dim Code As Long = Value("Select Cust_Code from Mast_Customer where Cust_Name = 'Cust " & Tag & "'")
-                Dim Id As String = "C" & Right("0000" & Code, 5)
-                Assert.Equal({"Customer ID : " & Id & " updated sucessfully"}, Saved)
-                Assert.Equal(Id & "/1/0/0", Value("Select concat(Cust_Id, '/', Cust_Type, '/', Cust_Area_Code, '/', Cust_Dis_Code) from Mast_Customer where Cust_Code = " & Code))
-
-                Find(F, 71, F.Cust_Lov, "Cust " & Tag)
-                Assert.Equal("Corporate", F.CmbCustType.Text)
-                F.TxtCustCity.Text = "Chennai"
-                Assert.Single(Press(F, 72))
-                Assert.Equal("Chennai", Value("Select Cust_City from Mast_Customer where Cust_Code = " & Code))
-            End Sub)
+        Try
+            With_Master(Of FrmCustomer)(2007,
+                Sub(F)
+                    F.TxtCustName.Text = "Cust " & Tag
+                    F.TxtCustMobile.Text = "98" & Tag
+                    F.CmbCustType.SelectedIndex = 1
+                    Dim Saved As List(Of String) = Press(F, 72)
+                    Dim Code As Long = Value("Select Cust_Code from Mast_Customer where Cust_Name = 'Cust " & Tag & "'")
+                    Dim Id As String = "C" & Right("0000" & Code, 5)
+                    Assert.Equal({"Customer ID : " & Id & " updated sucessfully"}, Saved)
+                    Assert.Equal(Id & "/1/0/0", Value("Select concat(Cust_Id, '/', Cust_Type, '/', Cust_Area_Code, '/', Cust_Dis_Code) from Mast_Customer where Cust_Code = " & Code))
+    
+                    Find(F, 71, F.Cust_Lov, "Cust " & Tag)
+                    Assert.Equal("Corporate", F.CmbCustType.Text)
+                    F.TxtCustCity.Text = "Chennai"
+                    Assert.Single(Press(F, 72))
+                    Assert.Equal("Chennai", Value("Select Cust_City from Mast_Customer where Cust_Code = " & Code))
+                End Sub)
+        Finally
+            Con.Execute("Delete from Mast_Customer where Cust_Name = 'Cust " & Tag & "'")
+        End Try
     End Sub
 
     <Fact>
@@ -214,26 +222,30 @@ Public Class MasterTests
     <Fact>
     Public Sub Distributor_Master_Saves_A_Distributor_And_Changes_It_Again()
         Dim Tag As String = Unique()
-        With_Master(Of FrmDistributor)(2014,
-            Sub(F)
-                Dim Name As String = "Zd " & Tag
-                F.TxtDistName.Text = Name
-                F.TxtDistPayName.Text = "Pay " & Tag
-                F.TxtDistGstno.Text = "33" & Tag
-                F.TxtDistContName.Text = "Ravi"
-                F.TxtDistMobile1.Text = "9000"
-                F.CmbState.Text = "Tamil Nadu"
-                Assert.Empty(Press(F, 62))
-                Dim Code As Long = Value("Select Dist_Code from Mast_Distributor where Dist_Name = '" & Name & "'")
-                Assert.Equal("1/33", Value("Select concat(Dist_Purc_Type, '/', Dist_State) from Mast_Distributor where Dist_Code = " & Code))
-                Assert.Matches("^LZ\d{4}$", CStr(Value("Select Dist_Id from Mast_Distributor where Dist_Code = " & Code)))
-
-                Find(F, 61, F.Dist_Lov, Name)
-                Assert.Equal("Tamil Nadu", F.CmbState.Text)
-                F.TxtDistCity.Text = "Madurai"
-                Assert.Empty(Press(F, 62))
-                Assert.Equal("Madurai", Value("Select Dist_City from Mast_Distributor where Dist_Code = " & Code))
-            End Sub)
+        Try
+            With_Master(Of FrmDistributor)(2014,
+                Sub(F)
+                    Dim Name As String = "Zd " & Tag
+                    F.TxtDistName.Text = Name
+                    F.TxtDistPayName.Text = "Pay " & Tag
+                    F.TxtDistGstno.Text = "33" & Tag
+                    F.TxtDistContName.Text = "Ravi"
+                    F.TxtDistMobile1.Text = "9000"
+                    F.CmbState.Text = "Tamil Nadu"
+                    Assert.Empty(Press(F, 62))
+                    Dim Code As Long = Value("Select Dist_Code from Mast_Distributor where Dist_Name = '" & Name & "'")
+                    Assert.Equal("1/33", Value("Select concat(Dist_Purc_Type, '/', Dist_State) from Mast_Distributor where Dist_Code = " & Code))
+                    Assert.Matches("^LZ\d{4}$", CStr(Value("Select Dist_Id from Mast_Distributor where Dist_Code = " & Code)))
+    
+                    Find(F, 61, F.Dist_Lov, Name)
+                    Assert.Equal("Tamil Nadu", F.CmbState.Text)
+                    F.TxtDistCity.Text = "Madurai"
+                    Assert.Empty(Press(F, 62))
+                    Assert.Equal("Madurai", Value("Select Dist_City from Mast_Distributor where Dist_Code = " & Code))
+                End Sub)
+        Finally
+            Con.Execute("Delete from Mast_Distributor where Dist_Name = 'Zd " & Tag & "'")
+        End Try
     End Sub
 
     <Fact>
