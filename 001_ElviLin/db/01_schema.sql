@@ -360,7 +360,7 @@ create table Mast_Calc_Config (
   Calc_Formula citext,
   Calc_Perc smallint,
   Calc_Profitperc smallint,
-  Calc_AddSub int,
+  Calc_AddSub citext,
   Calc_PartOfRate smallint,
   Calc_AddTax smallint,
   Calc_Cat_precision int,

@@ -148,11 +148,22 @@ Partial Public Class Frm_Sales
         Panel_Show_Ticket.On_CreateControl()
     End Sub
 
-    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
-        MyBase.OnVisibleChanged(e)
-        ' FrmMain hides this form and shows it again for the next table, order type, changed table
-        ' or changed customer, so the ticket takes them on every showing, not only the first.
-        If Not Me.Visible Then Exit Sub
+    Protected Overrides Sub OnCreateControl()
+        MyBase.OnCreateControl()
+        Show_Ticket()
+    End Sub
+
+    ''' <summary>
+    ''' FrmMain hides this form and shows it again for the next table, order type, changed table or
+    ''' changed customer; each later showing hands them to the ticket as the first one does.
+    ''' </summary>
+    Protected Overrides Sub SetVisibleCore(ByVal value As Boolean)
+        Dim Shown_Again As Boolean = value And Not Me.Visible And Me.Created
+        MyBase.SetVisibleCore(value)
+        If Shown_Again Then Show_Ticket()
+    End Sub
+
+    Private Sub Show_Ticket()
         ' This code uses panels created in Load, and the configuration it read.
         With Panel_Ticket
 

@@ -1,7 +1,7 @@
-' Stand-in for Bp_Panel.Bp_dataGridView (outside library): the item-entry grid. Setting
-' Transaction_type creates the named columns the program reads for that transaction type; each new
-' row raises NewRow, and each change of a cell's text raises ValueChanged with the column name in
-' upper case.
+' Stand-in for Bp_Panel.Bp_dataGridView (outside library): the item-entry grid, whose cells hold
+' text. Setting Transaction_type creates the named columns the program reads for that transaction
+' type; each new row raises NewRow, and each change of a cell's text raises ValueChanged with the
+' column name in upper case.
 Namespace Bp_Panel
 
     Public Class Bp_dataGridView
@@ -43,7 +43,7 @@ Namespace Bp_Panel
                 Columns.Clear()
                 If value = 15 Then
                     For Each Col_Name As String In Sales_Columns
-                        Columns.Add(Col_Name, Col_Name)
+                        Columns.Add(New DataGridViewTextBoxColumn With {.Name = Col_Name, .HeaderText = Col_Name, .CellTemplate = New Text_Cell})
                     Next
                 End If
             End Set
@@ -78,6 +78,16 @@ Namespace Bp_Panel
             Reported_Text(Cell) = New_Text
             RaiseEvent ValueChanged(Columns(e.ColumnIndex).Name.ToUpper, e.RowIndex, New_Text)
         End Sub
+
+        ''' <summary>A cell keeps any value set into it as its text (a date or number as VB writes it).</summary>
+        Private Class Text_Cell
+            Inherits DataGridViewTextBoxCell
+
+            Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+                If value IsNot Nothing Then value = value & ""
+                Return MyBase.SetValue(rowIndex, value)
+            End Function
+        End Class
     End Class
 
 End Namespace
