@@ -1378,8 +1378,8 @@ Public Class Cls_Ticket
             ElseIf ColNme = "Cust_Offer_Name".ToUpper Then
                 With Pan_Item_.Controls("BatchNo")
                     ' The Tag keeps the last note added so that exactly that text can be removed
-                    ' before a new note is appended.
-                    .Text = Replace(.Text, ", " & .Tag, "", 1)
+                    ' before a new note is appended; with no note yet there is nothing to remove.
+                    If .Tag & "" <> "" Then .Text = Replace(.Text, ", " & .Tag, "", 1)
                     .ForeColor = Pan_Item_.Get_Forecolour
                     If Trim(Value) <> "" Then
                         .Text += ", " & Value

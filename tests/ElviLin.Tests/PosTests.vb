@@ -2,8 +2,9 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Rows of the point-of-sale tests, under negative codes of their own: a category with three items,
-''' three tables, a steward, a customer and a kitchen note (and the customer quick-added by a test). An open session is started when there is
+''' Rows of the point-of-sale tests, under negative codes of their own: a category with three items
+''' priced with tax and a fourth, with two decimals, without (GST 5% added), three tables, a steward,
+''' two customers and a kitchen note (and the customer quick-added by a test). An open session is started when there is
 ''' none (and ended again afterwards). Every ticket left on these tables or customers is removed at
 ''' the end.
 ''' </summary>
@@ -12,10 +13,11 @@ Public Class PosData
 
     Public ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
     Public Const Cat As Integer = -8201
-    Public ReadOnly Items() As Integer = {-8201, -8202, -8203}
+    Public ReadOnly Items() As Integer = {-8201, -8202, -8203, -8204}
     Public ReadOnly Tables() As Integer = {-8201, -8202, -8203}
     Public Const Stew As Integer = -8201
     Public Const Cust As Integer = -8201
+    Public Const Cust_2 As Integer = -8202
     Private Session_Started As Long = 0
 
     Public Sub New()
@@ -27,15 +29,20 @@ Public Class PosData
         Login_Role = 1
         Remove_Rows()
         Con.Execute("Insert into Mast_Category_Major (Maj_Code, Maj_Id, Maj_Name, Maj_Order, Maj_Status) values (" & Cat & ", 'PC" & Tag & "', 'Pos Cat " & Tag & "', 1, 1)")
-        Dim Names() As String = {"Tea", "Dosa", "Juice"}
-        Dim Prices() As String = {"10", "25.50", "40"}
-        For I As Integer = 0 To 2
+        Dim Names() As String = {"Tea", "Dosa", "Juice", "Rice"}
+        Dim Prices() As String = {"10", "25.50", "40", "100"}
+        For I As Integer = 0 To 3
+            ' Sales tax code 2 is GST 5%; Item_Tax_IE 0 adds it (formula 13), 1 counts it in the price.
             Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Order, Item_Selling, Item_WS_1, Item_WS_2, Item_WS_3, Item_Sal_TaxCode, Item_Tax_IE, Item_Decimal, Item_Status, Item_Type, Item_Allow_Neg, Item_Stock)" &
-                        " values (" & Items(I) & ", '" & Item_Id(I) & "', '" & Names(I) & " " & Tag & "', " & Cat & ", " & I + 1 & ", " & Prices(I) & ", 0, 0, 0, 0, 1, 0, 1, 1, 1, 0)")
+                        " values (" & Items(I) & ", '" & Item_Id(I) & "', '" & Names(I) & " " & Tag & "', " & Cat & ", " & I + 1 & ", " & Prices(I) & ", 0, 0, 0, " & If(I = 3, "2, 0, 2", "0, 1, 0") & ", 1, 1, 1, 0)")
+        Next
+        For I As Integer = 0 To 2
             Con.Execute("Insert into Mast_Table (Table_No, Table_Id, Table_PriceLevel, Table_ServiceTax, Table_OrderBy, Table_Status) values (" & Tables(I) & ", '" & Table_Id(I) & "', 0, 0, " & -9 + I & ", 1)")
         Next
         Con.Execute("Insert into Mast_Steward (Stew_Code, Stew_Id, Stew_Name, Stew_Order, Stew_Status) values (" & Stew & ", 'PS" & Tag & "', 'Stew " & Tag & "', -9, 1)")
-        Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Status) values (" & Cust & ", 'PC" & Tag & "', 'Cust " & Tag & "', '9" & Tag & "', 1)")
+        For Each Code As Integer In {Cust, Cust_2}
+            Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Status) values (" & Code & ", 'PC" & Tag & "', '" & If(Code = Cust, "Cust ", "Other ") & Tag & "', '" & If(Code = Cust, "9", "7") & Tag & "', 1)")
+        Next
         Con.Execute("Insert into Mast_Kitchen_Notes (Kn_Code, Kn_Id, Kn_Name, Kn_Status) values (-8201, 'PK" & Tag & "', 'Less spicy', 1)")
         If Check_Session_Exist().Count = 0 Then Session_Started = Val(Split(Create_Session(GetSqlDate(), Till_Name, Login_Id), "=")(1))
     End Sub
@@ -51,7 +58,7 @@ Public Class PosData
     ''' <summary>The open tickets on the tables and customer of these tests.</summary>
     Public ReadOnly Property Ticket_Filter As String
         Get
-            Return "(Bill_Order_Type = 1 and Bill_Table_No in (" & String.Join(",", Tables) & ")) or (Bill_Order_Type in (2, 3) and Bill_Cust_Code in (Select Cust_Code from Mast_Customer where Cust_Code = " & Cust & " or Cust_Name = 'Quick " & Tag & "'))"
+            Return "(Bill_Order_Type = 1 and Bill_Table_No in (" & String.Join(",", Tables) & ")) or (Bill_Order_Type in (2, 3) and Bill_Cust_Code in (Select Cust_Code from Mast_Customer where Cust_Code in (" & Cust & ", " & Cust_2 & ") or Cust_Name = 'Quick " & Tag & "'))"
         End Get
     End Property
 
@@ -69,7 +76,7 @@ Public Class PosData
         Con.Execute("Delete from Mast_Table where Table_No in (" & String.Join(",", Tables) & ")")
         Con.Execute("Delete from Mast_Category_Major where Maj_Code = " & Cat)
         Con.Execute("Delete from Mast_Steward where Stew_Code = " & Stew)
-        Con.Execute("Delete from Mast_Customer where Cust_Code = " & Cust & " or Cust_Name = 'Quick " & Tag & "'")
+        Con.Execute("Delete from Mast_Customer where Cust_Code in (" & Cust & ", " & Cust_2 & ") or Cust_Name = 'Quick " & Tag & "'")
         Con.Execute("Delete from Mast_Kitchen_Notes where Kn_Code = -8201")
     End Sub
 
@@ -448,6 +455,9 @@ Public Class PosTests
                      Open_Table(Main, 0)
                      Add_Item(Main, 0)
                      Add_Item(Main, 1)
+                     ' The note is added to the marks the line already has.
+                     Tap(Main, 1)
+                     Action(Main, 1517)
                      Tap(Main, 1)
                      Action(Main, 1519)
                      Dim Note As Cls_Pan_KeyBoard = Field(Sales(Main), "Panel_Item_Note")
@@ -455,7 +465,7 @@ Public Class PosTests
                      Click(Button(Field(Note, "Pan_KitchenNotes"), "-8201"))
                      Click(Field(Note, "BtnClose"))
                      Assert.False(Note.Visible)
-                     Assert.Equal("NEW, Less spicy ", Ticket(Main).Controls("Pan_Fill").Controls("Pan_Item_1").Controls("BatchNo").Text)
+                     Assert.Equal("NEW, COMPLIMENT, Less spicy ", Ticket(Main).Controls("Pan_Fill").Controls("Pan_Item_1").Controls("BatchNo").Text)
                      Action(Main, 157)
                      Note = Field(Sales(Main), "Panel_Ticket_Note")
                      Note.Set_Text = "Window seat"
@@ -516,7 +526,7 @@ Public Class PosTests
                      Assert.Equal("SUBMITTED, COMPLIMENT", Ticket(Main).Controls("Pan_Fill").Controls("Pan_Item_0").Controls("BatchNo").Text)
                      Assert.True(Action(Main, 155))
                      Assert.Equal("0.00", Label(Main, "Bot_Txt_Total"))
-                     Answers.Enqueue("&No")
+                     Answers.Enqueue("No")
                      Search(Main, "", Keys.F6)
                      Assert.Contains(Messages, Function(M) M.Contains("ZERO"))
                      Assert.Equal(1, CInt(Value("Select Bill_is_Compliment from Tran_Ticket_Head where Bill_No = " & Bill_No)))
@@ -549,7 +559,12 @@ Public Class PosTests
     <Fact>
     Public Sub Merge_Joins_The_Chosen_Tickets_Of_A_Table_Into_One()
         With_Pos(Sub(Main)
-                     Dim First As Long = Save_Ticket(Main, 0, 0, 1)
+                     Open_Table(Main, 0)
+                     Add_Item(Main, 0)
+                     Add_Item(Main, 1)
+                     Ticket(Main).Ticket_Note = "Birthday"
+                     Search(Main, "", Keys.F6)
+                     Dim First As Long = Saved()(0)("Bill_No")
                      Open_Table(Main, 0)
                      Action(Main, 1510)
                      Add_Item(Main, 2)
@@ -567,6 +582,7 @@ Public Class PosTests
                      Assert.True(CLng(Head(0)("Bill_No")) > First)
                      Assert.Equal("76.00", Format(Head(0)("Bill_Net_Amt"), "0.00"))
                      Assert.Equal("1,2,3", String.Join(",", Lines(Head(0)("Bill_No")).Cast(Of DataRowView).Select(Function(R) CStr(R("Bill_Sno")))))
+                     Assert.Equal("Merge-" & Refs & " Birthday", Value("Select Bill_Note from Tran_Ticket_Head_Note where Bill_No = " & Head(0)("Bill_No")))
                      ' The merged ticket is open on the screen.
                      Assert.Equal(3, Grid(Main).RowCount)
                      Assert.False(Picker.Visible)
@@ -604,7 +620,7 @@ Public Class PosTests
     End Function
 
     <Fact>
-    Public Sub Delivery_Ticket_For_A_Chosen_Customer_And_Change_Customer()
+    Public Sub Delivery_Ticket_For_A_Chosen_Customer_Then_Change_Customer()
         With_Pos(Sub(Main)
                      Dim Lov As Frm_Lov = Customer_List(Main, "Btn_Delivery", "9" & D.Tag)
                      Click(Button(Field(Lov, "Panel_Function"), "1520"))
@@ -619,9 +635,17 @@ Public Class PosTests
                      ' The delivery board lists the customer; opening it loads the ticket.
                      Click_Board(Button(Field(Tables(Main), "Pan_Delivery"), CStr(PosData.Cust)))
                      Assert.Equal(1, Grid(Main).RowCount)
+                     ' Change Customer: the same list, and the ticket goes to the customer chosen.
                      Assert.True(Action(Main, 154))
                      Dim Change As Frm_Lov = Field(Main, "MyFrmCustomer_Change")
                      Assert.True(Change.Visible)
+                     CType(Field(Change, "Cust_Lov"), Bp_Lov).TxtSearch.Text = "7" & D.Tag
+                     Application.DoEvents()
+                     Click(Button(Field(Change, "Panel_Function"), "1520"))
+                     Assert.Equal("Other " & D.Tag, Label(Main, "Top_Txt_Table"))
+                     Assert.Equal(1, Grid(Main).RowCount)
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(PosData.Cust_2, CInt(Value("Select Bill_Cust_Code from Tran_Ticket_Head where Bill_No = " & Head(0)("Bill_No"))))
                  End Sub)
     End Sub
 
@@ -646,6 +670,56 @@ Public Class PosTests
                      Add_Item(Main, 1)
                      Search(Main, "", Keys.F6)
                      Assert.Equal(3, CInt(Value("Select Bill_Order_Type from Tran_Ticket_Head where Bill_Cust_Code = " & Cust(0)("Cust_Code"))))
+                 End Sub)
+    End Sub
+#End Region
+
+#Region "Rules: calculation, quantity, numbers"
+    <Fact>
+    Public Sub Calc_Total_Takes_Bill_Discount_Then_Adds_Exclusive_Tax_And_Service_Charge()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     Add_Item(Main, 3)
+                     With Ticket(Main)
+                         .Ticket_Dis_Perc = 10
+                         .Ticket_SrvChrg_Perc = 5
+                         .Ticket_Calc_Header()
+                     End With
+                     ' 100 less 10% is 90; 5% tax on it and a 5% charge on it make 99.00.
+                     Assert.Equal("4.50", Grid(Main).Item("Tax_Amt", 0).Value)
+                     Assert.Equal("10.00/4.50/99.00", Label(Main, "Bot_Txt_Discount") & "/" & Label(Main, "Bot_Txt_SrvChrg") & "/" & Label(Main, "Bot_Txt_Total"))
+                     Search(Main, "", Keys.F6)
+                     Dim Head As DataView = Saved()
+                     Assert.Equal("99.00/10.00/4.50/4.50", Format(Head(0)("Bill_Net_Amt"), "0.00") & "/" & Format(Head(0)("Bill_Cash_Disc1_Amt"), "0.00") & "/" & Format(Head(0)("Bill_Vat_Amt"), "0.00") & "/" & Format(Head(0)("Bill_SrvChrg_Amt"), "0.00"))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Quantity_Keeps_The_Decimals_Of_The_Item()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     Search(Main, D.Item_Id(0) & ".2.5", Keys.Enter)
+                     Search(Main, D.Item_Id(3) & ".2.5", Keys.Enter)
+                     Assert.Equal("2/2.50", Grid(Main).Item("Qty", 0).Value & "/" & Grid(Main).Item("Qty", 1).Value)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Saving_A_Ticket_Again_Keeps_Its_Numbers_And_Gives_The_New_Lines_A_New_Order()
+        With_Pos(Sub(Main)
+                     Dim Bill_No As Long = Save_Ticket(Main, 0, 0)
+                     Dim Ref_No As Object = Value("Select Bill_Ref_No from Tran_Ticket_Head where Bill_No = " & Bill_No)
+                     Open_Table(Main, 0)
+                     Add_Item(Main, 1)
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(1, Saved().Count)
+                     Assert.Equal(Ref_No, Saved()(0)("Bill_Ref_No"))
+                     Dim Dtl As DataView = Lines(Bill_No)
+                     Assert.True(CLng(Dtl(1)("Bill_Ord_No")) > CLng(Dtl(0)("Bill_Ord_No")))
+                     Assert.True(Counter("TicketOrder Number") >= CLng(Dtl(1)("Bill_Ord_No")))
+                     ' The ticket shows its two orders, each under its own header.
+                     Open_Table(Main, 0)
+                     Assert.Equal(2, Ticket(Main).Controls("Pan_Fill").Controls.OfType(Of Bp_Panel.Bp_Panel)().Count(Function(P) P.Name.StartsWith("Pan_Status_")))
                  End Sub)
     End Sub
 #End Region
