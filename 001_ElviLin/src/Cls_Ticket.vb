@@ -2974,14 +2974,15 @@ Public Class Cls_Ticket
 
 #Region "Print and Lock"
     ''' <summary>
-    ''' Saves, marks printed and leaves the ticket.
+    ''' Saves, marks printed and leaves the ticket. Returns the saved ticket's number, 0 when the save
+    ''' failed.
     ''' </summary>
-    Public Sub Print_Bill()
+    Public Function Print_Bill() As Long
         Try
             ' The Tag is non-empty only while printing and is always cleared in Finally.
             Bot_Btn_Update.Tag = "."
             If UpdateData() <> "" Then
-                Exit Sub
+                Exit Function
             End If
 
             ' The printed flag is set after the save commits, using the bill number the save left
@@ -2990,6 +2991,7 @@ Public Class Cls_Ticket
             Con.Execute(Sql)
 
             Bot_Btn_Update.Tag = ""
+            Print_Bill = Val(Top_lbl_OrdNo.Tag)
 
             ' Forced exit after printing.
             RaiseEvent Ticket_Exit(True, False)
@@ -2999,7 +3001,7 @@ Public Class Cls_Ticket
         Finally
             Bot_Btn_Update.Tag = ""
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Makes a printed ticket editable again.

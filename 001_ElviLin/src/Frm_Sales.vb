@@ -375,10 +375,8 @@ Partial Public Class Frm_Sales
                         Bp_Confirm("<FONT=Verdana><SIZE=18><COLOR=Red>Bill cannot be saved</COLOR></SIZE></FONT>" & Chr(10) & Chr(10) & Chr(10) & "Tender collection amount should be <B>GREATER THAN</B> or <B>EQUAL TO</B> bill amount," & Chr(10) & "Please <B>clear the tender</B> or <B>complete the tender collections</B> to continue ...", "Tender", MessageBoxIcon.Asterisk)
                         Exit Sub
                     End If
-                    ' The ticket number is read before Panel_Ticket.Print_Bill runs, and that
-                    ' number is passed to the printout.
-                    BillNo = Panel_Ticket.Ticket_No
-                    Panel_Ticket.Print_Bill()
+                    ' Print_Bill saves first, so a new ticket has its number only afterwards.
+                    BillNo = Panel_Ticket.Print_Bill()
                     PrintBill(BillNo, 0, False, False, False, False, True)
                 ElseIf (.Name = Action.Unlock_Ticket) Then
                     Panel_Ticket.Unlock_Ticket()
@@ -625,7 +623,7 @@ Partial Public Class Frm_Sales
                 Bill_PrintCls.Print_SplitNo = Split_BillNo
                 Bill_PrintCls.Print_Duplicate = DuplicatePrint
                 Bill_PrintCls.Print_Preview = Preview
-                Bill_PrintCls.DosMode_Print = DosModePrint
+                Bill_PrintCls.DosMode_Print = DosModePrint Or Sales_Print_Ini.Dos_Mode
 
                 ' A regional language value of 4 characters or fewer is treated as none.
                 If Regional_Print = True And Config_Var_Regional_Language_Value.Length > 4 Then

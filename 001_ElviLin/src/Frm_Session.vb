@@ -340,6 +340,9 @@ Public Class Frm_Session
     End Sub
 
     Private Sub Frm_Session_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono maximizes an MDI child only after it is shown, and the panels below are sized from the
+        ' client area, so the form first takes the size of its parent's client area.
+        If Me.MdiParent IsNot Nothing Then Me.Size = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
         MyTheme.UserColourTheme = Def_MyColour
 
         Me.BackColor = MyTheme.UserColourTextBackColor
