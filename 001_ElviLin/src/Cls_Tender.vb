@@ -1050,14 +1050,16 @@ Public Class Cls_Tender
                 ' The grid is padded to at least 20 rows. The height is summed only over the real
                 ' tender rows above.
                 If .RowCount < 20 Then .RowCount = 20
-                .Height = Rowh
+                ' Mono scrolls even this hidden grid to its current row, which fails unless the
+                ' heading fits as well.
+                .Height = Rowh + .ColumnHeadersHeight
             End With
             ' Example: a hide list of "2,5" with hidden ids "3,7" gives the filter "Tid_PK not in
             ' (2,5,3,7)". After this point, the Tender_Hide_Tender_List getter returns this filter
             ' expression rather than the list that was set.
             If Alert_msg <> "" And Prop_Hide_Tender_List <> "" Then Alert_msg = "," & Alert_msg
             Prop_Hide_Tender_List = Prop_Hide_Tender_List & Alert_msg
-            Prop_Hide_Tender_List = "Tid_PK not in (" & Prop_Hide_Tender_List & ")"
+            If Prop_Hide_Tender_List <> "" Then Prop_Hide_Tender_List = "Tid_PK not in (" & Prop_Hide_Tender_List & ")"
             ' In cash-only mode, this fixed filter replaces the hide list and every permission
             ' rule above.
             If Prop_Show_Only_Cash = True Then

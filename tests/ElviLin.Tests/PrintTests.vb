@@ -14,6 +14,8 @@ Friend Module Sale_Fixture
     Friend Const Paneer As Integer = -970003
     Friend Const Bar As Integer = -971
     Friend Const Main_Kitchen As Integer = -972
+    Friend Const Table As Integer = -9731
+    Friend Const Stew As Integer = -9731
 
     ''' <summary>
     ''' The connection, the logged-in admin, the print layouts of the .ini files beside the program
@@ -32,17 +34,23 @@ Friend Module Sale_Fixture
         Get_Sales_Print_Config()
         Get_KOT_Print_Config()
         Get_Session_Print_Config()
+        ' Prints stay text files beside the program (no batch file runs) instead of going to the printer.
+        Sales_Print_Ini.RawPrint = False : KOT_Print_Ini.RawPrint = False : Session_Print_Ini.RawPrint = False
 
         For Each Sql As String In {
             "Delete from Mast_Category_Major where Maj_Code in (" & Cat_Drinks & ", " & Cat_Food & ")",
             "Delete from Mast_Item where Item_Code in (" & Tea & ", " & Soda & ", " & Paneer & ")",
             "Delete from Mast_Kitchen where Kn_Code in (" & Bar & ", " & Main_Kitchen & ")",
+            "Delete from Mast_Table where Table_No = " & Table,
+            "Delete from Mast_Steward where Stew_Code = " & Stew,
+            "Insert into Mast_Table (Table_No, Table_Id, Table_PriceLevel, Table_ServiceTax, Table_OrderBy, Table_Status) values (" & Table & ", 'PT-T1', 0, 0, -20, 1)",
+            "Insert into Mast_Steward (Stew_Code, Stew_Id, Stew_Name, Stew_Order, Stew_Status) values (" & Stew & ", 'PTS', 'PT Stew', -20, 1)",
             "Insert into Mast_Category_Major (Maj_Code, Maj_Id, Maj_Name, Maj_Order, Maj_Status) values (" & Cat_Drinks & ", 'PTD', 'PT Drinks', 1, 1), (" & Cat_Food & ", 'PTF', 'PT Food', 2, 1)",
             "Insert into Mast_Kitchen (Kn_Code, Kn_Id, Kn_Name, Kn_Printer_Name, Kn_Status) values (" & Bar & ", 'PTB', 'PT Bar', 'PDF', 1), (" & Main_Kitchen & ", 'PTK', 'PT Kitchen', '', 1)",
             "Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Stock, Item_Sal_TaxCode, Item_Tax_IE, Item_Decimal, Item_Status, Item_Type, Item_Kitchen) values" &
-            " (" & Tea & ", 'PT1', 'PT Tea', 'PT Tea', " & Cat_Drinks & ", 20, 100, 2, 13, 0, 1, 1, " & Bar & ")," &
-            " (" & Soda & ", 'PT2', 'PT Soda', 'PT Soda', " & Cat_Drinks & ", 40, 100, 2, 13, 0, 1, 1, " & Bar & ")," &
-            " (" & Paneer & ", 'PT3', 'PT Paneer', 'PT Paneer', " & Cat_Food & ", 180, 100, 2, 13, 0, 1, 1, " & Main_Kitchen & ")"}
+            " (" & Tea & ", 'PT1', 'PT Tea', 'PT Tea', " & Cat_Drinks & ", 20, 100, 2, 0, 0, 1, 1, " & Bar & ")," &
+            " (" & Soda & ", 'PT2', 'PT Soda', 'PT Soda', " & Cat_Drinks & ", 40, 100, 2, 0, 0, 1, 1, " & Bar & ")," &
+            " (" & Paneer & ", 'PT3', 'PT Paneer', 'PT Paneer', " & Cat_Food & ", 180, 100, 2, 0, 0, 1, 1, " & Main_Kitchen & ")"}
             Con.Execute(Sql)
         Next
     End Sub
@@ -189,6 +197,329 @@ Public Class PrintTests
         Finally
             Sale_Fixture.Delete_Bill(-9722)
         End Try
+    End Sub
+#End Region
+
+#Region "Sales screen"
+    Private Class Main_Window
+        Inherits FrmMain
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnActivated(ByVal e As EventArgs)
+        End Sub
+        Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        End Sub
+    End Class
+
+    Private Messages As New List(Of String)
+
+    ''' <summary>
+    ''' Loads the cached tables as FrmMain.OnLoad and the login do, with an open session and nothing
+    ''' left on the test table, opens the POS (menu 3001) and hands the main window to Use. Messages
+    ''' and previews shown meanwhile are noted in Messages and closed.
+    ''' </summary>
+    Private Sub With_Pos(ByVal Use As Action(Of FrmMain))
+        Sale_Fixture.Connect()
+        If Check_Session_Exist().Count = 0 Then Create_Session(Now.Date, Till_Name, Login_Id)
+        For Each No As Object In Bills("Tran_Ticket_Head").Concat(Bills("Tran_Sales_Head"))
+            Sale_Fixture.Delete_Bill(No)
+        Next
+        Get_Config_Variable_Details()
+        Get_General_Cfg_Value()
+        Messages = Sale_Fixture.Answer_Messages(
+            Sub()
+                Using Main As New Main_Window
+                    For Each Name As String In {"CreateItemTable", "CreateDenomTable", "CreateTenderTable", "CreateTableTable", "CreateStewardTable",
+                                                "CreateKitchenNotesTable", "CreateTranRefMasterTable", "CreateUserTable", "Set_Role_Rights", "Set_Menu_Rights"}
+                        GetType(FrmMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(Main, Nothing)
+                    Next
+                    Main.Show()
+                    Main.Mnu_Check_In()
+                    Use(Main)
+                    For Each Frm As Form In Main.MdiChildren
+                        Frm.Dispose()
+                    Next
+                End Using
+            End Sub)
+    End Sub
+
+    ''' <summary>The tickets or bills (Head) of the test table, oldest first.</summary>
+    Private Shared Function Bills(ByVal Head As String) As List(Of Object)
+        Con.Remove_DataTable("Print_Test_Bills", False)
+        Con.Fill_DataSet("Select Bill_No from " & Head & " where Bill_Order_Type = 1 and Bill_Table_No = " & Sale_Fixture.Table & " Order by Bill_No", "Print_Test_Bills", False)
+        Return Con.Con_DataSet.Tables("Print_Test_Bills").Rows.Cast(Of DataRow).Select(Function(R) R(0)).ToList()
+    End Function
+
+    Private Shared Function Field(ByVal Obj As Object, ByVal Name As String) As Object
+        Dim T As Type = Obj.GetType()
+        While T IsNot Nothing
+            Dim F As FieldInfo = T.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance)
+            If F IsNot Nothing Then Return F.GetValue(Obj)
+            T = T.BaseType
+        End While
+        Throw New MissingFieldException(Name)
+    End Function
+
+    Private Shared Sub Invoke(ByVal Ctl As Control, ByVal Name As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl, New Object() {e})
+    End Sub
+
+    ''' <summary>A mouse click (press, release, click) on a button's caption, after Wait ms pressed.</summary>
+    Private Shared Sub Click(ByVal Ctl As Control, Optional ByVal Wait As Integer = 0)
+        Dim M As New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)
+        If Ctl.Controls.ContainsKey("Lbl_Item") Then Ctl = Ctl.Controls("Lbl_Item")
+        Invoke(Ctl, "OnMouseDown", M)
+        Invoke(Ctl, "OnMouseUp", M)
+        Dim Till As Date = Now.AddMilliseconds(Wait)
+        Do
+            Application.DoEvents()
+        Loop While Now < Till
+        Invoke(Ctl, "OnClick", EventArgs.Empty)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The button Name of a button panel, turning its pages until it shows.</summary>
+    Private Shared Function Button(ByVal Panel As Cls_BtnPanel, ByVal Name As String) As Cls_Button
+        Dim Pages As New List(Of Control) From {Nothing}
+        Pages.AddRange(Panel.Controls("Flp_Page").Controls.Cast(Of Control))
+        For Each Page As Control In Pages
+            If Page IsNot Nothing Then Click(Page)
+            Dim Btn As Control = Panel.Controls("Flp_Item").Controls(Name)
+            If Btn IsNot Nothing Then Return Btn
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Sales(ByVal Main As FrmMain) As Frm_Sales
+        Return Field(Main, "MyFrmSales")
+    End Function
+
+    Private Shared Function Tender(ByVal Main As FrmMain) As Cls_Tender
+        Return Field(Sales(Main), "Panel_Tender")
+    End Function
+
+    ''' <summary>The steward, then the test table, on the dine-in board (a table button polls its status first).</summary>
+    Private Shared Sub Open_Table(ByVal Main As FrmMain)
+        Dim Board As Frm_Table = Field(Main, "MyFrmTable")
+        Click(Button(Field(Board, "Pan_Steward"), CStr(Sale_Fixture.Stew)))
+        Click(Button(Field(Board, "Pan_Table"), CStr(Sale_Fixture.Table)), 600)
+    End Sub
+
+    ''' <summary>Qty of Item by its category and product buttons (a number typed first is the quantity).</summary>
+    Private Shared Sub Add(ByVal Main As FrmMain, ByVal Item As Integer, Optional ByVal Qty As Integer = 1)
+        Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(If(Item = Sale_Fixture.Paneer, Sale_Fixture.Cat_Food, Sale_Fixture.Cat_Drinks))))
+        If Qty <> 1 Then Search(Main, CStr(Qty))
+        Click(Button(Field(Sales(Main), "Panel_Prod"), CStr(Item)))
+    End Sub
+
+    ''' <summary>The sales screen's action button Code (Cls_Action); False when it is not offered.</summary>
+    Private Shared Function Action(ByVal Main As FrmMain, ByVal Code As Integer) As Boolean
+        Dim Btn As Cls_Button = Button(Field(Sales(Main), "Panel_Function"), CStr(Code))
+        If Btn Is Nothing Then Return False
+        Click(Btn)
+        Return True
+    End Function
+
+    ''' <summary>Types Text into the tender panel's box, then Key (none, or F6, F8, F9, F10).</summary>
+    Private Shared Sub Search(ByVal Main As FrmMain, ByVal Text As String, Optional ByVal Key As Keys = Keys.None)
+        Dim Txt As Bp_TextBox = Tender(Main).Get_TextBox
+        Txt.Text = Text
+        If Key <> Keys.None Then Invoke(Txt, "OnKeyDown", New KeyEventArgs(Key))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>On the full tender panel: types Text, then presses the button Name (Btn_Close, Btn_Exact, Btn_Dis_Perc, Btn_Split or a tender's Tid_Pk).</summary>
+    Private Shared Sub Tender_Key(ByVal Main As FrmMain, ByVal Text As String, ByVal Name As String)
+        If Text <> "" Then Search(Main, Text)
+        If Name.StartsWith("Btn_") Then
+            Click(Tender(Main).Controls("Pan_Bottom").Controls(Name))
+        Else
+            Click(Button(Tender(Main).Controls("Pan_TenderType"), Name))
+        End If
+    End Sub
+
+    ''' <summary>The text the last bill or KOT print left, removed so the next print starts afresh.</summary>
+    Private Shared Function Take_Print(ByVal File_Name As String) As String
+        Dim Text As String = Sale_Fixture.Printed_Text(File_Name)
+        IO.File.Delete(MyappPath & "\" & File_Name)
+        Return Text
+    End Function
+
+    Private Shared Function Value(ByVal Sql As String) As Object
+        Return Con.GetValue(Sql)
+    End Function
+
+    Private Shared Function Stock(ByVal Item As Integer) As Decimal
+        Return Value("Select Item_Stock from Mast_Item where Item_Code = " & Item)
+    End Function
+
+    ''' <summary>Payments of a bill as "type:amount/tendered/balance" in tender-type order.</summary>
+    Private Shared Function Payments(ByVal Bill_No As Object) As String
+        Con.Remove_DataTable("Print_Test_Paym", False)
+        Con.Fill_DataSet("Select Bill_Paym_TenderType, Bill_Paym_Amount, Bill_Paym_Tender, Bill_Paym_Balance from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = " & Bill_No & " Order by Bill_Paym_TenderType", "Print_Test_Paym", False)
+        Return String.Join(" ", Con.Con_DataSet.Tables("Print_Test_Paym").Rows.Cast(Of DataRow).Select(Function(R) R(0) & ":" & Format(R(1), "0.00") & "/" & Format(R(2), "0.00") & "/" & Format(R(3), "0.00")))
+    End Function
+#End Region
+
+#Region "Ticket, pre-bill and tender (J44-J49)"
+    <Fact>
+    Public Sub J44_Saving_A_Ticket_Prints_The_Kot_Of_Its_New_Order()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea, 2)
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "", Keys.F6)
+                     Dim Text As String = Take_Print("KotPrint.txt")
+                     Assert.Contains("Table : PT-T1", Text)
+                     Assert.Matches("PT Tea +2", Text)
+                     Assert.Matches("PT Paneer +1", Text)
+                     ' The next save sends the kitchen only the line it added.
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "", Keys.F6)
+                     Text = Take_Print("KotPrint.txt")
+                     Assert.Matches("PT Soda +1", Text)
+                     Assert.DoesNotContain("PT Tea", Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J45_Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea, 2)
+                     Assert.True(Action(Main, 158))
+                     ' 2 x 20.00 with GST 5 % added.
+                     Dim Text As String = Take_Print("BillPrint.txt")
+                     Assert.Matches("PT Tea +2 +20.00 +40.00", Text)
+                     Assert.Matches("NET AMOUNT +42.00", Text)
+                     Dim No As Object = Bills("Tran_Ticket_Head").Single()
+                     Assert.Equal(1, CInt(Value("Select Bill_Is_Printed from Tran_Ticket_Head where Bill_No = " & No)))
+                     Open_Table(Main)
+                     Assert.Equal("Locked", CType(Field(Field(Sales(Main), "Panel_Ticket"), "Top_Txt_Status"), Label).Text)
+                     Assert.False(Action(Main, 158))
+                     Assert.True(Action(Main, 159))
+                     Assert.Equal(0, CInt(Value("Select Bill_Is_Printed from Tran_Ticket_Head where Bill_No = " & No)))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J46_Quick_Cash_Saves_A_Bill_With_The_Change_Takes_The_Stock_And_Prints_It()
+        With_Pos(Sub(Main)
+                     Dim Tea_Stock As Decimal = Stock(Sale_Fixture.Tea)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea, 2)
+                     Search(Main, "100", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Dim No As Object = Bills("Tran_Sales_Head").Single()
+                     Assert.Empty(Bills("Tran_Ticket_Head"))
+                     Assert.Equal("1:42.00/100.00/58.00", Payments(No))
+                     Assert.Equal(Tea_Stock - 2, Stock(Sale_Fixture.Tea))
+                     Dim Text As String = Take_Print("BillPrint.txt")
+                     Assert.Matches("Cash +100.00", Text)
+                     Assert.Matches("Change +58.00", Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J47_Settle_Takes_A_Card_Payment_On_The_Full_Tender_Panel()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "", Keys.F10)
+                     Tender_Key(Main, "", "Btn_Exact")
+                     Tender_Key(Main, "", "4")
+                     Tender_Key(Main, "", "Btn_Close")
+                     Dim No As Object = Bills("Tran_Sales_Head").Single()
+                     Assert.Equal("4:189.00/0.00/0.00", Payments(No))
+                     Assert.Matches("Card +189.00", Take_Print("BillPrint.txt"))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J48_J49_Split_Cash_And_Card_After_A_Ten_Percent_Discount()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea, 2)
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "", Keys.F10)
+                     Tender_Key(Main, "10", "Btn_Dis_Perc")
+                     Tender_Key(Main, "2", "Btn_Split")
+                     ' 220.00 less 10 % is 198.00, with GST 5 % 207.90; the split only shows halves.
+                     Assert.Equal("Split 1/2", CType(Tender(Main).Controls.Find("Btn_Split", True)(0), Cls_Button).Label_Text)
+                     Tender_Key(Main, "100", "1")
+                     Tender_Key(Main, "", "Btn_Exact")
+                     Tender_Key(Main, "", "4")
+                     Tender_Key(Main, "", "Btn_Close")
+                     Dim No As Object = Bills("Tran_Sales_Head").Single()
+                     Dim Net As Decimal = Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = " & No)
+                     Assert.Equal(10D, CDec(Value("Select Bill_Cash_Disc1_Perc from Tran_Sales_Head where Bill_No = " & No)))
+                     Assert.Equal("1:100.00/100.00/0.00 4:" & Format(Net - 100, "0.00") & "/0.00/0.00", Payments(No))
+                     Dim Text As String = Take_Print("BillPrint.txt")
+                     Assert.Matches("Discount 10.00 % +22.00", Text)
+                     Assert.Matches("SGST +4.95", Text)
+                     Assert.Matches("CGST +4.95", Text)
+                     Assert.Matches("NET AMOUNT +" & Format(Net, "0.00"), Text)
+                     Assert.Matches("Card +" & Format(Net - 100, "0.00"), Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub A_Tender_Short_Of_The_Total_Is_Refused()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "", Keys.F10)
+                     Tender_Key(Main, "50", "1")
+                     Tender_Key(Main, "", "Btn_Close")
+                     Assert.Empty(Bills("Tran_Sales_Head"))
+                 End Sub)
+        Assert.True(Messages.Count = 1, String.Join(" | ", Messages))
+        Assert.StartsWith("Bill cannot be saved", Messages(0))
+    End Sub
+#End Region
+
+#Region "Settled bills (J50, J58, J59)"
+    <Fact>
+    Public Sub J50_Settled_Bills_Take_The_Next_Numbers_Of_The_Bill_Series()
+        With_Pos(Sub(Main)
+                     For Each Amount As String In {"50", "50"}
+                         Open_Table(Main)
+                         Add(Main, Sale_Fixture.Tea)
+                         Search(Main, Amount, Keys.F8)
+                         Search(Main, "", Keys.F6)
+                     Next
+                     Dim Nos As List(Of Object) = Bills("Tran_Sales_Head")
+                     Dim Ref_Nos = Nos.Select(Function(N) CLng(Value("Select Bill_Ref_No from Tran_Sales_Head where Bill_No = " & N))).ToList()
+                     Assert.Equal(Ref_Nos(0) + 1, Ref_Nos(1))
+                     Assert.Equal(CLng(Check_Session_Exist()(0)("Sess_Code")), CLng(Value("Select Bill_Paym_Sess_Code from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = " & Nos(1))))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J58_Reprint_Prints_A_Settled_Bill_As_Duplicate()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "50", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Dim No As Object = Bills("Tran_Sales_Head").Single()
+                     Take_Print("BillPrint.txt")
+                     Open_Table(Main)
+                     Assert.True(Action(Main, 1525))
+                     Dim Row As Control = CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No))
+                     Click(Row)
+                     Dim Text As String = Take_Print("BillPrint.txt")
+                     Assert.Contains("DUPLICATE", Text)
+                     Assert.Matches("PT Soda +1 +40.00 +40.00", Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
     End Sub
 #End Region
 
