@@ -2376,9 +2376,9 @@ Public Class Cls_Ticket
                 End If
             End If
 
-            If Val(Top_lbl_OrdNo.Tag) <> 0 Then
+            If Val(Top_lbl_OrdNo.Tag) <> 0 And Prop_Is_EditBill = False Then
                 ' A missing ticket head means the ticket was already settled into a bill, so it
-                ' cannot be saved as a ticket again.
+                ' cannot be saved as a ticket again. A settled bill opened for editing has none.
                 If Val(Con.GetValue("Select Count(*) from Tran_Ticket_Head where Bill_No = " & Val(Top_lbl_OrdNo.Tag)) & "") = 0 Then
                     ShowMsg(Me.Name, "Bill Settled", "Bill settled for this ticket" & vbCrLf & "Please click exit and continue ...", MsgBoxStyle.Critical)
                     Return False
@@ -2684,7 +2684,7 @@ Public Class Cls_Ticket
 
                                 ' Runs before Insert_Ticket_Dtl because it writes TaxableCost back
                                 ' into the row, and the detail insert stores that value.
-                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Sales_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
+                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Ticket_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
                                 If str_res <> String.Empty Then
                                     Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", i)
                                     Throw New Exception(str_res)
@@ -2817,7 +2817,8 @@ Public Class Cls_Ticket
     End Function
 
     ''' <summary>
-    ''' Code is the sales number, RefCode the bill series number.
+    ''' Code is the ticket number the bill is kept under (an edit finds its stock by it), RefCode the
+    ''' bill series number.
     ''' </summary>
     Private Function Insert_Batch_Dtl(ByVal Batch_Tran As Cls_Tran_Batch, ByVal RowCount As Integer, ByVal Code As Long, ByVal RefCode As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal PlusMinus As Integer) As String
         Dim Sales_Void_Qty As Double

@@ -521,6 +521,33 @@ Public Class PrintTests
                  End Sub)
         Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
     End Sub
+
+    <Fact>
+    Public Sub J59_Editing_A_Settled_Bill_Posts_Its_Stock_And_Payment_Again()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     ' Edit Bill is offered for dine-in when bills are paid first (no KOT).
+                     GetType(Frm_Sales).GetField("Cfg_WithKOT", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Sales(Main), 0)
+                     Add(Main, Sale_Fixture.Tea)
+                     Search(Main, "50", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Dim No As Object = Bills("Tran_Sales_Head").Single()
+                     Dim Tea_Stock As Decimal = Stock(Sale_Fixture.Tea)
+                     Dim Soda_Stock As Decimal = Stock(Sale_Fixture.Soda)
+                     Assert.True(Action(Main, 1526))
+                     Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "100", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(No, Bills("Tran_Sales_Head").Single())
+                     Assert.Equal(2L, CLng(Value("Select count(*) from Tran_Sales_Dtl where Bill_No = " & No)))
+                     Assert.Equal("1:63.00/100.00/37.00", Payments(No))
+                     Assert.Equal(Tea_Stock, Stock(Sale_Fixture.Tea))
+                     Assert.Equal(Soda_Stock - 1, Stock(Sale_Fixture.Soda))
+                     Assert.Equal(2L, CLng(Value("Select count(*) from Tran_Stock_Ledger where StkLed_Tran_No = " & No)))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
 #End Region
 
 End Class
