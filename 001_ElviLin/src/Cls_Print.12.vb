@@ -194,9 +194,9 @@ Partial Class Cls_Print
 
             Line &= vbNewLine & LSet(IIf(Is_Kot, "Ticket", "Bill") & " No : " & .Item("Bill_Ref_No").ToString, PageWidth - 17) & RSet("Date : " & Format(.Item("Bill_Date"), "dd/MM/yyyy"), 17)
             Line &= vbNewLine & LSet(Get_Sales_Print_Place(), PageWidth - 17) & RSet("Time : " & Format(.Item("Bill_Time"), "hh:mm tt"), 17)
-            Row_Index = Dv_Steward_Mast.Find(Val(.Item("Bill_Steward_Code").ToString & ""))
+            Row_Index = Dv_Steward_Mast.Find(Val(Get_Head_Value("Bill_Steward_Code") & ""))
             If Row_Index >= 0 Then Line &= vbNewLine & "Steward : " & Dv_Steward_Mast(Row_Index).Item("Stew_Name")
-            Row_Index = Dv_Order_Type.Find(Val(.Item("Bill_Order_Type").ToString & ""))
+            Row_Index = Dv_Order_Type.Find(Val(Get_Head_Value("Bill_Order_Type") & ""))
             If Row_Index >= 0 Then Line &= vbNewLine & "Order   : " & Dv_Order_Type(Row_Index).Item("Order_Type_Name")
         End With
 
@@ -278,8 +278,9 @@ Partial Class Cls_Print
                 For I = 0 To Dv_Paym.Count - 1
                     With Dv_Paym(I)
                         Temp_Line = Get_Tender_Print_Name(.Item("Bill_Paym_TenderCode"))
-                        ' Cash shows what was handed over and the change returned.
-                        If Val(.Item("Bill_Paym_TenderType").ToString & "") = TenderType.Cash And Val(.Item("Bill_Paym_Tender").ToString & "") <> 0 Then
+                        ' Cash shows what was handed over and the change returned (a split bill, whose
+                        ' payments are added up, shows the amounts).
+                        If Val(.Item("Bill_Paym_TenderType").ToString & "") = TenderType.Cash And Val(.Item("Bill_Paym_Tender").ToString & "") <> 0 And Val(Prop_Print_SplitNo) = 0 Then
                             Line &= vbNewLine & Get_Amount_Text(Temp_Line, .Item("Bill_Paym_Tender"), PageWidth)
                             Line &= Get_Amount_Text("Change", .Item("Bill_Paym_Balance"), PageWidth, True)
                         Else
@@ -318,13 +319,22 @@ Partial Class Cls_Print
     ''' </summary>
     Private Function Get_Sales_Print_Place() As String
         Dim Row_Index As Integer
-        If Val(Dv_Head(0).Item("Bill_Order_Type").ToString & "") = 1 Then
-            Row_Index = Dv_Table_Mast.Find(Val(Dv_Head(0).Item("Bill_Table_No").ToString & ""))
+        If Val(Get_Head_Value("Bill_Order_Type") & "") = 1 Then
+            Row_Index = Dv_Table_Mast.Find(Val(Get_Head_Value("Bill_Table_No") & ""))
             If Row_Index >= 0 Then Return "Table : " & Dv_Table_Mast(Row_Index).Item("Table_Id").ToString
-            Return "Table : " & Dv_Head(0).Item("Bill_Table_No").ToString
+            Return "Table : " & Get_Head_Value("Bill_Table_No").ToString
         End If
         If Dv_Cust.Count > 0 Then Return "Cust : " & Dv_Cust(0).Item("Cust_Name").ToString
         Return ""
+    End Function
+
+    ''' <summary>
+    ''' A field of the bill head; Nothing for one a split bill's folded head does not carry (order
+    ''' type, table, steward).
+    ''' </summary>
+    Private Function Get_Head_Value(ByVal Field As String) As Object
+        If Dv_Head.Table.Columns.Contains(Field) = False Then Return Nothing
+        Return Dv_Head(0).Item(Field)
     End Function
 
     Private Function Get_Tender_Print_Name(ByVal Tender_Code As Object) As String
@@ -416,7 +426,7 @@ Partial Class Cls_Print
             ' Two rows of label and value boxes: 15 %, 35 %, 15 %, 35 % of the width.
             N1 = New Font(F1, F2, FontStyle.Regular)
             I1 += 6
-            Row_Index = Dv_Steward_Mast.Find(Val(Dv_Head(0).Item("Bill_Steward_Code").ToString & ""))
+            Row_Index = Dv_Steward_Mast.Find(Val(Get_Head_Value("Bill_Steward_Code") & ""))
             Draw_Bill_Box_Row(e, N1, I1, R, L1, "Bill No", Dv_Head(0).Item("Bill_Ref_No").ToString, "Date", Format(Dv_Head(0).Item("Bill_Date"), "dd/MM/yyyy"))
             I1 += R
             Draw_Bill_Box_Row(e, N1, I1, R, L1, "Steward", If(Row_Index >= 0, Dv_Steward_Mast(Row_Index).Item("Stew_Name").ToString, ""), "Time", Format(Dv_Head(0).Item("Bill_Time"), "hh:mm tt"))
@@ -560,7 +570,7 @@ Partial Class Cls_Print
                 For I = 0 To Dv_Paym.Count - 1
                     With Dv_Paym(I)
                         StrLine = Get_Tender_Print_Name(.Item("Bill_Paym_TenderCode"))
-                        If Val(.Item("Bill_Paym_TenderType").ToString & "") = TenderType.Cash And Val(.Item("Bill_Paym_Tender").ToString & "") <> 0 Then
+                        If Val(.Item("Bill_Paym_TenderType").ToString & "") = TenderType.Cash And Val(.Item("Bill_Paym_Tender").ToString & "") <> 0 And Val(Prop_Print_SplitNo) = 0 Then
                             I1 = Draw_Bill_Total(e, N1, I1, R, L1, Print_Amt, StrLine, .Item("Bill_Paym_Tender"))
                             I1 = Draw_Bill_Total(e, N1, I1, R, L1, Print_Amt, "Change", .Item("Bill_Paym_Balance"), True)
                         Else
@@ -760,7 +770,7 @@ Partial Class Cls_Print
         SqlQuery &= ", sum(case when Bill_Item_Disc_Perc = 100 then Bill_Basic_Amt else 0 end) as Compl"
         SqlQuery &= ", sum(case when Bill_Item_Disc_Perc = 100 then 1 else 0 end) as Compl_Count"
         SqlQuery &= " from (select " & Cols & " from Tran_Sales_Dtl where Bill_No in (" & Bill_Qur & ")"
-        If Print_Pending_Due = True Then SqlQuery &= " union all select " & Cols & " from Tran_Ticket_Dtl"
+        If Print_Pending_Due = True Then SqlQuery &= " union all select " & Cols & " from Tran_Ticket_Dtl where Bill_No in (select Bill_No from Tran_Ticket_Head)"
         SqlQuery &= ") d having count(*) > 0"
         Return SqlQuery
     End Function

@@ -224,6 +224,9 @@ Public Class PrintTests
         For Each No As Object In Bills("Tran_Ticket_Head").Concat(Bills("Tran_Sales_Head"))
             Sale_Fixture.Delete_Bill(No)
         Next
+        For Each File_Name As String In {"BillPrint.txt", "KotPrint.txt"}
+            If IO.File.Exists(MyappPath & "\" & File_Name) Then IO.File.Delete(MyappPath & "\" & File_Name)
+        Next
         Get_Config_Variable_Details()
         Get_General_Cfg_Value()
         Messages = Sale_Fixture.Answer_Messages(
@@ -547,6 +550,104 @@ Public Class PrintTests
                      Assert.Equal(2L, CLng(Value("Select count(*) from Tran_Stock_Ledger where StkLed_Tran_No = " & No)))
                  End Sub)
         Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+#End Region
+
+#Region "Rules: bill layouts, tender result, payment rows, GST, split bills"
+    ''' <summary>Cls_Print set up as Frm_Sales.PrintBill sets it for a bill.</summary>
+    Private Shared Function Bill_Print(ByVal No As Integer, ByVal Dos_Mode As Boolean, ByVal Job_Id As Integer, Optional ByVal Split_No As Integer = 0) As Cls_Print
+        Return New Cls_Print With {.Print_CompName = InstComp_Name, .Print_CompAddr1 = InstComp_Address_Print, .Print_CompTitle = "TAX INVOICE", .Print_Job_Id = Job_Id,
+                                   .Print_RefNo = No, .Print_SplitNo = Split_No, .Print_Duplicate = False, .Print_Preview = True, .DosMode_Print = Dos_Mode,
+                                   .Print_Regional_Langauge = "", .Print_Multiple_Kitchen = False, .Print_Inter_GroupSummary = False, .Print_Tax_Summary = 1, .Print_Vat_Details = True}
+    End Function
+
+    <Fact>
+    Public Sub Bill_Prints_In_Windows_Mode_In_Both_Layouts()
+        Sale_Fixture.Connect()
+        Sale_Fixture.Bill(-9741, Now.Date, 0, 10, {(Sale_Fixture.Tea, 2D, 20D), (Sale_Fixture.Paneer, 1D, 180D)}, {(1, 1, 198D, 200D)})
+        Try
+            ' Each layout goes to a preview of the bill printer, without an error on the way.
+            For Each Job_Id As Integer In {1, 2}
+                Assert.Equal({"Preview " & New Drawing.Printing.PrinterSettings().PrinterName}, Sale_Fixture.Answer_Messages(Sub() Bill_Print(-9741, False, Job_Id).Print_Bill()))
+            Next
+        Finally
+            Sale_Fixture.Delete_Bill(-9741)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Split_Bills_Print_As_One_Bill_With_Their_Tenders_Added_Up()
+        Sale_Fixture.Connect()
+        Sale_Fixture.Bill(-9742, Now.Date, 0, 0, {(Sale_Fixture.Tea, 1D, 20D)}, {(1, 1, 20D, 20D)})
+        Sale_Fixture.Bill(-9743, Now.Date, 0, 0, {(Sale_Fixture.Soda, 1D, 40D)}, {(1, 1, 40D, 50D)})
+        Try
+            For Each Table As String In {"Tran_Sales_Head", "Tran_Sales_Dtl"}
+                Con.Execute("Update " & Table & " set Bill_split_bno_pk = -9742 where Bill_No in (-9742, -9743)")
+            Next
+            Assert.Empty(Sale_Fixture.Answer_Messages(Sub() Bill_Print(-9742, True, 1, -9742).Print_Bill()))
+            Dim Text As String = Sale_Fixture.Printed_Text("BillPrint.txt")
+            Assert.Matches("PT Tea +1 +20.00 +20.00", Text)
+            Assert.Matches("PT Soda +1 +40.00 +40.00", Text)
+            Assert.Matches("NET AMOUNT +60.00", Text)
+            Assert.Matches("Cash +60.00", Text)
+        Finally
+            Sale_Fixture.Delete_Bill(-9742)
+            Sale_Fixture.Delete_Bill(-9743)
+        End Try
+    End Sub
+
+    ''' <summary>A tender record as Cls_Tender packs it: the zero cash record with Fields (FlexTender index, value) set.</summary>
+    Private Shared Function Tender_Record(ByVal ParamArray Fields() As (Index As Integer, Value As String)) As String
+        Dim Cols() As String = Split(ZEOR_Amount_Payment_Cash_Result(), SeperatorColumn)
+        For Each F In Fields
+            Cols(F.Index) = F.Value
+        Next
+        Return String.Join(SeperatorColumn, Cols)
+    End Function
+
+    ''' <summary>500.00 handed over for 480.00 in cash (20.00 change), and 100.00 by card of Tender 4 with a 2.00 surcharge.</summary>
+    Private Shared Function Cash_And_Card() As String
+        Return Tender_Record((FlexTender_Amount, "500"), (FlexTender_RefBasicAmt, "500"), (FlexTender_Excess_Recd, "20")) & SeperatorRow &
+               Tender_Record((FlexTender_Type, "4"), (FlexTender_Code, "4"), (FlexTender_Amount, "100"), (FlexTender_RefBasicAmt, "100"), (FlexTender_RefSerPer, "2"),
+                             (FlexTender_RefSerAmt, "2"), (FlexTender_RefNo, "4111"), (FlexTender_RefDt, "12/30"), (FlexTender_RefCustName, "A Guest"))
+    End Function
+
+    <Fact>
+    Public Sub Tender_Details_Read_What_Each_Tender_Kept()
+        Paym_Result = Cash_And_Card()
+        Get_Tender_Details()
+        Assert.Equal("SP", Paym_Type_Name)
+        Assert.Equal(480.0, PaymTypeCash)
+        Assert.Equal(20.0, PaymTenderBal)
+        Assert.Equal(100.0, PaymTypeCard)
+        Assert.Equal(2.0, PaymTypeCardSrvAmt)
+        Assert.Equal("4111", paym_card_number)
+    End Sub
+
+    <Fact>
+    Public Sub Insert_Payment_Writes_A_Row_Per_Tender_From_Its_Fields()
+        Sale_Fixture.Connect()
+        Sale_Fixture.Delete_Bill(-9744)
+        Paym_Result = Cash_And_Card()
+        Try
+            Assert.Equal("", Insert_Payment(-9744, 15, -9744, 7, "TEST", "ADMIN"))
+            Con.Remove_DataTable("Print_Test_Paym", False)
+            Con.Fill_DataSet("Select * from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = -9744 Order by Bill_Paym_TenderType", "Print_Test_Paym", False)
+            Dim Rows As DataRowCollection = Con.Con_DataSet.Tables("Print_Test_Paym").Rows
+            Assert.Equal(2, Rows.Count)
+            ' Cash keeps the amount less the change; the card adds its surcharge.
+            Assert.Equal("1/1/480.00/500.00/20.00/7", String.Join("/", Rows(0)("Bill_Paym_TenderType"), Rows(0)("Bill_Paym_TenderCode"), Format(Rows(0)("Bill_Paym_Amount"), "0.00"), Format(Rows(0)("Bill_Paym_Tender"), "0.00"), Format(Rows(0)("Bill_Paym_Balance"), "0.00"), Rows(0)("Bill_Paym_Sess_Code")))
+            Assert.Equal("4/4/102.00/2.0000/2.00/A Guest/12/30/4111", String.Join("/", Rows(1)("Bill_Paym_TenderType"), Rows(1)("Bill_Paym_TenderCode"), Format(Rows(1)("Bill_Paym_Amount"), "0.00"), Format(Rows(1)("Bill_Paym_SrvPerc"), "0.0000"), Format(Rows(1)("Bill_Paym_SrvAmt"), "0.00"), Rows(1)("Bill_Paym_Ref_Name"), Rows(1)("Bill_Paym_Ref_Date"), Rows(1)("Bill_Paym_Ref_Number")))
+        Finally
+            Sale_Fixture.Delete_Bill(-9744)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Gst_Is_Split_Half_To_Sgst_And_The_Rest_To_Cgst()
+        Assert.Equal(4.95, Get_GST_Amt(9.9), 6)
+        Assert.Equal(4.95, Get_GST_Amt(9.9, True), 6)
+        Assert.Equal(0.05, Get_GST_Amt(0.05) + Get_GST_Amt(0.05, True), 6)
     End Sub
 #End Region
 

@@ -26,7 +26,8 @@ Public Class SessionTests
                 GetType(FrmMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, Nothing)
             Next
             Main.Show()
-            Assert.Empty(Sale_Fixture.Answer_Messages(Sub() Main.Call_Menu(3002)))
+            Dim Seen As List(Of String) = Sale_Fixture.Answer_Messages(Sub() Main.Call_Menu(3002))
+            Assert.True(Seen.Count = 0, String.Join(" | ", Seen))
             Dim Frm As Frm_Session = Main.MdiChildren.OfType(Of Frm_Session)().Single()
             Try
                 Use(Frm)
