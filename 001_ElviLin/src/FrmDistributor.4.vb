@@ -11,6 +11,9 @@ Partial Class FrmDistributor
     Private Sub FrmDistributor_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyTheme.UserColourTheme = Def_MyColour
         MyTheme.SetThemes(Me, True, False)
+        ' Mono gives a maximized MDI child its maximized size only after Load; the layout in
+        ' DesignForm needs it now, as Windows gives it.
+        If Me.WindowState = FormWindowState.Maximized And Me.IsMdiChild Then Me.ClientSize = Me.Parent.ClientSize
         DesignForm()
         ClearAll(True)
     End Sub
