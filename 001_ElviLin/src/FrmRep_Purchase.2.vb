@@ -135,6 +135,9 @@ Partial Public Class FrmRep_Purchase
     End Sub
 
     Private Sub FrmRep_Sales_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono maximizes an MDI child only after it is shown, and DesignForm sizes the panels from the
+        ' client area, so the form first takes the size of its parent's client area.
+        If Me.MdiParent IsNot Nothing Then Me.Size = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
         ' The theme must be set before DesignForm, which reads its colours for every panel and the
         ' header.
         MyTheme.UserColourTheme = Def_MyColour

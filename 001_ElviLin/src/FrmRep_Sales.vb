@@ -408,6 +408,9 @@ Partial Public Class FrmRep_Sales
         End If
     End Sub
     Private Sub FrmRep_Sales_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono maximizes an MDI child only after it is shown, and DesignForm sizes the panels from the
+        ' client area, so the form first takes the size of its parent's client area.
+        If Me.MdiParent IsNot Nothing Then Me.Size = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
 
         MyTheme.UserColourTheme = Def_MyColour
         MyTheme.SetThemes(Me, True, False)
