@@ -1378,8 +1378,8 @@ Public Class Cls_Ticket
             ElseIf ColNme = "Cust_Offer_Name".ToUpper Then
                 With Pan_Item_.Controls("BatchNo")
                     ' The Tag keeps the last note added so that exactly that text can be removed
-                    ' before a new note is appended.
-                    .Text = Replace(.Text, ", " & .Tag, "", 1)
+                    ' before a new note is appended; with no note yet there is nothing to remove.
+                    If .Tag & "" <> "" Then .Text = Replace(.Text, ", " & .Tag, "", 1)
                     .ForeColor = Pan_Item_.Get_Forecolour
                     If Trim(Value) <> "" Then
                         .Text += ", " & Value
@@ -2376,9 +2376,9 @@ Public Class Cls_Ticket
                 End If
             End If
 
-            If Val(Top_lbl_OrdNo.Tag) <> 0 Then
+            If Val(Top_lbl_OrdNo.Tag) <> 0 And Prop_Is_EditBill = False Then
                 ' A missing ticket head means the ticket was already settled into a bill, so it
-                ' cannot be saved as a ticket again.
+                ' cannot be saved as a ticket again. A settled bill opened for editing has none.
                 If Val(Con.GetValue("Select Count(*) from Tran_Ticket_Head where Bill_No = " & Val(Top_lbl_OrdNo.Tag)) & "") = 0 Then
                     ShowMsg(Me.Name, "Bill Settled", "Bill settled for this ticket" & vbCrLf & "Please click exit and continue ...", MsgBoxStyle.Critical)
                     Return False
@@ -2684,7 +2684,7 @@ Public Class Cls_Ticket
 
                                 ' Runs before Insert_Ticket_Dtl because it writes TaxableCost back
                                 ' into the row, and the detail insert stores that value.
-                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Sales_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
+                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Ticket_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
                                 If str_res <> String.Empty Then
                                     Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", i)
                                     Throw New Exception(str_res)
@@ -2817,7 +2817,8 @@ Public Class Cls_Ticket
     End Function
 
     ''' <summary>
-    ''' Code is the sales number, RefCode the bill series number.
+    ''' Code is the ticket number the bill is kept under (an edit finds its stock by it), RefCode the
+    ''' bill series number.
     ''' </summary>
     Private Function Insert_Batch_Dtl(ByVal Batch_Tran As Cls_Tran_Batch, ByVal RowCount As Integer, ByVal Code As Long, ByVal RefCode As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal PlusMinus As Integer) As String
         Dim Sales_Void_Qty As Double
@@ -2974,14 +2975,15 @@ Public Class Cls_Ticket
 
 #Region "Print and Lock"
     ''' <summary>
-    ''' Saves, marks printed and leaves the ticket.
+    ''' Saves, marks printed and leaves the ticket. Returns the saved ticket's number, 0 when the save
+    ''' failed.
     ''' </summary>
-    Public Sub Print_Bill()
+    Public Function Print_Bill() As Long
         Try
             ' The Tag is non-empty only while printing and is always cleared in Finally.
             Bot_Btn_Update.Tag = "."
             If UpdateData() <> "" Then
-                Exit Sub
+                Exit Function
             End If
 
             ' The printed flag is set after the save commits, using the bill number the save left
@@ -2990,6 +2992,7 @@ Public Class Cls_Ticket
             Con.Execute(Sql)
 
             Bot_Btn_Update.Tag = ""
+            Print_Bill = Val(Top_lbl_OrdNo.Tag)
 
             ' Forced exit after printing.
             RaiseEvent Ticket_Exit(True, False)
@@ -2999,7 +3002,7 @@ Public Class Cls_Ticket
         Finally
             Bot_Btn_Update.Tag = ""
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Makes a printed ticket editable again.

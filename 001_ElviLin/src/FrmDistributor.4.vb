@@ -11,6 +11,9 @@ Partial Class FrmDistributor
     Private Sub FrmDistributor_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyTheme.UserColourTheme = Def_MyColour
         MyTheme.SetThemes(Me, True, False)
+        ' Mono gives a maximized MDI child its maximized size only after Load; the layout in
+        ' DesignForm needs it now, as Windows gives it.
+        If Me.WindowState = FormWindowState.Maximized And Me.IsMdiChild Then Me.ClientSize = Me.Parent.ClientSize
         DesignForm()
         ClearAll(True)
     End Sub
@@ -165,7 +168,7 @@ Partial Class FrmDistributor
             AddHandler Ts_Tab_General.Click, AddressOf ToolStripButton1_Click
             AddHandler Ts_Tab_Search.Click, AddressOf ToolStripButton1_Click
             AddHandler Dist_Lov.Selected, AddressOf Dist_Lov_Selected
-            AddHandler Dist_Lov.Scrolling, Sub(s, ev) Dist_Lov_Scrolling(s)
+            AddHandler Dist_Lov.Scrolling, Sub() Dist_Lov_Scrolling(Dist_Lov.Mast_Lov)
             For Each FuncKey As Control In GrpFuncKey.Controls
                 AddHandler FuncKey.Click, AddressOf FuncKey_Click
             Next

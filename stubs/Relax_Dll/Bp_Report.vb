@@ -28,7 +28,8 @@ Namespace Relax_Dll
 
         Public Event Drill_Down(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
 
-        ''' <summary>The grid; Enter on it drills down like a double-click.</summary>
+        ''' <summary>The grid; Enter on it drills down like a double-click (Mono passes Enter to
+        ''' ProcessDataGridViewKey, .NET to ProcessDialogKey).</summary>
         Private Class Report_Grid
             Inherits DataGridView
 
@@ -40,6 +41,14 @@ Namespace Relax_Dll
                     Return True
                 End If
                 Return MyBase.ProcessDialogKey(keyData)
+            End Function
+
+            Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+                If e.KeyData = Keys.Enter Then
+                    RaiseEvent Enter_Key()
+                    Return True
+                End If
+                Return MyBase.ProcessDataGridViewKey(e)
             End Function
         End Class
 
@@ -228,6 +237,26 @@ Namespace Relax_Dll
 
         Private Sub Dgv_Grid_Enter_Key() Handles Dgv_Grid.Enter_Key
             If Dgv_Grid.CurrentCell IsNot Nothing Then Drill_Down_Row(Dgv_Grid.CurrentCell.RowIndex)
+        End Sub
+
+        ''' <summary>
+        ''' When the report is hidden or closed with the focus in it, the focus moves on to the next
+        ''' control of the form, as Windows does; Mono would leave it on the closed window, and the
+        ''' form would see no more keys (Escape).
+        ''' </summary>
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            If Not Visible Then Hand_Over_Focus()
+            MyBase.OnVisibleChanged(e)
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then Hand_Over_Focus()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private Sub Hand_Over_Focus()
+            Dim Frm As Form = FindForm()
+            If Frm IsNot Nothing AndAlso (ContainsFocus Or Dgv_Grid.Focused) Then Frm.SelectNextControl(Me, True, True, True, True)
         End Sub
 
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
