@@ -285,8 +285,8 @@ Partial Public Class Cls_Print
 
     End Sub
     ''' <summary>
-    ''' Both branches run the same job. After printing, all five views are disposed, so Dv_Tender,
-    ''' Dv_Sales and Dv_Paym must already hold views; a Nothing there throws at Dispose.
+    ''' Both branches run the same job. After printing, the views are disposed; Dv_Tender, Dv_Sales
+    ''' and Dv_Paym only when a settlement print has assigned them.
     ''' </summary>
     Public Sub Print_Session_Item_Report()
 
@@ -308,10 +308,10 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessSettle_Print_Head", False)
         Con.Remove_DataTable("SessSettle_Print_Dtl", False)
         Dv_Head.Dispose()
-        Dv_Tender.Dispose()
+        If Dv_Tender Is Nothing = False Then Dv_Tender.Dispose()
         Dv_Dtl.Dispose()
-        Dv_Sales.Dispose()
-        Dv_Paym.Dispose()
+        If Dv_Sales Is Nothing = False Then Dv_Sales.Dispose()
+        If Dv_Paym Is Nothing = False Then Dv_Paym.Dispose()
 
     End Sub
     Private Function Get_SessSettle_ItemRep_Print_Categ_Dv() As DataView
@@ -344,8 +344,8 @@ Partial Public Class Cls_Print
         SqlQuery &= ", Sum(d.Bill_Net_Amt) as Bill_Net_Amt"
         ' Sum(Sum(...)) over() is the grand total across all groups, so each category gets its
         ' share of the whole. For example, 30 of 120 units gives 25.00.
-        SqlQuery &= ", round((Sum(d.Bill_Qty) * 100.00) / (Sum(Sum(d.Bill_Qty)) over()), 2) as AmtContPerc"
-        SqlQuery &= ", round((Sum(d.Bill_Net_Amt) * 100.00) / (Sum(Sum(d.Bill_Net_Amt)) over()), 2) as QtyContPerc"
+        SqlQuery &= ", round((Sum(d.Bill_Qty) * 100.00) / (Sum(Sum(d.Bill_Qty)) over()), 2) as QtyContPerc"
+        SqlQuery &= ", round((Sum(d.Bill_Net_Amt) * 100.00) / (Sum(Sum(d.Bill_Net_Amt)) over()), 2) as AmtContPerc"
         SqlQuery &= " from View_Ticket_Dtl d"
         SqlQuery &= " inner join Mast_Item on Item_Code = Bill_Item_Code"
         SqlQuery &= " inner join Mast_Category_Major on Maj_Code = Item_Cat_Major"
