@@ -386,6 +386,10 @@ Partial Class Cls_Print
         StrC.LineAlignment = StringAlignment.Center
 
         Try
+            ' Mono places printed text at point positions whatever the page unit, so the page is
+            ' drawn in points, scaled to the hundredths of an inch the layout is measured in.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
             L1 = e.MarginBounds.Width
             I1 = 0
 
@@ -393,20 +397,20 @@ Partial Class Cls_Print
                 ' Heading blocks: a top of 0 places the block under the previous one, a width of 0
                 ' stretches it to the right edge.
                 If .CompName_Top <> -999 Then
-                    N1 = New Font(.CompName_Font_Name, .CompName_Font_Size, If(.CompName_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
+                    N1 = Get_Print_Font(.CompName_Font_Name, .CompName_Font_Size, If(.CompName_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
                     R1 = New Rectangle(.CompName_Left, IIf(.CompName_Top = 0, I1, .CompName_Top), IIf(.CompName_Width = 0, L1 - .CompName_Left, .CompName_Width), .CompName_Height)
                     e.Graphics.DrawString(Prop_CompName, N1, Brushes.Black, R1, Get_Print_Align(.CompName_Align, StrF, strR, StrC))
                     I1 = R1.Bottom
                 End If
                 If Trim(Prop_CompAddr1 & "") <> "" Then
-                    N1 = New Font(.CompAddr1_Font_Name, .CompAddr1_Font_Size, If(.CompAddr1_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
+                    N1 = Get_Print_Font(.CompAddr1_Font_Name, .CompAddr1_Font_Size, If(.CompAddr1_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
                     R1 = New Rectangle(.CompAddr1_Left, IIf(.CompAddr1_Top = 0, I1, .CompAddr1_Top), IIf(.CompAddr1_Width = 0, L1 - .CompAddr1_Left, .CompAddr1_Width), .CompAddr1_Height)
                     e.Graphics.DrawString(Prop_CompAddr1, N1, Brushes.Black, R1, Get_Print_Align(.CompAddr1_Align, StrF, strR, StrC))
                     I1 = R1.Bottom
                 End If
                 StrLine = Trim(IIf(Trim(Prop_CompPhone & "") = "", "", "Ph : " & Prop_CompPhone) & IIf(Trim(Prop_CompTin & "") = "", "", "   GSTIN : " & Prop_CompTin))
                 If StrLine <> "" Then
-                    N1 = New Font(.CompAddr2_Font_Name, .CompAddr2_Font_Size, If(.CompAddr2_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
+                    N1 = Get_Print_Font(.CompAddr2_Font_Name, .CompAddr2_Font_Size, If(.CompAddr2_Font_Bold = 0, FontStyle.Regular, FontStyle.Bold))
                     R1 = New Rectangle(.CompAddr2_Left, IIf(.CompAddr2_Top = 0, I1, .CompAddr2_Top), IIf(.CompAddr2_Width = 0, L1 - .CompAddr2_Left, .CompAddr2_Width), .CompAddr2_Height)
                     e.Graphics.DrawString(StrLine, N1, Brushes.Black, R1, Get_Print_Align(.CompAddr2_Align, StrF, strR, StrC))
                     I1 = R1.Bottom
@@ -414,7 +418,7 @@ Partial Class Cls_Print
             End With
 
             R = 20
-            N1 = New Font(F1, F2 + 1, FontStyle.Bold)
+            N1 = Get_Print_Font(F1, F2 + 1, FontStyle.Bold)
             StrLine = Trim(Prop_CompTitle & "")
             If Prop_Duplicate = True Then StrLine = Trim(StrLine & " (DUPLICATE)")
             If StrLine <> "" Then
@@ -424,7 +428,7 @@ Partial Class Cls_Print
             End If
 
             ' Two rows of label and value boxes: 15 %, 35 %, 15 %, 35 % of the width.
-            N1 = New Font(F1, F2, FontStyle.Regular)
+            N1 = Get_Print_Font(F1, F2, FontStyle.Regular)
             I1 += 6
             Row_Index = Dv_Steward_Mast.Find(Val(Get_Head_Value("Bill_Steward_Code") & ""))
             Draw_Bill_Box_Row(e, N1, I1, R, L1, "Bill No", Dv_Head(0).Item("Bill_Ref_No").ToString, "Date", Format(Dv_Head(0).Item("Bill_Date"), "dd/MM/yyyy"))
@@ -469,14 +473,14 @@ Partial Class Cls_Print
             P1.Color = Color.LightGray
             e.Graphics.FillRectangle(P1.Brush, R1)
             e.Graphics.DrawRectangle(Pens.Gray, R1)
-            N1 = New Font(F1, F2 + 1, FontStyle.Bold)
+            N1 = Get_Print_Font(F1, F2 + 1, FontStyle.Bold)
             e.Graphics.DrawString("Description", N1, Brushes.Black, Print_Desc, StrF)
             e.Graphics.DrawString("Qty", N1, Brushes.Black, Print_Qty, strR)
             e.Graphics.DrawString("Rate", N1, Brushes.Black, Print_Rate, strR)
             e.Graphics.DrawString("Amount", N1, Brushes.Black, Print_Amt, strR)
             I1 = R1.Bottom + 2
 
-            N1 = New Font(F1, F2, FontStyle.Regular)
+            N1 = Get_Print_Font(F1, F2, FontStyle.Regular)
             R = Sales_Print_Ini.LineItemHeight
             If R <= 0 Then R = 15
             For I = 0 To Dv_Dtl.Count - 1
@@ -488,12 +492,12 @@ Partial Class Cls_Print
 
                 If Prop_Print_Inter_GroupSummary = True And Group_Name <> Dv_Dtl(I).Item("Int_Name").ToString Then
                     If Group_Name IsNot Nothing Then
-                        e.Graphics.DrawString(Format(Group_Amt, "#0.00"), New Font(F1, F2, FontStyle.Bold), Brushes.Black, New Rectangle(Print_Amt.Left, I1, Print_Amt.Width, R), strR)
+                        e.Graphics.DrawString(Format(Group_Amt, "#0.00"), Get_Print_Font(F1, F2, FontStyle.Bold), Brushes.Black, New Rectangle(Print_Amt.Left, I1, Print_Amt.Width, R), strR)
                         I1 += R
                     End If
                     Group_Name = Dv_Dtl(I).Item("Int_Name").ToString
                     Group_Amt = 0
-                    e.Graphics.DrawString(Group_Name, New Font(F1, F2, FontStyle.Bold Or FontStyle.Underline), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
+                    e.Graphics.DrawString(Group_Name, Get_Print_Font(F1, F2, FontStyle.Bold Or FontStyle.Underline), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
                     I1 += R
                 End If
                 Group_Amt += Val(Dv_Dtl(I).Item("Bill_Basic_Amt").ToString & "")
@@ -516,12 +520,12 @@ Partial Class Cls_Print
                     I1 += R
                 End If
                 For Each Note As DataRowView In Dv_Dtl_Note.FindRows(Dv_Dtl(I).Item("Bill_Sno"))
-                    e.Graphics.DrawString("   * " & Note.Item("Bill_Note").ToString, New Font(F1, F2 - 1, FontStyle.Italic), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
+                    e.Graphics.DrawString("   * " & Note.Item("Bill_Note").ToString, Get_Print_Font(F1, F2 - 1, FontStyle.Italic), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
                     I1 += R
                 Next
             Next
             If Group_Name IsNot Nothing Then
-                e.Graphics.DrawString(Format(Group_Amt, "#0.00"), New Font(F1, F2, FontStyle.Bold), Brushes.Black, New Rectangle(Print_Amt.Left, I1, Print_Amt.Width, R), strR)
+                e.Graphics.DrawString(Format(Group_Amt, "#0.00"), Get_Print_Font(F1, F2, FontStyle.Bold), Brushes.Black, New Rectangle(Print_Amt.Left, I1, Print_Amt.Width, R), strR)
                 I1 += R
             End If
             P1.Color = Color.Gray
@@ -550,10 +554,10 @@ Partial Class Cls_Print
                 I1 = Draw_Bill_Total(e, N1, I1, R, L1, Print_Amt, "Round Off", .Item("Bill_Round_Off_Amt"), True)
 
                 ' The net amount takes the BillNetAmt font when its print flag is set.
-                N1 = New Font(F1, F2 + 3, FontStyle.Bold)
+                N1 = Get_Print_Font(F1, F2 + 3, FontStyle.Bold)
                 With Sales_Print_Ini
                     If Val(.Print_Bill_Net_Amt(.Print)) = 1 And Trim(.Print_Bill_Net_Amt(.FontName) & "") <> "" Then
-                        N1 = New Font(.Print_Bill_Net_Amt(.FontName), IIf(Val(.Print_Bill_Net_Amt(.FontSize)) <= 0, F2 + 3, Val(.Print_Bill_Net_Amt(.FontSize))), If(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, FontStyle.Regular, FontStyle.Bold))
+                        N1 = Get_Print_Font(.Print_Bill_Net_Amt(.FontName), IIf(Val(.Print_Bill_Net_Amt(.FontSize)) <= 0, F2 + 3, Val(.Print_Bill_Net_Amt(.FontSize))), If(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, FontStyle.Regular, FontStyle.Bold))
                     End If
                 End With
                 R1 = New Rectangle(0, I1 + 2, L1, R + 8)
@@ -565,7 +569,7 @@ Partial Class Cls_Print
                 I1 = R1.Bottom + 4
             End With
 
-            N1 = New Font(F1, F2, FontStyle.Regular)
+            N1 = Get_Print_Font(F1, F2, FontStyle.Regular)
             If Sales_Print_Ini.Print_Tender_Dtl = True Then
                 For I = 0 To Dv_Paym.Count - 1
                     With Dv_Paym(I)
@@ -586,13 +590,13 @@ Partial Class Cls_Print
                 I1 += 4
                 For I = 0 To Dv_TaxSum.Count - 1
                     StrLine = "Tax " & Format(Val(Dv_TaxSum(I).Item("Bill_Vat_Perc").ToString & ""), "#0.00") & " % on " & Format(Val(Dv_TaxSum(I).Item("Bill_Net_Amt").ToString & ""), "#0.00") & "  SGST " & Format(Val(Dv_TaxSum(I).Item("bill_sgst_amt").ToString & ""), "#0.00") & "  CGST " & Format(Val(Dv_TaxSum(I).Item("bill_cgst_amt").ToString & ""), "#0.00")
-                    e.Graphics.DrawString(StrLine, New Font(F1, F2 - 1, FontStyle.Regular), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
+                    e.Graphics.DrawString(StrLine, Get_Print_Font(F1, F2 - 1, FontStyle.Regular), Brushes.Black, New Rectangle(0, I1, L1, R), StrF)
                     I1 += R
                 Next
             End If
 
             ' Footer messages, then the bottom skip lines.
-            N1 = New Font(F1, F2, FontStyle.Bold)
+            N1 = Get_Print_Font(F1, F2, FontStyle.Bold)
             I1 += R
             For Each StrLine In New String() {Sales_Print_Ini.Message_1, Sales_Print_Ini.Message_2, Sales_Print_Ini.Message_3}
                 If Trim(StrLine & "") = "" Then Continue For
@@ -614,11 +618,15 @@ Partial Class Cls_Print
     ''' The plain bill: the same lines as the DOS print, 40 columns in a fixed-pitch font.
     ''' </summary>
     Private Sub Print_PrintPage_Sales_WinPrint_Job_02(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        Dim N1 As New Font("Courier New", 9, FontStyle.Regular)
+        Dim N1 As Font = Get_Print_Font("Courier New", 9, FontStyle.Regular)
         Dim R As Integer = 14
         Dim I1 As Integer = 0
 
         Try
+            ' Mono places printed text at point positions whatever the page unit, so the page is
+            ' drawn in points, scaled to the hundredths of an inch the layout is measured in.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
             For Each StrLine As String In Split(Get_Sales_Print_Text(40), vbNewLine)
                 e.Graphics.DrawString(StrLine, N1, Brushes.Black, 0, I1)
                 I1 += R
@@ -630,6 +638,14 @@ Partial Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_02", ex)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A font for the bill pages, enlarged by as much as their point scale shrinks it, so it prints
+    ''' at its size.
+    ''' </summary>
+    Private Function Get_Print_Font(ByVal Name As String, ByVal Size As Single, ByVal Style As FontStyle) As Font
+        Return New Font(Name, Size / 0.72F, Style)
+    End Function
 
     ''' <summary>
     ''' L, R or anything else (centre) by the first letter, as the kitchen token reads its alignment.
