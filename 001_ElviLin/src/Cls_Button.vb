@@ -639,7 +639,9 @@ Public Class Cls_Button
     Private Delegate Sub MyDelegate()
     Private Sub Sync_ElapsedTime()
         Try
-            If _Timer_Running = False Then
+            ' A button without a window (one on a page or panel not shown yet) is skipped: Mono
+            ' would run its Invoke here on the pool thread, beside the UI thread's queries.
+            If _Timer_Running = False And Me.IsHandleCreated Then
                 _Timer_Running = True
                 ' Threading.Timer ticks on a pool thread, so the update is passed to the UI thread
                 ' with Invoke. _Timer_Running drops ticks that arrive while one is still being

@@ -1231,7 +1231,9 @@ Public Class Cls_Ticket
                 ' the values. Rows read here: 40 basic amount, 41 item discount, 43/44 bill
                 ' discount percent/amount, 54 tax amount, 57/58 service tax percent/amount, 77/78
                 ' service charge percent/amount, 90 round-off, 91 net, 98 counter, 109 total
-                ' quantity, 110 user, 111 session, 112 bill time.
+                ' quantity, 110 user, 111 session, 112 bill time. With no new-row line, row 112
+                ' is a real row and keeps the bill time.
+                .AllowUserToAddRows = False
                 .RowCount = 113
                 ' Insert_Ticket_Head reads the value column through Prop_BookTypeCode, so that
                 ' code must stay 1 while the grid has only two columns.

@@ -184,6 +184,8 @@ Public Class Frm_Lov
                     .Format = Bp_TextBox.Bp_Text_Format.Text
                     .TextAlign = HorizontalAlignment.Left
                     .Visible = False
+                    ' The keypad types here, out of sight; the search runs from this text.
+                    AddHandler .TextChanged, AddressOf Obj_TextChanged
                 End With
             End If
             Return Txt_Search
@@ -611,6 +613,9 @@ Public Class Frm_Lov
 #End Region
 
     Private Sub Frm_Cust_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        ' Under Mono a maximized MDI child opened while another one is open keeps its design size
+        ' until it is shown; the layout below is taken from ClientSize, so it takes the maximized size.
+        If Me.IsMdiChild And Me.WindowState = FormWindowState.Maximized Then Me.ClientSize = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
         MyTheme.UserColourTheme = ModCommon.Def_MyColour
         ' The creation order matters. Each lazily built control reads the size or position of one
         ' built before it: the search box reads the label, the delete button reads the search box,

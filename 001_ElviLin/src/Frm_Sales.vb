@@ -117,6 +117,9 @@ Partial Public Class Frm_Sales
 
 #Region "Form Life Control"
     Private Sub Frm_Sales_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Under Mono a maximized MDI child opened while another one is open keeps its design size
+        ' until it is shown; the layout below is taken from ClientSize, so it takes the maximized size.
+        If Me.IsMdiChild And Me.WindowState = FormWindowState.Maximized Then Me.ClientSize = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
         Item_Dv = Con.Con_DataSet.Tables("Item_Master").DefaultView
         ' This first build runs before Set_Configure_Value, so it uses the default Cfg_WithKOT.
         ' OnCreateControl rebuilds it once configuration is loaded.

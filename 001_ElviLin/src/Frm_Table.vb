@@ -44,6 +44,9 @@ Public Class Frm_Table
 
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
+        ' Under Mono a maximized MDI child opened while another one is open keeps its design size
+        ' until it is shown; the layout below is taken from ClientSize, so it takes the maximized size.
+        If Me.IsMdiChild And Me.WindowState = FormWindowState.Maximized Then Me.ClientSize = Me.MdiParent.Controls.OfType(Of MdiClient)().First().ClientSize
         ' The lazy properties read each other's sizes, so this order matters. Pan_Top comes before
         ' the order-type buttons, and Btn_DineIn before the three buttons placed after it.
         ' Pan_Order_DineIn comes before the steward and table controls, and those before the

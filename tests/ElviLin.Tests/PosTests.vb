@@ -2,22 +2,22 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Rows of the point-of-sale tests, under negative codes of their own: a category with three items
-''' priced with tax and a fourth, with two decimals, without (GST 5% added), three tables, a steward,
-''' two customers and a kitchen note (and the customer quick-added by a test). An open session is started when there is
-''' none (and ended again afterwards). Every ticket left on these tables or customers is removed at
-''' the end.
+''' Rows of the point-of-sale tests, under negative codes of their own run: a category with three
+''' items priced with tax and a fourth, with two decimals, without (GST 5% added), three tables, a
+''' steward, two customers and a kitchen note (and the customer a test quick-adds). An open session is
+''' started when there is none (and ended again afterwards). Every ticket left on these tables or
+''' customers is removed at the end.
 ''' </summary>
 Public Class PosData
     Implements IDisposable
 
     Public ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
-    Public Const Cat As Integer = -8201
-    Public ReadOnly Items() As Integer = {-8201, -8202, -8203, -8204}
-    Public ReadOnly Tables() As Integer = {-8201, -8202, -8203}
-    Public Const Stew As Integer = -8201
-    Public Const Cust As Integer = -8201
-    Public Const Cust_2 As Integer = -8202
+    ' One negative base per run, so runs on the shared database at the same time keep apart.
+    Private Shared ReadOnly Base As Integer = -(100000 + New Random().Next(0, 900000))
+    Public ReadOnly Cat As Integer = Base, Stew As Integer = Base, Note As Integer = Base
+    Public ReadOnly Cust As Integer = Base, Cust_2 As Integer = Base - 1
+    Public ReadOnly Items() As Integer = {Base - 1, Base - 2, Base - 3, Base - 4}
+    Public ReadOnly Tables() As Integer = {Base - 1, Base - 2, Base - 3}
     Private Session_Started As Long = 0
 
     Public Sub New()
@@ -43,7 +43,7 @@ Public Class PosData
         For Each Code As Integer In {Cust, Cust_2}
             Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Status) values (" & Code & ", 'PC" & Tag & "', '" & If(Code = Cust, "Cust ", "Other ") & Tag & "', '" & If(Code = Cust, "9", "7") & Tag & "', 1)")
         Next
-        Con.Execute("Insert into Mast_Kitchen_Notes (Kn_Code, Kn_Id, Kn_Name, Kn_Status) values (-8201, 'PK" & Tag & "', 'Less spicy', 1)")
+        Con.Execute("Insert into Mast_Kitchen_Notes (Kn_Code, Kn_Id, Kn_Name, Kn_Status) values (" & Note & ", 'PK" & Tag & "', 'Less spicy', 1)")
         If Check_Session_Exist().Count = 0 Then Session_Started = Val(Split(Create_Session(GetSqlDate(), Till_Name, Login_Id), "=")(1))
     End Sub
 
@@ -77,7 +77,7 @@ Public Class PosData
         Con.Execute("Delete from Mast_Category_Major where Maj_Code = " & Cat)
         Con.Execute("Delete from Mast_Steward where Stew_Code = " & Stew)
         Con.Execute("Delete from Mast_Customer where Cust_Code in (" & Cust & ", " & Cust_2 & ") or Cust_Name = 'Quick " & Tag & "'")
-        Con.Execute("Delete from Mast_Kitchen_Notes where Kn_Code = -8201")
+        Con.Execute("Delete from Mast_Kitchen_Notes where Kn_Code = " & Note)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -129,17 +129,20 @@ Public Class PosTests
                 GetType(FrmMain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(Main, Nothing)
             Next
             Main.Show()
-            Using Tmr As New Timer With {.Interval = 50}
-                AddHandler Tmr.Tick, AddressOf Answer_Messages
-                Tmr.Start()
-                Main.Mnu_Check_In()
-                Use(Main)
-            End Using
-            If Not Main.IsDisposed Then
-                For Each Frm As Form In Main.MdiChildren
-                    Frm.Dispose()
-                Next
-            End If
+            Try
+                Using Tmr As New Timer With {.Interval = 50}
+                    AddHandler Tmr.Tick, AddressOf Answer_Messages
+                    Tmr.Start()
+                    Main.Mnu_Check_In()
+                    Use(Main)
+                End Using
+            Finally
+                If Not Main.IsDisposed Then
+                    For Each Frm As Form In Main.MdiChildren
+                        Frm.Dispose()
+                    Next
+                End If
+            End Try
         End Using
     End Sub
 
@@ -149,7 +152,7 @@ Public Class PosTests
     Private Sub Answer_Messages(ByVal sender As Object, ByVal e As EventArgs)
         For Each Frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Frm.Name = "Bp_Message_Box" And Frm.Visible Then
-                Messages.Add(Frm.Controls.Find("Lbl_Message", True)(0).Text)
+                Messages.Add(Frm.AccessibleName & ": " & Frm.Controls.Find("Lbl_Message", True)(0).Text)
                 If Answers.Count > 0 Then
                     Dim Caption As String = Answers.Dequeue()
                     Frm.Controls.Find("Button1", True).Concat(Frm.Controls.Find("Button2", True)).Cast(Of Button).First(Function(B) B.AccessibleName = Caption).PerformClick()
@@ -247,7 +250,7 @@ Public Class PosTests
     Private Sub Open_Table(ByVal Main As FrmMain, ByVal I As Integer, Optional ByVal Board As Frm_Table = Nothing)
         If Board Is Nothing Then
             Board = Tables(Main)
-            Click(Button(Field(Board, "Pan_Steward"), CStr(PosData.Stew)))
+            Click(Button(Field(Board, "Pan_Steward"), CStr(D.Stew)))
         End If
         Click_Board(Button(Field(Board, "Pan_Table"), CStr(D.Tables(I))))
         ' KOT print mode 2 (dispatch): a save prints nothing.
@@ -256,7 +259,7 @@ Public Class PosTests
 
     ''' <summary>The category button, then the product button of item I.</summary>
     Private Sub Add_Item(ByVal Main As FrmMain, ByVal I As Integer)
-        Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(PosData.Cat)))
+        Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(D.Cat)))
         Click(Button(Field(Sales(Main), "Panel_Prod"), CStr(D.Items(I))))
     End Sub
 
@@ -357,9 +360,10 @@ Public Class PosTests
                      Assert.True(Tables(Main).Visible)
                      Dim Head As DataView = Saved()
                      Assert.Equal(1, Head.Count)
+                     Assert.Equal(Now.Date, CDate(Head(0)("Bill_Time")).Date)
                      Assert.True(Bill_No > Before)
                      Assert.True(Counter("Ticket Number") >= Bill_No)
-                     Assert.Equal("1/" & PosData.Stew & "/36.00/0.50/2", Head(0)("Bill_Order_Type") & "/" & Head(0)("Bill_Steward_Code") & "/" & Format(Head(0)("Bill_Net_Amt"), "0.00") & "/" & Format(Head(0)("Bill_Round_Off_Amt"), "0.00") & "/" & Val(Head(0)("Bill_Total_Qty")))
+                     Assert.Equal("1/" & D.Stew & "/36.00/0.50/2", Head(0)("Bill_Order_Type") & "/" & Head(0)("Bill_Steward_Code") & "/" & Format(Head(0)("Bill_Net_Amt"), "0.00") & "/" & Format(Head(0)("Bill_Round_Off_Amt"), "0.00") & "/" & Val(Head(0)("Bill_Total_Qty")))
                      Dim Dtl As DataView = Lines(Bill_No)
                      Assert.Equal(2, Dtl.Count)
                      ' Both lines of one save form one order.
@@ -411,7 +415,7 @@ Public Class PosTests
         With_Pos(Sub(Main)
                      Open_Table(Main, 0)
                      Search(Main, D.Item_Id(1) & ".3", Keys.Enter)
-                     Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(PosData.Cat)))
+                     Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(D.Cat)))
                      Search(Main, "2")
                      Click(Button(Field(Sales(Main), "Panel_Prod"), CStr(D.Items(0))))
                      ' A name search leaves one product button, which Enter takes.
@@ -462,7 +466,7 @@ Public Class PosTests
                      Action(Main, 1519)
                      Dim Note As Cls_Pan_KeyBoard = Field(Sales(Main), "Panel_Item_Note")
                      Assert.True(Note.Visible)
-                     Click(Button(Field(Note, "Pan_KitchenNotes"), "-8201"))
+                     Click(Button(Field(Note, "Pan_KitchenNotes"), CStr(D.Note)))
                      Click(Field(Note, "BtnClose"))
                      Assert.False(Note.Visible)
                      Assert.Equal("NEW, COMPLIMENT, Less spicy ", Ticket(Main).Controls("Pan_Fill").Controls("Pan_Item_1").Controls("BatchNo").Text)
@@ -631,21 +635,24 @@ Public Class PosTests
                      Search(Main, "", Keys.F6)
                      Dim Head As DataView = Saved(" and Bill_Order_Type = 2")
                      Assert.Equal(1, Head.Count)
-                     Assert.Equal(PosData.Cust, CInt(Head(0)("Bill_Cust_Code")))
+                     Assert.Equal(D.Cust, CInt(Head(0)("Bill_Cust_Code")))
                      ' The delivery board lists the customer; opening it loads the ticket.
-                     Click_Board(Button(Field(Tables(Main), "Pan_Delivery"), CStr(PosData.Cust)))
+                     Click_Board(Button(Field(Tables(Main), "Pan_Delivery"), CStr(D.Cust)))
                      Assert.Equal(1, Grid(Main).RowCount)
                      ' Change Customer: the same list, and the ticket goes to the customer chosen.
                      Assert.True(Action(Main, 154))
                      Dim Change As Frm_Lov = Field(Main, "MyFrmCustomer_Change")
                      Assert.True(Change.Visible)
-                     CType(Field(Change, "Cust_Lov"), Bp_Lov).TxtSearch.Text = "7" & D.Tag
-                     Application.DoEvents()
+                     ' Searched with the on-screen keys.
+                     For Each Ch As Char In "7" & D.Tag
+                         Click(CType(Field(Change, "Pan_keyPad"), Cls_KeyPad).Controls(If(Char.IsDigit(Ch), "D" & Ch, Char.ToUpper(Ch).ToString)))
+                     Next
+                     Assert.Equal(1, CType(Field(Change, "Cust_Lov"), Bp_Lov).Get_DataView.Count)
                      Click(Button(Field(Change, "Panel_Function"), "1520"))
                      Assert.Equal("Other " & D.Tag, Label(Main, "Top_Txt_Table"))
                      Assert.Equal(1, Grid(Main).RowCount)
                      Search(Main, "", Keys.F6)
-                     Assert.Equal(PosData.Cust_2, CInt(Value("Select Bill_Cust_Code from Tran_Ticket_Head where Bill_No = " & Head(0)("Bill_No"))))
+                     Assert.Equal(D.Cust_2, CInt(Value("Select Bill_Cust_Code from Tran_Ticket_Head where Bill_No = " & Head(0)("Bill_No"))))
                  End Sub)
     End Sub
 
