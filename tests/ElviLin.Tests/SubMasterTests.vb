@@ -32,8 +32,9 @@ Public Class SubMasterTests
         Con.Remove_DataTable("Test_Menu_Password", False)
         Con.Fill_DataSet("Select Menu_Id, Menu_Password from Mast_Menu", "Test_Menu_Password", False)
         Menu_Rights_Dv = New DataView(Con.Con_DataSet.Tables("Test_Menu_Password"))
+        Main.Size = New Size(1280, 1000)
         Main.Show()
-        Main.Call_Menu(Menu_Id)
+        Assert.Empty(Answering(Sub() Main.Call_Menu(Menu_Id)))
         Return Main.MdiChildren.OfType(Of T).Single
     End Function
 
@@ -57,7 +58,7 @@ Public Class SubMasterTests
                                   For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList
                                       If Frm.Modal Then
                                           Dim Field As FieldInfo = Frm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                                          Seen.Add(If(Field Is Nothing, String.Join(" ", Frm.Controls.Cast(Of Control).Select(Function(C) C.Text)), CStr(Field.GetValue(Frm))))
+                                          Seen.Add(Frm.Text & ": " & If(Field Is Nothing, String.Join(" ", Frm.Controls.Cast(Of Control).Select(Function(C) C.Text)), CStr(Field.GetValue(Frm))))
                                           Frm.Close()
                                       End If
                                   Next
@@ -83,47 +84,51 @@ Public Class SubMasterTests
     ''' Exit closes the screen.
     ''' </summary>
     <Theory>
-    <InlineData(2002, 75, "Mast_Table", "Table_No", "Table_Id", "")>
-    <InlineData(2003, 2, "Mast_Steward", "Stew_Code", "Stew_Id", "Stew_Name")>
-    <InlineData(2004, 3, "Mast_Category_Major", "Maj_Code", "Maj_Id", "Maj_Name")>
-    <InlineData(2005, 4, "Mast_Category_Minor", "Min_Code", "Min_Id", "Min_Name")>
-    <InlineData(2006, 5, "Mast_Category_Inter", "Int_Code", "Int_Id", "Int_Name")>
-    <InlineData(2008, 8, "Mast_Area", "Area_Code", "Area_Id", "Area_Name")>
-    <InlineData(2009, 26, "Mast_Delivery_Boy", "DelBoy_Code", "DelBoy_Id", "DelBoy_Name")>
-    <InlineData(2010, 62, "Mast_Discount", "Dis_Code", "Dis_Id", "Dis_Name")>
-    <InlineData(2012, 79, "Mast_Kitchen_Notes", "Kn_Code", "Kn_Id", "Kn_Name")>
-    <InlineData(2013, 80, "Mast_Kitchen", "Kn_Code", "Kn_Id", "Kn_Name")>
-    Public Sub SubMaster_Saves_Finds_Changes_And_Exits(ByVal Menu_Id As Integer, ByVal Screen As Integer, ByVal Table As String, ByVal Code_Col As String, ByVal Id_Col As String, ByVal Name_Col As String)
+    <InlineData(2002, 75, "Table Master", "Mast_Table", "Table_No", "Table_Id", "")>
+    <InlineData(2003, 2, "Steward Master", "Mast_Steward", "Stew_Code", "Stew_Id", "Stew_Name")>
+    <InlineData(2004, 3, "CatMajor Master", "Mast_Category_Major", "Maj_Code", "Maj_Id", "Maj_Name")>
+    <InlineData(2005, 4, "CatMinor Master", "Mast_Category_Minor", "Min_Code", "Min_Id", "Min_Name")>
+    <InlineData(2006, 5, "CatInter Master", "Mast_Category_Inter", "Int_Code", "Int_Id", "Int_Name")>
+    <InlineData(2008, 8, "Area Master", "Mast_Area", "Area_Code", "Area_Id", "Area_Name")>
+    <InlineData(2009, 26, "DeliveryBoy Master", "Mast_Delivery_Boy", "DelBoy_Code", "DelBoy_Id", "DelBoy_Name")>
+    <InlineData(2010, 62, "Discount Master", "Mast_Discount", "Dis_Code", "Dis_Id", "Dis_Name")>
+    <InlineData(2012, 79, "KitchenNote Master", "Mast_Kitchen_Notes", "Kn_Code", "Kn_Id", "Kn_Name")>
+    <InlineData(2013, 80, "Kitchen Master", "Mast_Kitchen", "Kn_Code", "Kn_Id", "Kn_Name")>
+    Public Sub SubMaster_Saves_Finds_Changes_And_Exits(ByVal Menu_Id As Integer, ByVal Screen As Integer, ByVal Ref_Type As String, ByVal Table As String, ByVal Code_Col As String, ByVal Id_Col As String, ByVal Name_Col As String)
         Using Main As New Main_Window
             Dim Frm As FrmSubMaster = Open_Menu(Of FrmSubMaster)(Main, Menu_Id)
             Dim Id As String = Unique("T")
             Dim Name As String = Unique("Name ")
+            Try
+                Frm.TxtMajId.Text = Id
+                Frm.TxtMajName.Text = Name
+                Frm.TxtMajMobile.Text = "9876543210"
+                Frm.TxtMajPrintName.Text = "PDF"
+                Dim Next_Code As Integer = CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")) + 1
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
+                Dim Code As Integer = CInt(Con.GetValue("Select " & Code_Col & " from " & Table & " where " & Id_Col & " = '" & Id & "'"))
+                Assert.Equal(Next_Code, Code)
+                Assert.Equal(Next_Code, CInt(Con.GetValue("Select Ref_Number from Ref_Number where Ref_Type = '" & Ref_Type & "'")))
+                Assert.Equal("", Frm.TxtMajId.Text)
 
-            Frm.TxtMajId.Text = Id
-            Frm.TxtMajName.Text = Name
-            Frm.TxtMajMobile.Text = "9876543210"
-            Frm.TxtMajPrintName.Text = "PDF"
-            Dim Next_Code As Integer = CInt(Con.GetValue("Select isnull(max(" & Code_Col & "), 0) from " & Table))
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
-            Dim Code As Integer = CInt(Con.GetValue("Select " & Code_Col & " from " & Table & " where " & Id_Col & " = '" & Id & "'"))
-            Assert.True(Code > Next_Code)
-            Assert.Equal("", Frm.TxtMajId.Text)
+                ' Find: the LOV takes the focus, the search keeps the new row, Enter loads it.
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 1))))
+                Frm.CatMajor_Lov.TxtSearch.Text = If(Name_Col = "", Id, Name)
+                Assert.Equal(1, Frm.CatMajor_Lov.Get_DataView.Count)
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.CatMajor_Lov.TxtSearch, {New KeyEventArgs(Keys.Enter)})
+                Assert.Equal(CStr(Code), Frm.TxtMajCode.Text)
+                Assert.Equal(Id, Frm.TxtMajId.Text)
 
-            ' Find: the LOV takes the focus, the search keeps the new row, Enter loads it.
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 1))))
-            Frm.CatMajor_Lov.TxtSearch.Text = If(Name_Col = "", Id, Name)
-            Assert.Equal(1, Frm.CatMajor_Lov.Get_DataView.Count)
-            GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.CatMajor_Lov.TxtSearch, {New KeyEventArgs(Keys.Enter)})
-            Assert.Equal(CStr(Code), Frm.TxtMajCode.Text)
-            Assert.Equal(Id, Frm.TxtMajId.Text)
+                Frm.TxtMajId.Text = Id & "X"
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
+                Assert.Equal(Id & "X", CStr(Con.GetValue("Select " & Id_Col & " from " & Table & " where " & Code_Col & " = " & Code)))
+                Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " like '" & Id & "%'")))
 
-            Frm.TxtMajId.Text = Id & "X"
-            Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
-            Assert.Equal(Id & "X", CStr(Con.GetValue("Select " & Id_Col & " from " & Table & " where " & Code_Col & " = " & Code)))
-            Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " like '" & Id & "%'")))
-
-            Press(Frm, Key_Of(Screen, Screen * 10 + 4))
-            Assert.True(Frm.IsDisposed)
+                Press(Frm, Key_Of(Screen, Screen * 10 + 4))
+                Assert.True(Frm.IsDisposed)
+            Finally
+                Con.Execute("Delete from " & Table & " where " & Id_Col & " like '" & Id & "%'")
+            End Try
         End Using
     End Sub
 
@@ -140,15 +145,19 @@ Public Class SubMasterTests
         Using Main As New Main_Window
             Dim Frm As FrmSubMaster = Open_Menu(Of FrmSubMaster)(Main, Menu_Id)
             Dim Id As String = Unique("D"), Name As String = Unique("Dup ")
-            Frm.TxtMajId.Text = Id : Frm.TxtMajName.Text = Name
-            Press(Frm, Key_Of(Screen, Screen * 10 + 2))
+            Try
+                Frm.TxtMajId.Text = Id : Frm.TxtMajName.Text = Name
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2))))
 
-            Frm.TxtMajId.Text = If(Same_Id, Id, Unique("E"))
-            Frm.TxtMajName.Text = If(Same_Id, Unique("Other "), Name.ToLower)
-            Dim Messages As List(Of String) = Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2)))
-            Assert.Contains(Messages, Function(M) M.Contains(Message))
-            Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " in ('" & Id & "', '" & Frm.TxtMajId.Text & "')")))
-            Frm.Dispose()
+                Frm.TxtMajId.Text = If(Same_Id, Id, Unique("E"))
+                Frm.TxtMajName.Text = If(Same_Id, Unique("Other "), Name.ToLower)
+                Dim Messages As List(Of String) = Answering(Sub() Press(Frm, Key_Of(Screen, Screen * 10 + 2)))
+                Assert.Contains(Messages, Function(M) M.Contains(Message))
+                Assert.Equal(1, CInt(Con.GetValue("Select count(*) from " & Table & " where " & Id_Col & " in ('" & Id & "', '" & Frm.TxtMajId.Text & "')")))
+                Frm.Dispose()
+            Finally
+                Con.Execute("Delete from " & Table & " where " & Id_Col & " = '" & Id & "'")
+            End Try
         End Using
     End Sub
 
@@ -181,8 +190,8 @@ Public Class SubMasterTests
     End Sub
 
     ''' <summary>
-    ''' Display order: an order typed for a category and for one of its items is saved by the Save
-    ''' key, and the POS item table (CreateItemTable's query) sorts by it.
+    ''' Display order: the orders typed for a category and for its two items are saved by the Save
+    ''' key into Maj_Order and Item_Order, which FrmMain.CreateItemTable sorts the POS buttons by.
     ''' </summary>
     <Fact>
     Public Sub Display_Order_Saves_Category_And_Item_Orders()
@@ -193,21 +202,26 @@ Public Class SubMasterTests
         For I As Integer = 0 To 1
             Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Order, Item_Status, Ts) values (" & Item + I & ", '" & Unique("I") & "', '" & Chr(65 + I) & Unique(" ") & "', " & Maj & ", 0, 1, getdate())")
         Next
-        Using Main As New Main_Window
-            Dim Frm As FrmDisplayOrder = Open_Menu(Of FrmDisplayOrder)(Main, 2011)
-            Dim Cat_Row As Integer = Frm.DgvCategory.Rows.Cast(Of DataGridViewRow).First(Function(R) CInt(R.Cells("Maj_Code").Value) = Maj).Index
-            Frm.DgvCategory.CurrentCell = Frm.DgvCategory.Item("Maj_Order", Cat_Row)
-            Frm.DgvCategory.Item("Maj_Order", Cat_Row).Value = 1
-            Assert.Equal(2, Frm.DgvItem.RowCount)
-            Frm.DgvItem.Item("Item_Order", 1).Value = 1
-            Frm.DgvItem.Item("Item_Order", 0).Value = 2
-            Press(Frm, Key_Of(81, 812))
-            Press(Frm, Key_Of(81, 814))
-            Assert.True(Frm.IsDisposed)
-        End Using
-        Assert.Equal(1, CInt(Con.GetValue("Select Maj_Order from Mast_Category_Major where Maj_Code = " & Maj)))
-        Assert.Equal(Item + 1, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 1")))
-        Assert.Equal(Item, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 2")))
+        Try
+            Using Main As New Main_Window
+                Dim Frm As FrmDisplayOrder = Open_Menu(Of FrmDisplayOrder)(Main, 2011)
+                Dim Cat_Row As Integer = Frm.DgvCategory.Rows.Cast(Of DataGridViewRow).First(Function(R) CInt(R.Cells("Maj_Code").Value) = Maj).Index
+                Frm.DgvCategory.CurrentCell = Frm.DgvCategory.Item("Maj_Order", Cat_Row)
+                Frm.DgvCategory.Item("Maj_Order", Cat_Row).Value = 1
+                Assert.Equal(2, Frm.DgvItem.RowCount)
+                Frm.DgvItem.Item("Item_Order", 1).Value = 1
+                Frm.DgvItem.Item("Item_Order", 0).Value = 2
+                Assert.Empty(Answering(Sub() Press(Frm, Key_Of(81, 812))))
+                Press(Frm, Key_Of(81, 814))
+                Assert.True(Frm.IsDisposed)
+            End Using
+            Assert.Equal(1, CInt(Con.GetValue("Select Maj_Order from Mast_Category_Major where Maj_Code = " & Maj)))
+            Assert.Equal(Item + 1, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 1")))
+            Assert.Equal(Item, CInt(Con.GetValue("Select Item_Code from Mast_Item where Item_Cat_Major = " & Maj & " and Item_Order = 2")))
+        Finally
+            Con.Execute("Delete from Mast_Item where Item_Cat_Major = " & Maj)
+            Con.Execute("Delete from Mast_Category_Major where Maj_Code = " & Maj)
+        End Try
     End Sub
 
 End Class
