@@ -645,10 +645,7 @@ Public Class Cls_Button
                 _Timer_Running = True
                 ' Threading.Timer ticks on a pool thread, so the update is passed to the UI thread
                 ' with Invoke. _Timer_Running drops ticks that arrive while one is still being
-                ' handled, and Show_ElapsedTime clears it on every exit path. A button without a
-                ' window (a page not shown) waits: Mono's Invoke would run it on this pool thread,
-                ' on the connection the UI thread is using.
-                If IsHandleCreated = False Then Throw New InvalidOperationException("No window yet")
+                ' handled, and Show_ElapsedTime clears it on every exit path.
                 Invoke(New MyDelegate(AddressOf Show_ElapsedTime))
             End If
         Catch ex As Exception
