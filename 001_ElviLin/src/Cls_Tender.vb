@@ -1055,7 +1055,7 @@ Public Class Cls_Tender
                 .Height = Rowh + .ColumnHeadersHeight
             End With
             ' Example: a hide list of "2,5" with hidden ids "3,7" gives the filter "Tid_PK not in
-            ' (2,5,3,7)". After this point, the Tender_Hide_Tender_List getter returns this filter
+            ' (2,5,3,7)"; with nothing to hide there is no filter. After this point, the Tender_Hide_Tender_List getter returns this filter
             ' expression rather than the list that was set.
             If Alert_msg <> "" And Prop_Hide_Tender_List <> "" Then Alert_msg = "," & Alert_msg
             Prop_Hide_Tender_List = Prop_Hide_Tender_List & Alert_msg
