@@ -404,31 +404,36 @@ Public Class Bp_dataGridViewTotal
 
 End Class
 
-''' <summary>PLACEHOLDER: filled by the purchase work.</summary>
+''' <summary>
+''' Row indexes of the totals grid: the FlexInv_ rows of ModItemGrid_Const that each row stands for.
+''' A row taking a percent or an amount (the OnCellEnter pairs) is the percent row of its FlexInv_
+''' pair; a LESS/AGENCY-style deduction or addition is a manual deduction or addition row; the
+''' invoice total is the payable amount. Every member has its own row.
+''' </summary>
 Public Enum Enum_TotalRow
-    DISC_PERC
-    DISC
-    LESS
-    LESS_INVOICDE
-    LESS_INVOICDE_PERC
-    AGENCY
-    AGENCY_INVOICDE
-    AGENCY_INVOICDE_PERC
-    SERVICE
-    SERVICE_PERC
-    SERVICE_INVOICDE_PERC
-    EXTRA_SERVICE
-    EXTRA_SERVICE_PERC
-    EXTRA_SERVICE_INVOICDE_PERC
-    RATES
-    RATES_PERC
-    RATES_INVOICDE_PERC
-    EXTRA_RATES
-    EXTRA_RATES_INVOICDE_PERC
-    VAT_AFTER_DISC_PERC
-    EXTRA_VAT
-    EXTRA_VAT_PRECENT
-    INVOICE_TOTAL
+    DISC_PERC = ModItemGrid_Const.FlexInv_CashDiscPer
+    DISC = ModItemGrid_Const.FlexInv_CashDiscAmt
+    LESS = ModItemGrid_Const.FlexInv_Manual_Ded1
+    LESS_INVOICDE = ModItemGrid_Const.FlexInv_Manual_Ded2
+    LESS_INVOICDE_PERC = ModItemGrid_Const.FlexInv_Manual_Ded3
+    AGENCY = ModItemGrid_Const.FlexInv_Manual_Add1
+    AGENCY_INVOICDE = ModItemGrid_Const.FlexInv_Manual_Add2
+    AGENCY_INVOICDE_PERC = ModItemGrid_Const.FlexInv_Manual_Add3
+    SERVICE = ModItemGrid_Const.FlexInv_ServiceCharge_Amt
+    SERVICE_PERC = ModItemGrid_Const.FlexInv_ServiceCharge
+    SERVICE_INVOICDE_PERC = ModItemGrid_Const.FlexInv_Addln_Disc1_Per
+    EXTRA_SERVICE = ModItemGrid_Const.FlexInv_ServiceTaxAmt
+    EXTRA_SERVICE_PERC = ModItemGrid_Const.FlexInv_ServiceTax
+    EXTRA_SERVICE_INVOICDE_PERC = ModItemGrid_Const.FlexInv_Addln_Disc2_Per
+    RATES = ModItemGrid_Const.FlexInv_RateDeducationAmt
+    RATES_PERC = ModItemGrid_Const.FlexInv_Addln_Disc3_Per
+    RATES_INVOICDE_PERC = ModItemGrid_Const.FlexInv_Tcs_Perc
+    EXTRA_RATES = ModItemGrid_Const.FlexInv_ShapechargeAmt
+    EXTRA_RATES_INVOICDE_PERC = ModItemGrid_Const.FlexInv_CashDisc2_Per
+    VAT_AFTER_DISC_PERC = ModItemGrid_Const.FlexInv_Cess_Per
+    EXTRA_VAT = ModItemGrid_Const.FlexInv_AddlCess_Amt
+    EXTRA_VAT_PRECENT = ModItemGrid_Const.FlexInv_AddlCess_Perc
+    INVOICE_TOTAL = ModItemGrid_Const.FlexInv_PayableAmt
 End Enum
 
 ''' <summary>Column indexes of the totals grid.</summary>

@@ -54,6 +54,8 @@ Partial Public Class Cls_Print
 
         ' Read after the printer is chosen, because the printable area depends on the printer.
         Dim Printable_Size As RectangleF = Purc_Doc.DefaultPageSettings.PrintableArea
+        ' Mono reports no printable area for a CUPS queue; the page bounds stand in for it.
+        If Printable_Size.IsEmpty Then Printable_Size = Purc_Doc.DefaultPageSettings.Bounds
 
         Cur_Photo = New Bitmap(Convert.ToInt32(System.Math.Floor(Printable_Size.Width)), Convert.ToInt32(System.Math.Floor(Printable_Size.Height)))
 

@@ -620,8 +620,8 @@ Public Class Cls_Tran_Batch
     ''' <summary>
     ''' Head_Code 0 posts through Insert_Batch_Header, which also sets the item's selling price. Any
     ''' other value posts through Update_Batch_Header, which changes stock only and spreads a combo
-    ''' over its parents. Neither path writes a batch header row. Returns an empty string on
-    ''' success, otherwise the error message.
+    ''' over its parents. Only the insert writes a batch header row (Mast_Item_Batch) and sets
+    ''' Head_Code to it. Returns an empty string on success, otherwise the error message.
     ''' </summary>
     Public Function Find_Batch_Summary_Code(ByVal Con_Tran As Relax_Dll.ClsConnection) As String
         Dim Msg As String = String.Empty
@@ -752,7 +752,8 @@ Public Class Cls_Tran_Batch
 
     ''' <summary>
     ''' Adds the signed current stock to the item and sets Item_Selling to Prop_Head_Selling, even
-    ''' when that is 0. Combo items are not spread over their parents here.
+    ''' when that is 0. Combo items are not spread over their parents here. Then writes the batch
+    ''' header row under the next 'Batch Sum' number and leaves that number in Prop_Head_Code.
     ''' </summary>
     Public Function Insert_Batch_Header(ByVal Con_Tran As Relax_Dll.ClsConnection) As String
 
@@ -765,6 +766,17 @@ Public Class Cls_Tran_Batch
             Sql_FullQuery += ", ts = getdate()"
             Sql_FullQuery += " where Item_Code = " & Prop_Head_Item_Code
             Con_Tran.Execute(Sql_FullQuery)
+
+            ' The purchase print and the item-wise purchase reports take MRP and selling price from
+            ' this row, through the batch detail's BatchDtl_Batch_Code.
+            Prop_Head_Code = Get_RefNum("Batch Sum", True)
+            Sql_FullQuery = "Insert into Mast_Item_Batch (Batch_Code, Batch_Mrp, Batch_Selling, Batch_Cust_Off)"
+            Sql_FullQuery += " values (" & Val(Prop_Head_Code)
+            Sql_FullQuery += ", " & Val(Prop_Head_Mrp)
+            Sql_FullQuery += ", " & Val(Prop_Head_Selling)
+            Sql_FullQuery += ", '" & Replace(Prop_Head_Cust_Off & "", "'", "''") & "')"
+            Con_Tran.Execute(Sql_FullQuery)
+            Set_RefNum("Batch Sum", Prop_Head_Code)
 
             Return String.Empty
 
@@ -789,6 +801,7 @@ Public Class Cls_Tran_Batch
                 ' The values must stay in the same order as the column list from GetSql_BatchDtl.
                 Sql_FullQuery += "( " & Val(Prop_Dtl_Code)
                 Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Code)
+                Sql_FullQuery += ", " & Val(Prop_Dtl_Batch_Code)
                 Sql_FullQuery += ", " & Val(Prop_Dtl_Recd_Qty)
                 Sql_FullQuery += ", " & Val(Prop_Dtl_Cur_Stock)
                 Sql_FullQuery += ", " & Val(Prop_Dtl_Tran_Type)
@@ -838,7 +851,7 @@ Public Class Cls_Tran_Batch
     Private Function GetSql_BatchDtl() As String
         Sql_InsertQuery = "Insert into Mast_Item_Batch_Dtl "
         Sql_InsertQuery += "("
-        Sql_InsertQuery += " BatchDtl_Code, BatchDtl_Item_Code"
+        Sql_InsertQuery += " BatchDtl_Code, BatchDtl_Item_Code, BatchDtl_Batch_Code"
         Sql_InsertQuery += ", BatchDtl_Recd_Qty, BatchDtl_Cur_Stock, BatchDtl_Tran_Type"
         Sql_InsertQuery += ", BatchDtl_Tran_Dt, BatchDtl_Tran_No, BatchDtl_Pur_Cost"
         Sql_InsertQuery += ", BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt"

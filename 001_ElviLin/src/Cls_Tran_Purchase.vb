@@ -970,6 +970,9 @@ Public Class Cls_Tran_Purchase
             Sql_FullQuery += ", " & Val(Prop_Dtl_Selling)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Mrp)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Formula_Id)
+            ' The item's batch before this purchase, which the print and the cost reports compare
+            ' with.
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Prev_Tran_Id)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Net_Amt)
             Sql_FullQuery += ", " & Val(Prop_Dtl_BasicAmt)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Disc_Perc)
@@ -1021,7 +1024,7 @@ Public Class Cls_Tran_Purchase
         Sql_InsertQuery += ", Purc_Billed_Qty, Purc_Recd_Qty, Purc_Free_Qty"
         Sql_InsertQuery += ", Purc_Conv_Code, Purc_Conv_Qty"
         Sql_InsertQuery += ", Purc_Cost, Purc_Taxable_Cost, Purc_Selling, Purc_Mrp"
-        Sql_InsertQuery += ", Purc_Formula_Id, Purc_Net_Amt"
+        Sql_InsertQuery += ", Purc_Formula_Id, Purc_Prev_BatchDtl_Code, Purc_Net_Amt"
         Sql_InsertQuery += ", Purc_Basic_Amt, Purc_Item_Disc_Perc, Purc_Item_Disc_Amt"
         Sql_InsertQuery += ", Purc_Item_Disc2_Perc, Purc_Item_Disc2_Amt"
         Sql_InsertQuery += ", Purc_Vat_Perc, Purc_Vat_Amt, Purc_Sgst_Amt, Purc_Cgst_Amt"

@@ -266,6 +266,7 @@ Partial Public Class FrmMain
         Get_Sales_Print_Config()
         Get_KOT_Print_Config()
         Get_Session_Print_Config()
+        Get_Purchase_Print_Config()
 
         ' Display BPS Name in
         ' Status Bar

@@ -444,6 +444,48 @@ Module ModConnect
     End Sub
 #End Region
 
+#Region "Reading Purchase_Print_Configuration From PurchasePrint.Ini"
+    ''It internally defines default values, reads .Ini file, assigns values to public variables and close .Ini file
+    Public Sub Get_Purchase_Print_Config()
+        Try
+            ' As for the session file: when PurchasePrint.Ini is missing, only the message is shown
+            ' and Purchase_Print_Ini is left unchanged.
+            If Not (System.IO.File.Exists(MyappPath & "\PurchasePrint.Ini")) Then
+                ShowMsg("", "Purchase Print", "Purchase Print configuration file missing", MsgBoxStyle.Critical)
+                Exit Sub
+            End If
+            ' The page layout (Cls_Print.Purchase_WinPrint_Job_01) draws the company name with the
+            ' CompName_ settings, so they get the sales bill's defaults.
+            With Purchase_Print_Ini
+                .Profile_Id = 1
+                .Dos_Mode = True
+                .RawPrint = False
+                .Top_Skip = 0
+                .Bottom_Skip = 7
+                .Auto_Cut = Chr(27) & "m"
+                .Margin_Top = 0
+                .Margin_left = 0
+                .Margin_Right = 0
+                .Image = ""
+                .Image_Top = 0
+                .Image_Height = 0
+                .Image_Left = 0
+                .Image_Width = 0
+                .CompTitle = ""
+                .CompName_Height = 24
+                .CompName_Width = 0
+                .CompName_Font_Name = "Times New Roman"
+                .CompName_Font_Size = 12
+                .CompName_Font_Bold = 1
+                Assign_Print_Config(Purchase_Print_Ini, MyappPath & "\PurchasePrint.Ini")
+            End With
+
+        Catch ex As Exception
+            ShowErrorMsg("ModConnect", "Get_Purchase_Print_Config", ex)
+        End Try
+    End Sub
+#End Region
+
 #Region "General Procedure which Assign values From Print Configuration INI file to Public Variables of Respective Print_Configuration Type "
     ''This Procedure is invisible to public
     ''This is an general Procedure which Assign values From Print Configuration INI file to Public Variables of Respective Print_Configuration Type 

@@ -24,6 +24,19 @@ Namespace Bp_Panel
             "TaxableCost", "ROI", "Profit", "Sal_Tax_Perc", "Tax_IE", "Formula_Id", "Item_Type", "Allow_Neg_Stock",
             "BatchSumId", "BatchNo", "Pkd_Date", "RefNo", "Mark_Deliv_Qty", "Cust_Offer_Name"}
 
+        ' Columns of the purchase grid (transaction type 16), read by the purchase screen, the total
+        ' and margin calculation (every item column a calc formula can name) and the work file: the
+        ' entry columns first, in the order they are shown.
+        Private Shared ReadOnly Purchase_Columns() As String = {
+            "Sno", "UD_Id", "Name", "Qty", "FreeQty", "Rate", "Amount", "Item_Discount_Perc_1", "Item_Discount_Amt_1",
+            "Tax_Perc", "Tax_Amt", "Net_Amt", "NetCost", "Mrp", "Selling", "ROI", "Profit",
+            "Code", "Return_Qty", "Rate_Discount", "Rate_Discount_Amt", "Item_Discount_Perc_2", "Item_Discount_Amt_2",
+            "Cash_Discount_Perc_1", "Cash_Discount_Amt_1", "Cash_Discount_Perc_2", "Cash_Discount_Amt_2",
+            "TaxSurCharge_Perc", "TaxSurCharge_Amt", "Add_Tax_Perc", "Add_Tax_Amt", "ServiceTax", "ServiceTaxAmt",
+            "ServiceCharge", "ServiceChargeAmt", "Freight", "Packing_Amt", "Excise_Duty_Perc", "Excise_Duty_Amt",
+            "Educ_Cess_Perc", "Educ_Cess_Amt", "Addl_Cess_Perc", "Addl_Cess_Amt", "Exchange_Disc_Amt", "TaxableCost",
+            "Sal_Tax_Perc", "Tax_IE", "Formula_Id", "Item_Type", "BatchSumId", "BatchDtlId", "PrvBatchDtlId"}
+
         Private Prop_Transaction_type As Integer
         ' The text last reported for each cell, so a value set again with the same text is not reported.
         Private Reported_Text As New Dictionary(Of DataGridViewCell, String)
@@ -41,11 +54,12 @@ Namespace Bp_Panel
                 Prop_Transaction_type = value
                 Rows.Clear()
                 Columns.Clear()
-                If value = 15 Then
-                    For Each Col_Name As String In Sales_Columns
-                        Columns.Add(New DataGridViewTextBoxColumn With {.Name = Col_Name, .HeaderText = Col_Name, .CellTemplate = New Text_Cell})
-                    Next
-                End If
+                Dim Col_Names() As String = {}
+                If value = 15 Then Col_Names = Sales_Columns
+                If value = 16 Then Col_Names = Purchase_Columns
+                For Each Col_Name As String In Col_Names
+                    Columns.Add(New DataGridViewTextBoxColumn With {.Name = Col_Name, .HeaderText = Col_Name, .CellTemplate = New Text_Cell})
+                Next
             End Set
         End Property
 
