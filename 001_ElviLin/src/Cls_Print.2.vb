@@ -94,11 +94,38 @@ Partial Public Class Cls_Print
 
         Purc_Doc.DefaultPageSettings.Landscape = True
 
-        AddHandler Purc_Doc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_01
+        ' Mono places the text of a printer page at the wrong scale (text positions taken as
+        ' points, lines as hundredths of an inch), so there each page is drawn on a bitmap first.
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            AddHandler Purc_Doc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_01
+        Else
+            AddHandler Purc_Doc.PrintPage, AddressOf Print_PrintPage_Purchase_Bitmap
+        End If
 
         Return Purc_Doc
 
     End Function
+
+    ''' <summary>
+    ''' Draws the page through Print_PrintPage_Purchase_WinPrint_Job_01 on a bitmap of the page
+    ''' within its margins, two pixels to the hundredth of an inch, and prints that bitmap.
+    ''' </summary>
+    Private Sub Print_PrintPage_Purchase_Bitmap(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+        Dim Page_Width As Integer = e.MarginBounds.Width
+        ' The page's height in landscape, as the page handler reads it.
+        Dim Page_Height As Integer = CType(sender, System.Drawing.Printing.PrintDocument).DefaultPageSettings.PaperSize.Width
+        Using Page As New Bitmap(Page_Width * 2, Page_Height * 2)
+            Page.SetResolution(100, 100)
+            Using G_Page As Graphics = Graphics.FromImage(Page)
+                G_Page.Clear(Color.White)
+                G_Page.ScaleTransform(2, 2)
+                Dim Page_Args As New System.Drawing.Printing.PrintPageEventArgs(G_Page, e.MarginBounds, e.PageBounds, e.PageSettings)
+                Print_PrintPage_Purchase_WinPrint_Job_01(sender, Page_Args)
+                e.HasMorePages = Page_Args.HasMorePages
+            End Using
+            e.Graphics.DrawImage(Page, New Rectangle(0, 0, Page_Width, Page_Height))
+        End Using
+    End Sub
 
 
 End Class
