@@ -1231,7 +1231,9 @@ Public Class Cls_Ticket
                 ' the values. Rows read here: 40 basic amount, 41 item discount, 43/44 bill
                 ' discount percent/amount, 54 tax amount, 57/58 service tax percent/amount, 77/78
                 ' service charge percent/amount, 90 round-off, 91 net, 98 counter, 109 total
-                ' quantity, 110 user, 111 session, 112 bill time.
+                ' quantity, 110 user, 111 session, 112 bill time. With no new-row line, row 112
+                ' is a real row and keeps the bill time.
+                .AllowUserToAddRows = False
                 .RowCount = 113
                 ' Insert_Ticket_Head reads the value column through Prop_BookTypeCode, so that
                 ' code must stay 1 while the grid has only two columns.
@@ -2376,9 +2378,9 @@ Public Class Cls_Ticket
                 End If
             End If
 
-            If Val(Top_lbl_OrdNo.Tag) <> 0 Then
+            If Val(Top_lbl_OrdNo.Tag) <> 0 And Prop_Is_EditBill = False Then
                 ' A missing ticket head means the ticket was already settled into a bill, so it
-                ' cannot be saved as a ticket again.
+                ' cannot be saved as a ticket again. A settled bill opened for editing has none.
                 If Val(Con.GetValue("Select Count(*) from Tran_Ticket_Head where Bill_No = " & Val(Top_lbl_OrdNo.Tag)) & "") = 0 Then
                     ShowMsg(Me.Name, "Bill Settled", "Bill settled for this ticket" & vbCrLf & "Please click exit and continue ...", MsgBoxStyle.Critical)
                     Return False
@@ -2684,7 +2686,7 @@ Public Class Cls_Ticket
 
                                 ' Runs before Insert_Ticket_Dtl because it writes TaxableCost back
                                 ' into the row, and the detail insert stores that value.
-                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Sales_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
+                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Ticket_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
                                 If str_res <> String.Empty Then
                                     Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", i)
                                     Throw New Exception(str_res)
@@ -2817,7 +2819,8 @@ Public Class Cls_Ticket
     End Function
 
     ''' <summary>
-    ''' Code is the sales number, RefCode the bill series number.
+    ''' Code is the ticket number the bill is kept under (an edit finds its stock by it), RefCode the
+    ''' bill series number.
     ''' </summary>
     Private Function Insert_Batch_Dtl(ByVal Batch_Tran As Cls_Tran_Batch, ByVal RowCount As Integer, ByVal Code As Long, ByVal RefCode As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal PlusMinus As Integer) As String
         Dim Sales_Void_Qty As Double
