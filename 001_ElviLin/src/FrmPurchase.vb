@@ -62,6 +62,9 @@ Partial Public Class FrmPurchase
         Try
             MyTheme.UserColourTheme = Def_MyColour
             MyTheme.SetThemes(Me, True, False)
+            ' Mono gives a maximized MDI child its maximized size only after Load; the layout in
+            ' DesignForm needs it now, as Windows gives it.
+            If Me.WindowState = FormWindowState.Maximized And Me.IsMdiChild Then Me.ClientSize = Me.Parent.ClientSize
             DesignForm()
             ClearAll()
         Catch ex As Exception
