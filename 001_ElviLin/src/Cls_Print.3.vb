@@ -78,11 +78,6 @@ Partial Public Class Cls_Print
 
         Row_Tab = 0
         PName = "Verdana"
-        ' Mono clips a string drawn in a rectangle on a printer page at the wrong scale, so only
-        ' text near the top of the page would appear; the rectangles here only place the text.
-        sf.FormatFlags = StringFormatFlags.NoClip
-        sfR.FormatFlags = StringFormatFlags.NoClip
-        sfC.FormatFlags = StringFormatFlags.NoClip
         sf.Alignment = StringAlignment.Near
         sf.LineAlignment = StringAlignment.Center
 
