@@ -2378,9 +2378,9 @@ Public Class Cls_Ticket
                 End If
             End If
 
-            If Val(Top_lbl_OrdNo.Tag) <> 0 Then
+            If Val(Top_lbl_OrdNo.Tag) <> 0 And Prop_Is_EditBill = False Then
                 ' A missing ticket head means the ticket was already settled into a bill, so it
-                ' cannot be saved as a ticket again.
+                ' cannot be saved as a ticket again. A settled bill opened for editing has none.
                 If Val(Con.GetValue("Select Count(*) from Tran_Ticket_Head where Bill_No = " & Val(Top_lbl_OrdNo.Tag)) & "") = 0 Then
                     ShowMsg(Me.Name, "Bill Settled", "Bill settled for this ticket" & vbCrLf & "Please click exit and continue ...", MsgBoxStyle.Critical)
                     Return False
@@ -2686,7 +2686,7 @@ Public Class Cls_Ticket
 
                                 ' Runs before Insert_Ticket_Dtl because it writes TaxableCost back
                                 ' into the row, and the detail insert stores that value.
-                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Sales_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
+                                str_res = Insert_Batch_Dtl(Batch_Tran, i, Ticket_No, CrNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, -1)
                                 If str_res <> String.Empty Then
                                     Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", i)
                                     Throw New Exception(str_res)
@@ -2819,7 +2819,8 @@ Public Class Cls_Ticket
     End Function
 
     ''' <summary>
-    ''' Code is the sales number, RefCode the bill series number.
+    ''' Code is the ticket number the bill is kept under (an edit finds its stock by it), RefCode the
+    ''' bill series number.
     ''' </summary>
     Private Function Insert_Batch_Dtl(ByVal Batch_Tran As Cls_Tran_Batch, ByVal RowCount As Integer, ByVal Code As Long, ByVal RefCode As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal PlusMinus As Integer) As String
         Dim Sales_Void_Qty As Double
@@ -2976,14 +2977,15 @@ Public Class Cls_Ticket
 
 #Region "Print and Lock"
     ''' <summary>
-    ''' Saves, marks printed and leaves the ticket.
+    ''' Saves, marks printed and leaves the ticket. Returns the saved ticket's number, 0 when the save
+    ''' failed.
     ''' </summary>
-    Public Sub Print_Bill()
+    Public Function Print_Bill() As Long
         Try
             ' The Tag is non-empty only while printing and is always cleared in Finally.
             Bot_Btn_Update.Tag = "."
             If UpdateData() <> "" Then
-                Exit Sub
+                Exit Function
             End If
 
             ' The printed flag is set after the save commits, using the bill number the save left
@@ -2992,6 +2994,7 @@ Public Class Cls_Ticket
             Con.Execute(Sql)
 
             Bot_Btn_Update.Tag = ""
+            Print_Bill = Val(Top_lbl_OrdNo.Tag)
 
             ' Forced exit after printing.
             RaiseEvent Ticket_Exit(True, False)
@@ -3001,7 +3004,7 @@ Public Class Cls_Ticket
         Finally
             Bot_Btn_Update.Tag = ""
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Makes a printed ticket editable again.
