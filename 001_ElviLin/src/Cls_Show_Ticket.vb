@@ -311,6 +311,13 @@ Inherits Panel
         TopOrder = ""
         Reduce_Width = 6
         Try
+            ' A new list starts with no ticket chosen, so a merge takes only the tickets chosen on it.
+            Bill_Nos = ""
+            With Bot_Btn_Merge
+                .BackColour1 = Color.FromArgb(205, 205, 205)
+                .BackColour2 = Color.FromArgb(155, 155, 155)
+                .Enabled = False
+            End With
             If Prop_Show_Ticket_Type = Show_Ticket_Type.Show_Bills _
             Or Prop_Show_Ticket_Type = Show_Ticket_Type.Show_Preview Then
                 Tbl_Name = "Tran_Sales_Head"

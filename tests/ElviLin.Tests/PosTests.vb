@@ -590,6 +590,18 @@ Public Class PosTests
                      ' The merged ticket is open on the screen.
                      Assert.Equal(3, Grid(Main).RowCount)
                      Assert.False(Picker.Visible)
+                     ' A second merge on the same screen takes only the tickets chosen then.
+                     Action(Main, 1510)
+                     Add_Item(Main, 0)
+                     Search(Main, "", Keys.F6)
+                     Open_Table(Main, 0)
+                     Assert.False(CType(Field(Picker, "Bot_Btn_Merge"), Cls_Button).Enabled)
+                     For Each Row As Control In Picker.Controls("Pan_Fill").Controls
+                         Click(Row.Controls("RShiftKey"))
+                     Next
+                     Click(Field(Picker, "Bot_Btn_Merge"))
+                     Assert.Equal(1, Saved().Count)
+                     Assert.Equal(4, Lines(Saved()(0)("Bill_No")).Count)
                  End Sub)
     End Sub
 
