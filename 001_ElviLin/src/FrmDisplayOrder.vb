@@ -215,6 +215,9 @@ Public Class FrmDisplayOrder
         Try
             DgvCategory.EndEdit()
             DgvItem.EndEdit()
+            ' The row being typed in stays a proposed edit until its list commits it.
+            BindingContext(Category_Dv).EndCurrentEdit()
+            BindingContext(Item_Dv).EndCurrentEdit()
             Con.Open()
             Con.BeginTransaction()
             For Each Row As DataRow In Con.Con_DataSet.Tables("DisplayOrder_Category").Rows
