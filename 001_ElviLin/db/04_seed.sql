@@ -63,16 +63,16 @@ insert into Mast_Screen (Screen_Code, Screen_Name) values
 
 -- Configuration (ModCommon.Get_Config_Value; a missing row reads as 0).
 insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_Value, Cfg_Group, Cfg_Group_Order, Cfg_Detail_Order, Cfg_Caption, Cfg_DataType, Cfg_Help, Cfg_LovString, Cfg_Min_Value, Cfg_Max_Value) values
- (0, 1, '0', 'General', 1, 1, 'Service charge %', 'Number', 'Service charge on dine-in bills, in percent', '', '0', '100'),
+ (0, 1, '0', 'General', 1, 1, 'Service charge %', 'Num', 'Service charge on dine-in bills, in percent', '', '0', '100'),
  (0, 2, 'Rs.', 'General', 1, 2, 'Currency symbol', 'Text', 'Shown before prices', '', '', ''),
- (0, 3, '2', 'General', 1, 3, 'Price decimals', 'Number', 'Decimals of prices', '', '0', '4'),
- (0, 4, '0', 'General', 1, 4, 'Delivery charge %', 'Number', 'Service charge on delivery bills, in percent', '', '0', '100'),
+ (0, 3, '2', 'General', 1, 3, 'Price decimals', 'Num', 'Decimals of prices', '', '0', '4'),
+ (0, 4, '0', 'General', 1, 4, 'Delivery charge %', 'Num', 'Service charge on delivery bills, in percent', '', '0', '100'),
  (15, 1, '0', 'Printing', 1, 1, 'Confirm before printing', 'Check', 'Ask before printing a bill', '', '', ''),
  (15, 2, '1', 'Printing', 1, 2, 'KOT print', 'Combo', 'When the kitchen order ticket prints', '', '', ''),
- (15, 3, '1', 'Screen', 2, 1, 'Category columns', 'Number', 'Columns of category buttons', '', '1', '10'),
- (15, 4, '8', 'Screen', 2, 2, 'Category rows', 'Number', 'Rows of category buttons', '', '1', '20'),
- (15, 5, '3', 'Screen', 2, 3, 'Product columns', 'Number', 'Columns of product buttons', '', '1', '10'),
- (15, 6, '5', 'Screen', 2, 4, 'Product rows', 'Number', 'Rows of product buttons', '', '1', '20'),
+ (15, 3, '1', 'Screen', 2, 1, 'Category columns', 'Num', 'Columns of category buttons', '', '1', '10'),
+ (15, 4, '8', 'Screen', 2, 2, 'Category rows', 'Num', 'Rows of category buttons', '', '1', '20'),
+ (15, 5, '3', 'Screen', 2, 3, 'Product columns', 'Num', 'Columns of product buttons', '', '1', '10'),
+ (15, 6, '5', 'Screen', 2, 4, 'Product rows', 'Num', 'Rows of product buttons', '', '1', '20'),
  (15, 7, '1', 'Ticket', 3, 1, 'Save tickets without payment (KOT)', 'Check', 'Tickets can be saved and paid later', '', '', ''),
  (15, 8, '0', 'Printing', 1, 3, 'Multiple kitchens', 'Check', 'Print each item''s KOT at its kitchen', '', '', ''),
  (15, 9, '0', 'Printing', 1, 4, 'Multiple tokens', 'Check', 'Print a token per item', '', '', ''),

@@ -16,7 +16,3 @@ and not exists (select 1 from Mast_Func_Key_Value where Fk_Screen_Code = Prg_Scr
 insert into Ref_Number (Ref_Type, Ref_Number)
 select t, 1 from (values ('User Master'), ('Role Master')) Types(t)
 where not exists (select 1 from Ref_Number where Ref_Type = t);
-
--- The configuration screen (FrmRoleRights.Dgv_CellValidating) checks the minimum and maximum of
--- rows whose data type is 'Num'.
-update Mast_Config set Cfg_DataType = 'Num' where Cfg_DataType = 'Number';
