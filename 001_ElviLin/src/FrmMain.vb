@@ -271,6 +271,7 @@ Partial Public Class FrmMain
         ' Display BPS Name in
         ' Status Bar
         Show_ELLERA_Name(Application.CompanyName)
+        Show_Server_Name("Server : " & Server_DataSource)
 
         Me.CreateItemTable()
         Me.CreateDenomTable()
@@ -533,6 +534,7 @@ Partial Public Class FrmMain
 
     Private Sub Obj_Table_BacktoMenu()
         MyFrmTable.Hide()
+        MyFrmMenu.WindowState = FormWindowState.Maximized
     End Sub
 
     ''' <summary>
@@ -724,6 +726,8 @@ Partial Public Class FrmMain
             ' Status Strip
             ' Appear at the bottom of the screen
             ''''''''
+            ' Under Mono the window is maximized only after Load; the panels take the maximized size.
+            If Me.WindowState = FormWindowState.Maximized Then Me.Size = Screen.FromControl(Me).Bounds.Size
             With StatusBar
                 ' The designer leaves StatusBar hidden and undocked; it is shown and docked here.
                 .Left = 2
@@ -733,9 +737,10 @@ Partial Public Class FrmMain
                 .AutoSize = False
                 .Visible = True
             End With
-            ' The shares sum to 100% less 15 px, on top of MdiStatus_BPS's fixed designer width.
-            ' With a 1000 px bar, Message gets 350 px and RecentlyUsed 185 px.
-            MdiStatus_Message.Width = StatusBar.ClientSize.Width * 0.35
+            ' The shares sum to 100% less 15 px; Message gives up MdiStatus_BPS's fixed designer width
+            ' and the 9 px Mono adds to RecentlyUsed for its arrow, so every panel fits. With a 1000 px
+            ' bar, Message gets 221 px and RecentlyUsed 185 px.
+            MdiStatus_Message.Width = StatusBar.ClientSize.Width * 0.35 - MdiStatus_BPS.Width - 9
             MdiStatus_Ctr.Width = StatusBar.ClientSize.Width * 0.05
             MdiStatus_ServerName.Width = StatusBar.ClientSize.Width * 0.15
             MdiStatus_ServerStatus.Width = StatusBar.ClientSize.Width * 0.045
