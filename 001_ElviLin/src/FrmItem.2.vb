@@ -258,8 +258,8 @@ Partial Public Class FrmItem
     End Function
 
     Private Function GetLovCaption() As String
-        ' The leading empty entry belongs to Item_Code. Named entries sit at positions 1, 2, 5, 9
-        ' and 19 to 22.
+        ' The leading empty entry belongs to Item_Code. Named entries sit at positions 1, 2, 5, 9,
+        ' 19, 20, 22 and 23.
         GetLovCaption = ""
         GetLovCaption += ",Item Code"
         GetLovCaption += ",Item Name"
@@ -281,9 +281,9 @@ Partial Public Class FrmItem
         GetLovCaption += ","
         GetLovCaption += ",Cost"
         GetLovCaption += ",Selling"
+        GetLovCaption += ","
         GetLovCaption += ",A/c Price"
         GetLovCaption += ",Parcel Price"
-        GetLovCaption += ","
         GetLovCaption += ","
         GetLovCaption += ","
         GetLovCaption += ","
@@ -318,9 +318,9 @@ Partial Public Class FrmItem
         GetLovWidth += ",0"
         GetLovWidth += ",0.1"
         GetLovWidth += ",0.1"
-        GetLovWidth += ",0.1"
-        GetLovWidth += ",0.1"
         GetLovWidth += ",0"
+        GetLovWidth += ",0.1"
+        GetLovWidth += ",0.1"
         GetLovWidth += ",0"
         GetLovWidth += ",0"
         GetLovWidth += ",0"

@@ -3,12 +3,12 @@
 ' program's designers and code set and this box acts on: Enter, Up and Down move to the next or
 ' previous control when EnterKey_/UpKey_/DownKey_Move_NextControl say so; Format filters typed
 ' characters (Numeric: digits; NEGATIVE_NUMERIC: digits and a leading minus; DECIMAL and
-' Amount_Format: digits, one point and at most DecimalPlace decimals; Alpha_Numeric and
-' Alpha_Numeric_Format: letters, digits and spaces; the others take anything), Allow_Minus lets a
-' number start with a minus, Allow_UpperCase types letters as capitals, MaimumValue (when above 0)
-' refuses a key that would make the number larger; WaterMark_Text is drawn in grey while the box is
-' empty and not focused; KeyPressed feeds one key press as if it were typed. The other properties
-' are only stored.
+' Amount_Format: digits, one point and at most DecimalPlace decimals; Alpha_Numeric: letters, digits
+' and spaces; Alpha_Numeric_Format: these and punctuation and symbols (@ . - _ , / ...); the others
+' take anything), Allow_Minus lets a number start with a minus, Allow_UpperCase types letters as
+' capitals, MaimumValue (when above 0) refuses a key that would make the number larger;
+' WaterMark_Text is drawn in grey while the box is empty and not focused; KeyPressed feeds one key
+' press as if it were typed. The other properties are only stored.
 Namespace Relax_Dll
 
     Public Class Bp_TextBox
@@ -146,7 +146,7 @@ Namespace Relax_Dll
                         e.Handled = Not (Minus_Ok And Allow_Minus)
                     End If
                 Case Bp_Text_Format.Alpha_Numeric, Bp_Text_Format.Alpha_Numeric_Format
-                    e.Handled = Not (Char.IsLetterOrDigit(C) Or C = " "c)
+                    e.Handled = Not (Char.IsLetterOrDigit(C) Or C = " "c Or (Format = Bp_Text_Format.Alpha_Numeric_Format And (Char.IsPunctuation(C) Or Char.IsSymbol(C))))
                     Is_Number = False
                 Case Else
                     Is_Number = False

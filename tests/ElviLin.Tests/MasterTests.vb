@@ -156,6 +156,16 @@ Public Class MasterTests
             Con.Execute("Delete from Mast_Item where Item_Code = -7102")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Item_Master_List_Shows_Each_Column_Under_Its_Caption()
+        With_Master(Of FrmItem)(2001,
+            Sub(F)
+                Assert.Empty(Press(F, 111))
+                Assert.Equal("Item_Id:Item Code,Item_Name:Item Name,Item_Alias:Item Alias,Item_Veg_Name:Food Type,Item_Cost:Cost,Item_Selling:Selling,Item_Ws_1:A/c Price,Item_Ws_2:Parcel Price",
+                             String.Join(",", F.Item_Lov.Mast_Lov.Columns.Cast(Of DataGridViewColumn)().Where(Function(C) C.Visible).Select(Function(C) C.Name & ":" & C.HeaderText)))
+            End Sub)
+    End Sub
 #End Region
 
 #Region "Customer master"
@@ -232,9 +242,12 @@ Public Class MasterTests
                     F.TxtDistContName.Text = "Ravi"
                     F.TxtDistMobile1.Text = "9000"
                     F.CmbState.Text = "Tamil Nadu"
+                    For Each Ch As Char In "sales@freshfarms.in"
+                        F.TxtDistEmail.KeyPressed = New KeyPressEventArgs(Ch)
+                    Next
                     Assert.Empty(Press(F, 62))
                     Dim Code As Long = Value("Select Dist_Code from Mast_Distributor where Dist_Name = '" & Name & "'")
-                    Assert.Equal("1/33", Value("Select concat(Dist_Purc_Type, '/', Dist_State) from Mast_Distributor where Dist_Code = " & Code))
+                    Assert.Equal("1/33/sales@freshfarms.in", Value("Select concat(Dist_Purc_Type, '/', Dist_State, '/', Dist_Email) from Mast_Distributor where Dist_Code = " & Code))
                     Assert.Matches("^LZ\d{4}$", CStr(Value("Select Dist_Id from Mast_Distributor where Dist_Code = " & Code)))
     
                     Find(F, 61, F.Dist_Lov, Name)
