@@ -12,6 +12,12 @@ Public Class FrmDisplayOrder
     Dim MyTheme As New Cls_ColorTheme
     Dim Category_Dv As DataView
     Dim Item_Dv As DataView
+    ''' <summary>
+    ''' Set when a wrong order has just been refused with a message. Mono leaves the list again as
+    ''' the main window takes the focus back from the message, which commits the cell once more;
+    ''' that pass refuses the order without a second message.
+    ''' </summary>
+    Dim Wrong_Order_Shown As Boolean
 #End Region
 
 #Region "Class Constructors"
@@ -206,8 +212,19 @@ Public Class FrmDisplayOrder
     End Sub
 
     Private Sub Dgv_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles DgvCategory.DataError, DgvItem.DataError
+        If Wrong_Order_Shown Then Wrong_Order_Shown = False : e.Cancel = True : Exit Sub
         Bp_Confirm("Order must be a whole number", "Display Order", MessageBoxIcon.Error)
+        Wrong_Order_Shown = True
         e.Cancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Mono's list keeps the keys typed into a cell being edited from the form's KeyPreview, so the
+    ''' cell's editor hands them to the form's key handler (F6 saves while still typing).
+    ''' </summary>
+    Private Sub Dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles DgvCategory.EditingControlShowing, DgvItem.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf FrmDisplayOrder_KeyDown
+        AddHandler e.Control.KeyDown, AddressOf FrmDisplayOrder_KeyDown
     End Sub
 
     ''' <summary>Writes the changed orders of both lists in one transaction.</summary>

@@ -23,6 +23,12 @@ Partial Public Class FrmRoleRights
     ''' Column keys of the configuration grid, used with Dgv.Item and Dgv.Columns.Item.
     ''' </summary>
     Private FlexCfg_Screen_Code, FlexCfg_KeyValue, FlexCfg_Data_Type, FlexCfg_MinValue, FlexCfg_MaxValue, FlexCfg_Value, FlexCfg_Help As Object
+    ''' <summary>
+    ''' Set when a wrong value has just been refused with a message. Mono leaves the grid again as
+    ''' the main window takes the focus back from the message, which validates the cell once more;
+    ''' that pass refuses the value without a second message.
+    ''' </summary>
+    Private Wrong_Value_Shown As Boolean
 #End Region
 
 #Region "Configuration_Validation_&_Update"
@@ -38,6 +44,7 @@ Partial Public Class FrmRoleRights
             Dim Dgv As Bp_Dgv = CType(Sender, Bp_Dgv)
 
             If Dgv.CurrentCell Is Nothing Then Exit Sub
+            If Wrong_Value_Shown Then Wrong_Value_Shown = False : e.Cancel = True : Exit Sub
 
             If Prop_Security_type = Role_Security_Type.Configuration Then
                 If Dgv.CurrentCell.ColumnIndex = Dgv.Columns.Item(FlexCfg_Value).Index Then
@@ -54,10 +61,12 @@ Partial Public Class FrmRoleRights
                                 ' Cancelling keeps the user in the cell until the value is within
                                 ' range. The empty DataError handler below stops the grid from
                                 ' showing its own message box as well.
+                                Wrong_Value_Shown = True
                                 e.Cancel = True
                                 Exit Sub
                             ElseIf Val(Dgv.Item(FlexCfg_MaxValue, Dgv.CurrentRow.Index).value) <> 0 And Val(Dgv.Item(FlexCfg_MaxValue, Dgv.CurrentRow.Index).value) < Val(e.FormattedValue) Then
                                 Bp_Confirm("<SIZE=10>Value cannot be exceeded <B>" & Val(Dgv.Item(FlexCfg_MaxValue, Dgv.CurrentRow.Index).value) & "</B></SIZE>", "Wrong Value", MessageBoxIcon.Exclamation)
+                                Wrong_Value_Shown = True
                                 e.Cancel = True
                                 Exit Sub
                             End If
@@ -115,6 +124,10 @@ Partial Public Class FrmRoleRights
                     End If
 
                 End If
+            ElseIf TypeOf Dgv.CurrentCell Is DataGridViewCheckBoxCell Then
+                ' Mono's grid never raises CurrentCellDirtyStateChanged, so the tick is committed
+                ' here, and Dgv_CellValueChanged saves it on the click.
+                Dgv.CommitEdit(DataGridViewDataErrorContexts.Commit)
             End If
 
             Dgv = Nothing

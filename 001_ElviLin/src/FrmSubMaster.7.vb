@@ -43,9 +43,16 @@ Partial Class FrmSubMaster
     '--- Form Key Down ---
     Private Sub FrmSubMaster_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
+            ' Escape first leaves the list for the entry fields, the lookup disabled again as
+            ' ClearAll leaves it; it closes the form only when the list does not have the focus.
             If e.KeyCode = Keys.Escape Then
                 e.Handled = True
-                ExitScreen()
+                If ActiveControl Is CatMajor_Lov Then
+                    CatMajor_Lov.Enabled = False
+                    If Prop_Master_Type = Screen_Type.Table Then TxtMajId.Focus() Else TxtMajName.Focus()
+                Else
+                    ExitScreen()
+                End If
                 Exit Sub
             End If
             ' F1 to F12 run the program on that key. Shift adds 1, Ctrl 2 and Alt 4 to pick the

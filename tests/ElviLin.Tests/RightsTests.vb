@@ -261,6 +261,22 @@ Public Class RightsTests
             End Sub)
     End Sub
 
+    ''' <summary>A tick clicked in the Show box is saved on the click, before the screen is left.</summary>
+    <Fact>
+    Public Sub Menu_Right_Ticked_Is_Saved_On_The_Click()
+        Dim Tag As String = Unique()
+        With_Role(-7208, Tag,
+            Sub()
+                With_Screen(Of FrmRoleRights)(1003,
+                    Sub(F)
+                        Pick(F, "CmbRole", "Role " & Tag)
+                        F.Bp_Menu.CurrentCell = F.Bp_Menu.Item("Allow", Row_Of(F.Bp_Menu, "Menu_Code", 1))
+                        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.Bp_Menu, {New DataGridViewCellEventArgs(F.Bp_Menu.CurrentCell.ColumnIndex, F.Bp_Menu.CurrentCell.RowIndex)})
+                        Assert.Equal("1/0/0=00", Rights(-7208))
+                    End Sub)
+            End Sub)
+    End Sub
+
     ''' <summary>
     ''' Update_Rights inserts the role's row on the first tick (Allow 1 when only the approval is
     ''' ticked) and updates that row afterwards; the menu gate then asks an active admin's password.
@@ -316,14 +332,19 @@ Public Class RightsTests
                     Assert.Equal("7", Get_Config_Value(-7205, 1))
                     Assert.Equal("1", Get_Config_Value(-7205, 2))
 
+                    ' Typed and entered: one message, and the user stays in the cell with the value, also
+                    ' when Mono leaves the grid as the main window takes the focus back from the message.
                     F.Bp_Menu.CurrentCell = F.Bp_Menu.Item("Value", Row_Of(F.Bp_Menu, "KeyValue", 1))
+                    F.Bp_Menu.BeginEdit(True)
+                    F.Bp_Menu.EditingControl.Text = "20"
                     Dim Refused As List(Of String) = Answer(
                         Sub()
-                            Dim Args = CType(Activator.CreateInstance(GetType(DataGridViewCellValidatingEventArgs), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Object() {F.Bp_Menu.CurrentCell.ColumnIndex, F.Bp_Menu.CurrentCell.RowIndex, "20"}, Nothing), DataGridViewCellValidatingEventArgs)
-                            GetType(DataGridView).GetMethod("OnCellValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.Bp_Menu, {Args})
-                            Assert.True(Args.Cancel)
+                            Assert.False(F.Bp_Menu.EndEdit())
+                            GetType(DataGridView).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.Bp_Menu, {EventArgs.Empty})
                         End Sub)
                     Assert.Equal({"Value cannot be exceeded 10"}, Refused)
+                    Assert.Equal("20", F.Bp_Menu.EditingControl.Text)
+                    Assert.Equal("7", Get_Config_Value(-7205, 1))
                 End Sub)
         Finally
             Con.Execute("Delete from Mast_Config where Cfg_Screen_Code = -7205")

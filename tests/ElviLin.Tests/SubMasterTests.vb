@@ -191,7 +191,9 @@ Public Class SubMasterTests
 
     ''' <summary>
     ''' Display order: the orders typed for a category and for its two items are saved by the Save
-    ''' key into Maj_Order and Item_Order, which FrmMain.CreateItemTable sorts the POS buttons by.
+    ''' key into Maj_Order and Item_Order, which FrmMain.CreateItemTable sorts the POS buttons by. An
+    ''' order that is no number is refused with one message and stays in its cell, also when Mono
+    ''' leaves the list as the main window takes the focus back from the message.
     ''' </summary>
     <Fact>
     Public Sub Display_Order_Saves_Category_And_Item_Orders()
@@ -207,6 +209,15 @@ Public Class SubMasterTests
                 Dim Frm As FrmDisplayOrder = Open_Menu(Of FrmDisplayOrder)(Main, 2011)
                 Dim Cat_Row As Integer = Frm.DgvCategory.Rows.Cast(Of DataGridViewRow).First(Function(R) CInt(R.Cells("Maj_Code").Value) = Maj).Index
                 Frm.DgvCategory.CurrentCell = Frm.DgvCategory.Item("Maj_Order", Cat_Row)
+                Frm.DgvCategory.BeginEdit(True)
+                Frm.DgvCategory.EditingControl.Text = "x"
+                Dim Refused As List(Of String) = Answering(Sub()
+                                                               Assert.False(Frm.DgvCategory.EndEdit())
+                                                               GetType(DataGridView).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.DgvCategory, {EventArgs.Empty})
+                                                           End Sub)
+                Assert.Contains("Order must be a whole number", Assert.Single(Refused))
+                Assert.Equal("x", Frm.DgvCategory.EditingControl.Text)
+                Frm.DgvCategory.CancelEdit()
                 Frm.DgvCategory.Item("Maj_Order", Cat_Row).Value = 1
                 Assert.Equal(2, Frm.DgvItem.RowCount)
                 Frm.DgvItem.Item("Item_Order", 1).Value = 1
