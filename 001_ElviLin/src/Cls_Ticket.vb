@@ -436,7 +436,8 @@ Public Class Cls_Ticket
         Top_Txt_Status.Tag = ""
 
         ' Goes through the setters so the totals grid cells are reset; each setter does nothing
-        ' while the item panel is disabled.
+        ' while the item panel is disabled, so a paid ticket's panel is enabled first.
+        Ticket_Enable = True
         Ticket_Dis_Amt = 0
         Ticket_Dis_Perc = 0
         Ticket_SrvTax_Perc = 0
@@ -446,7 +447,6 @@ Public Class Cls_Ticket
         Tender_Collected = ""
         Tender_Type = ""
         Ticket_Paym_Result = ""
-        Ticket_Enable = True
 
         ' Removes all order and item panels. The grid is then emptied so row indexes and panel
         ' names start again from 0.

@@ -473,6 +473,25 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub J48_The_Next_Ticket_Starts_Without_The_Paid_Bills_Discount()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea)
+                     Search(Main, "", Keys.F10)
+                     Tender_Key(Main, "10", "Btn_Dis_Perc")
+                     Tender_Key(Main, "", "Btn_Exact")
+                     Tender_Key(Main, "", "1")
+                     Tender_Key(Main, "", "Btn_Close")
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Paneer)
+                     ' 180.00 with GST 5 % added, and no discount.
+                     Dim Ticket As Cls_Ticket = Field(Sales(Main), "Panel_Ticket")
+                     Assert.Equal("0/189.00", Ticket.Ticket_Dis_Perc & "/" & CType(Field(Ticket, "Bot_Txt_Total"), Label).Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
     Public Sub A_Tender_Short_Of_The_Total_Is_Refused()
         With_Pos(Sub(Main)
                      Open_Table(Main)
