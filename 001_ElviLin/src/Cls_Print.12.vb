@@ -50,8 +50,8 @@ Partial Class Cls_Print
             Dv_Note = Get_Sales_Print_Note_Dv()
             Dv_Dtl_Note = Get_Sales_Print_Detail_Note_Dv()
 
-            ' Every save gives the lines it adds one new order number, so the highest number holds
-            ' the lines the kitchen has not seen yet.
+            ' Every save gives the lines it adds one new order number, and only a save that added
+            ' lines prints a KOT, so the highest number holds the lines the kitchen has not seen yet.
             Kot_Filter = "Bill_Ord_No = " & Val(Dv_Dtl.Table.Compute("max(Bill_Ord_No)", Dv_Dtl.RowFilter) & "")
 
             If Prop_Print_Multiple_Kitchen = True Then

@@ -89,6 +89,7 @@ Public Class Cls_Ticket
     Private Prop_Multiple_Location_Code As Integer = 1
     Private Prop_Bill_No As Long
     Private Prop_Ticket_No As Long
+    Private Prop_Ticket_Order_No As Long
     Private Prop_Bill_time As DateTime
     Private Prop_Ticket_Paym_Result As String
     Private Prop_Order_Type As Integer
@@ -383,6 +384,15 @@ Public Class Cls_Ticket
     Public ReadOnly Property Ticket_No() As Long
         Get
             Return Val(Prop_Ticket_No)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The order number the last save gave the lines it sent; 0 when it sent none.
+    ''' </summary>
+    Public ReadOnly Property Ticket_Order_No() As Long
+        Get
+            Return Prop_Ticket_Order_No
         End Get
     End Property
 #End Region
@@ -2719,6 +2729,7 @@ Public Class Cls_Ticket
 
                 'Update order number
                 If Ticket_Order_RefNo <> 0 Then Set_RefNum("TicketOrder Number", Ticket_Order_RefNo)
+                Prop_Ticket_Order_No = Ticket_Order_RefNo
 
                 ' Only a new ticket consumes ticket numbers. An existing ticket reuses the numbers
                 ' it already had.

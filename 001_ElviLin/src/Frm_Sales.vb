@@ -1159,9 +1159,9 @@ Partial Public Class Frm_Sales
         ' ticket being closed.
         Tender_Result = Panel_Ticket.Ticket_Paym_Result & ""
         BillNo = Panel_Ticket.Ticket_No
-        ' Without KOT, an unpaid ticket gets BillNo 0, so PrintBill returns without printing
-        ' anything.
-        If Val(Cfg_WithKOT) = 0 And Tender_Result = "" Then
+        ' Without KOT, or when the save sent the kitchen no new line, an unpaid ticket gets BillNo
+        ' 0, so PrintBill returns without printing anything.
+        If (Val(Cfg_WithKOT) = 0 Or Panel_Ticket.Ticket_Order_No = 0) And Tender_Result = "" Then
             BillNo = 0
         End If
         Panel_Ticket.New_Ticket()

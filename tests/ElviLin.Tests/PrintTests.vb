@@ -388,6 +388,24 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub J44_A_Save_That_Sends_No_New_Line_Prints_No_Kot()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea)
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "", Keys.F6)
+                     Assert.Matches("PT Soda +1", Take_Print("KotPrint.txt"))
+                     ' A line voided and the ticket saved again: no earlier order goes to the kitchen again.
+                     Open_Table(Main)
+                     Click(CType(Field(Sales(Main), "Panel_Ticket"), Control).Controls("Pan_Fill").Controls("Pan_Item_1"))
+                     Assert.True(Action(Main, 1514))
+                     Search(Main, "", Keys.F6)
+                     Assert.False(IO.File.Exists(MyappPath & "\KotPrint.txt"))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
     Public Sub J45_Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
         With_Pos(Sub(Main)
                      Open_Table(Main)
