@@ -1458,11 +1458,11 @@ Public Class Cls_Tender
 
     Private Sub Reset_Total()
         Try
-            ' This resets the displayed balance to the full total but leaves collected tender rows
-            ' as they are until the next CalcTotal.
+            ' The balance counts what is already collected, as CalcTotal shows it; the collected
+            ' tender rows stay as they are until the next CalcTotal.
             Txt_Total.Text = Format(Prop_Total_Amount, "#0.00")
-            Txt_Balance.Text = Format(Prop_Total_Amount, "#0.00")
-            Set_Balance_Colour(False)
+            Txt_Balance.Text = Format(Math.Abs(Prop_Total_Amount - Val(Txt_Collect.Text)), "#0.00")
+            Set_Balance_Colour(Val(Txt_Collect.Text) >= Prop_Total_Amount)
             Show_Split_Data()
         Catch ex As Exception
             Call ShowErrorMsg(Me.Name, "Reset_Total", ex)

@@ -588,6 +588,32 @@ Public Class PrintTests
                  End Sub)
         Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
     End Sub
+
+    <Fact>
+    Public Sub J59_Editing_A_Paid_Takeaway_Bill_Asks_Only_What_Is_Still_Due()
+        With_Pos(Sub(Main)
+                     Dim Board As Frm_Table = Field(Main, "MyFrmTable")
+                     Click(Field(Board, "Btn_TakeAway"))
+                     Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "189", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Dim No As Object = Value("Select max(Bill_No) from Tran_Sales_Dtl where Bill_Item_Code = " & Sale_Fixture.Paneer)
+                     Take_Print("BillPrint.txt")
+                     Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     Assert.True(Action(Main, 1526))
+                     Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
+                     Add(Main, Sale_Fixture.Tea)
+                     ' 210.00 now, of which the 189.00 in cash is collected.
+                     Assert.Equal("21.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
+                     Tender_Key(Main, "21", "4")
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal("1:189.00/189.00/0.00 4:21.00/0.00/0.00", Payments(No))
+                     Assert.Matches("Card +21.00", Take_Print("BillPrint.txt"))
+                     Sale_Fixture.Delete_Bill(No)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
 #End Region
 
 #Region "Rules: bill layouts, tender result, payment rows, GST, split bills"
