@@ -910,6 +910,32 @@ Public Class Cls_Tender
         End If
     End Sub
 
+    ''' <summary>
+    ''' Puts the payments saved for a settled bill (Tran_Paym_Dtl, by tender code) on their tender
+    ''' rows as collected, so the balance asks only for the rest and the payment result keeps them.
+    ''' </summary>
+    Public Sub Collect_Bill_Payments(ByVal Bill_No As Long)
+        Dim Row As Integer
+        Dim Paid As Double
+
+        Try
+            With DgvTender
+                For Row = 0 To .RowCount - 1
+                    If Val(.Item(2, Row).Value) = 0 Then Exit For
+                    Paid = Val(Con.GetValue("select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = " & Val(Bill_No) & " and Bill_Paym_TenderCode = " & Val(.Item(19, Row).Value)) & "")
+                    If Paid <> 0 Then
+                        .Item(17, Row).Value = Format(Paid, "#0.00")
+                        .Item(1, Row).Value = Format(Paid, "#0.00")
+                        .Item(14, Row).Value = Format(Paid, "#0.00")
+                    End If
+                Next
+            End With
+            CalcTotal(0)
+        Catch ex As Exception
+            Call ShowErrorMsg(Me.Name, "Collect_Bill_Payments", ex)
+        End Try
+    End Sub
+
     ''' <summary>This function use to load tender info in tender grid view</summary>
     Private Sub FillTenderDetail()
         Dim Brs As Long

@@ -1900,6 +1900,8 @@ Public Class Cls_Ticket
             Prop_SrvTax_Amt = Bot_Txt_SrvTax.Text
             Prop_SrvChrg_Amt = Bot_Txt_SrvChrg.Text
             RaiseEvent Ticket_Total(Bot_Txt_Balance.Text, Prop_Cash_Disc_Amt, Prop_Cash_Disc_Perc)
+            ' An edited bill's collected payments are shown again against the new total.
+            Tender_Collected = Tender_Collected
 
         Catch ex As Exception
             ShowErrorMsg(ex.Message, Me.Name & " - CalcTotal")

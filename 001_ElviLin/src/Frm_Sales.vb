@@ -262,8 +262,15 @@ Partial Public Class Frm_Sales
             ' Reprint Ticket
             PrintBill(Val(Bill_No), 0, True, False, False, False, True)
         ElseIf Panel_Show_Ticket.Ticket_Type = Cls_Show_Ticket.Show_Ticket_Type.Show_Bills Then
+            ' A cleared tender panel takes the bill's own payments as collected, so only the rest
+            ' is asked for. Collecting locks the ticket, as any collection does; the edited bill is
+            ' unlocked again so items can be added.
+            Me.Controls.Add(_Panel_Tender)
+            Panel_Tender.On_CreateControl()
             Panel_Ticket.Ticket_Is_EditBill = True
             Panel_Ticket.Bill_No = Val(Bill_No)
+            Panel_Tender.Collect_Bill_Payments(Val(Bill_No))
+            Panel_Ticket.Ticket_Enable = True
         Else
             Panel_Ticket.Bill_No = Val(Bill_No)
         End If
@@ -1191,12 +1198,13 @@ Partial Public Class Frm_Sales
                 PrintBill(BillNo, 0, False, False, False, False, False, True)
             End If
         End If
-        ' A paid dine-in ticket in no-KOT mode keeps the screen open for the next ticket. In every
-        ' other case Sales_Exit is raised.
-        If Prop_Order_Type = 1 And Tender_Result <> "" Then
+        ' A paid ticket leaves a cleared tender panel, so its payment is not collected again on the
+        ' next ticket. A paid dine-in ticket in no-KOT mode keeps the screen open for the next
+        ' ticket. In every other case Sales_Exit is raised.
+        If Tender_Result <> "" Then
             Me.Controls.Add(_Panel_Tender)
             Panel_Tender.On_CreateControl()
-            If Cfg_WithKOT = 0 Then
+            If Prop_Order_Type = 1 And Cfg_WithKOT = 0 Then
                 Exit Sub
             End If
         End If

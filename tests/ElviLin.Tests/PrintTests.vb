@@ -577,6 +577,8 @@ Public Class PrintTests
                      Assert.True(Action(Main, 1526))
                      Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
                      Add(Main, Sale_Fixture.Soda)
+                     ' 63.00 now, of which the 21.00 kept in cash is collected.
+                     Assert.Equal("42.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
                      Search(Main, "100", Keys.F8)
                      Search(Main, "", Keys.F6)
                      Assert.Equal(No, Bills("Tran_Sales_Head").Single())
@@ -601,6 +603,8 @@ Public Class PrintTests
                      Dim No As Object = Value("Select max(Bill_No) from Tran_Sales_Dtl where Bill_Item_Code = " & Sale_Fixture.Paneer)
                      Take_Print("BillPrint.txt")
                      Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     ' The next ticket starts with nothing collected.
+                     Assert.Equal("", CType(Field(Tender(Main), "Txt_Collect"), Label).Text)
                      Assert.True(Action(Main, 1526))
                      Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
                      Add(Main, Sale_Fixture.Tea)
