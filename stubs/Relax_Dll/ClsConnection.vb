@@ -146,6 +146,18 @@ Namespace Relax_Dll
                                  End Function)
         End Function
 
+        ''' <summary>GetValue with Values passed as the parameters @p0, @p1, ... of Sql.</summary>
+        Public Function GetValue(ByVal Sql As String, ByVal ParamArray Values() As Object) As Object
+            Return On_Connection(Function()
+                                     Dim Command As NpgsqlCommand = New_Command(Rewrite(Sql))
+                                     For i As Integer = 0 To Values.Length - 1
+                                         Command.Parameters.AddWithValue("p" & i, Values(i))
+                                     Next
+                                     Dim Value As Object = Command.ExecuteScalar()
+                                     Return If(IsDBNull(Value), Nothing, Value)
+                                 End Function)
+        End Function
+
         Public Function GetByte(ByVal Sql As String) As IO.MemoryStream
             Dim Value As Object = GetValue(Sql)
             If Value Is Nothing Then Return Nothing
