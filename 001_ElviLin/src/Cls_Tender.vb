@@ -910,6 +910,32 @@ Public Class Cls_Tender
         End If
     End Sub
 
+    ''' <summary>
+    ''' Puts the payments saved for a settled bill (Tran_Paym_Dtl, by tender code) on their tender
+    ''' rows as collected, so the balance asks only for the rest and the payment result keeps them.
+    ''' </summary>
+    Public Sub Collect_Bill_Payments(ByVal Bill_No As Long)
+        Dim Row As Integer
+        Dim Paid As Double
+
+        Try
+            With DgvTender
+                For Row = 0 To .RowCount - 1
+                    If Val(.Item(2, Row).Value) = 0 Then Exit For
+                    Paid = Val(Con.GetValue("select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @p0 and Bill_Paym_TenderCode = @p1", CLng(Bill_No), CLng(Val(.Item(19, Row).Value))) & "")
+                    If Paid <> 0 Then
+                        .Item(17, Row).Value = Format(Paid, "#0.00")
+                        .Item(1, Row).Value = Format(Paid, "#0.00")
+                        .Item(14, Row).Value = Format(Paid, "#0.00")
+                    End If
+                Next
+            End With
+            CalcTotal(0)
+        Catch ex As Exception
+            Call ShowErrorMsg(Me.Name, "Collect_Bill_Payments", ex)
+        End Try
+    End Sub
+
     ''' <summary>This function use to load tender info in tender grid view</summary>
     Private Sub FillTenderDetail()
         Dim Brs As Long
@@ -1458,11 +1484,11 @@ Public Class Cls_Tender
 
     Private Sub Reset_Total()
         Try
-            ' This resets the displayed balance to the full total but leaves collected tender rows
-            ' as they are until the next CalcTotal.
+            ' The balance counts what is already collected, as CalcTotal shows it; the collected
+            ' tender rows stay as they are until the next CalcTotal.
             Txt_Total.Text = Format(Prop_Total_Amount, "#0.00")
-            Txt_Balance.Text = Format(Prop_Total_Amount, "#0.00")
-            Set_Balance_Colour(False)
+            Txt_Balance.Text = Format(Math.Abs(Prop_Total_Amount - Val(Txt_Collect.Text)), "#0.00")
+            Set_Balance_Colour(Val(Txt_Collect.Text) >= Prop_Total_Amount)
             Show_Split_Data()
         Catch ex As Exception
             Call ShowErrorMsg(Me.Name, "Reset_Total", ex)

@@ -89,6 +89,7 @@ Public Class Cls_Ticket
     Private Prop_Multiple_Location_Code As Integer = 1
     Private Prop_Bill_No As Long
     Private Prop_Ticket_No As Long
+    Private Prop_Ticket_Order_No As Long
     Private Prop_Bill_time As DateTime
     Private Prop_Ticket_Paym_Result As String
     Private Prop_Order_Type As Integer
@@ -385,6 +386,15 @@ Public Class Cls_Ticket
             Return Val(Prop_Ticket_No)
         End Get
     End Property
+
+    ''' <summary>
+    ''' The order number the last save gave the lines it sent; 0 when it sent none.
+    ''' </summary>
+    Public ReadOnly Property Ticket_Order_No() As Long
+        Get
+            Return Prop_Ticket_Order_No
+        End Get
+    End Property
 #End Region
 
 #Region "Public Ticket Methods"
@@ -436,7 +446,8 @@ Public Class Cls_Ticket
         Top_Txt_Status.Tag = ""
 
         ' Goes through the setters so the totals grid cells are reset; each setter does nothing
-        ' while the item panel is disabled.
+        ' while the item panel is disabled, so a paid ticket's panel is enabled first.
+        Ticket_Enable = True
         Ticket_Dis_Amt = 0
         Ticket_Dis_Perc = 0
         Ticket_SrvTax_Perc = 0
@@ -446,7 +457,6 @@ Public Class Cls_Ticket
         Tender_Collected = ""
         Tender_Type = ""
         Ticket_Paym_Result = ""
-        Ticket_Enable = True
 
         ' Removes all order and item panels. The grid is then emptied so row indexes and panel
         ' names start again from 0.
@@ -1890,6 +1900,8 @@ Public Class Cls_Ticket
             Prop_SrvTax_Amt = Bot_Txt_SrvTax.Text
             Prop_SrvChrg_Amt = Bot_Txt_SrvChrg.Text
             RaiseEvent Ticket_Total(Bot_Txt_Balance.Text, Prop_Cash_Disc_Amt, Prop_Cash_Disc_Perc)
+            ' An edited bill's collected payments are shown again against the new total.
+            Tender_Collected = Tender_Collected
 
         Catch ex As Exception
             ShowErrorMsg(ex.Message, Me.Name & " - CalcTotal")
@@ -2719,6 +2731,7 @@ Public Class Cls_Ticket
 
                 'Update order number
                 If Ticket_Order_RefNo <> 0 Then Set_RefNum("TicketOrder Number", Ticket_Order_RefNo)
+                Prop_Ticket_Order_No = Ticket_Order_RefNo
 
                 ' Only a new ticket consumes ticket numbers. An existing ticket reuses the numbers
                 ' it already had.

@@ -388,6 +388,24 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub J44_A_Save_That_Sends_No_New_Line_Prints_No_Kot()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea)
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "", Keys.F6)
+                     Assert.Matches("PT Soda +1", Take_Print("KotPrint.txt"))
+                     ' A line voided and the ticket saved again: no earlier order goes to the kitchen again.
+                     Open_Table(Main)
+                     Click(CType(Field(Sales(Main), "Panel_Ticket"), Control).Controls("Pan_Fill").Controls("Pan_Item_1"))
+                     Assert.True(Action(Main, 1514))
+                     Search(Main, "", Keys.F6)
+                     Assert.False(IO.File.Exists(MyappPath & "\KotPrint.txt"))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
     Public Sub J45_Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
         With_Pos(Sub(Main)
                      Open_Table(Main)
@@ -473,6 +491,25 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub J48_The_Next_Ticket_Starts_Without_The_Paid_Bills_Discount()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea)
+                     Search(Main, "", Keys.F10)
+                     Tender_Key(Main, "10", "Btn_Dis_Perc")
+                     Tender_Key(Main, "", "Btn_Exact")
+                     Tender_Key(Main, "", "1")
+                     Tender_Key(Main, "", "Btn_Close")
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Paneer)
+                     ' 180.00 with GST 5 % added, and no discount.
+                     Dim Ticket As Cls_Ticket = Field(Sales(Main), "Panel_Ticket")
+                     Assert.Equal("0/189.00", Ticket.Ticket_Dis_Perc & "/" & CType(Field(Ticket, "Bot_Txt_Total"), Label).Text)
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
     Public Sub A_Tender_Short_Of_The_Total_Is_Refused()
         With_Pos(Sub(Main)
                      Open_Table(Main)
@@ -540,6 +577,8 @@ Public Class PrintTests
                      Assert.True(Action(Main, 1526))
                      Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
                      Add(Main, Sale_Fixture.Soda)
+                     ' 63.00 now, of which the 21.00 kept in cash is collected.
+                     Assert.Equal("42.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
                      Search(Main, "100", Keys.F8)
                      Search(Main, "", Keys.F6)
                      Assert.Equal(No, Bills("Tran_Sales_Head").Single())
@@ -548,6 +587,34 @@ Public Class PrintTests
                      Assert.Equal(Tea_Stock, Stock(Sale_Fixture.Tea))
                      Assert.Equal(Soda_Stock - 1, Stock(Sale_Fixture.Soda))
                      Assert.Equal(2L, CLng(Value("Select count(*) from Tran_Stock_Ledger where StkLed_Tran_No = " & No)))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub J59_Editing_A_Paid_Takeaway_Bill_Asks_Only_What_Is_Still_Due()
+        With_Pos(Sub(Main)
+                     Dim Board As Frm_Table = Field(Main, "MyFrmTable")
+                     Click(Field(Board, "Btn_TakeAway"))
+                     Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     Add(Main, Sale_Fixture.Paneer)
+                     Search(Main, "189", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Dim No As Object = Value("Select max(Bill_No) from Tran_Sales_Dtl where Bill_Item_Code = " & Sale_Fixture.Paneer)
+                     Take_Print("BillPrint.txt")
+                     Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     ' The next ticket starts with nothing collected.
+                     Assert.Equal("", CType(Field(Tender(Main), "Txt_Collect"), Label).Text)
+                     Assert.True(Action(Main, 1526))
+                     Click(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).First(Function(C) CLng(C.Tag) = CLng(No)))
+                     Add(Main, Sale_Fixture.Tea)
+                     ' 210.00 now, of which the 189.00 in cash is collected.
+                     Assert.Equal("21.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
+                     Tender_Key(Main, "21", "4")
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal("1:189.00/189.00/0.00 4:21.00/0.00/0.00", Payments(No))
+                     Assert.Matches("Card +21.00", Take_Print("BillPrint.txt"))
+                     Sale_Fixture.Delete_Bill(No)
                  End Sub)
         Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
     End Sub
