@@ -269,12 +269,21 @@ Partial Public Class Frm_Sales
             Panel_Tender.On_CreateControl()
             Panel_Ticket.Ticket_Is_EditBill = True
             Panel_Ticket.Bill_No = Val(Bill_No)
-            Panel_Tender.Collect_Bill_Payments(Val(Bill_No))
-            Panel_Ticket.Ticket_Enable = True
+            Collect_EditBill_Payments()
         Else
             Panel_Ticket.Bill_No = Val(Bill_No)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' An edited bill's own payments are put on a tender panel that was just built (opened for
+    ''' editing, F10 Settle, or back from it), and the ticket stays open for items.
+    ''' </summary>
+    Private Sub Collect_EditBill_Payments()
+        If Not Panel_Ticket.Ticket_Is_EditBill Then Exit Sub
+        Panel_Tender.Collect_Bill_Payments(Panel_Ticket.Bill_No)
+        Panel_Ticket.Ticket_Enable = True
     End Sub
 
     ''' <summary>
@@ -1076,6 +1085,7 @@ Partial Public Class Frm_Sales
                 End If
                 Panel_Tender.Tender_Split_Count = Val(Panel_Ticket.Split_Count)
                 Panel_Tender.Tender_Total_Amount = Val(Panel_Ticket.Ticket_Net_Amount)
+                Collect_EditBill_Payments()
             End If
         Catch ex As Exception
             ShowErrorMsg(ex.Message, Me.Name & " - Obj_Tender_Exit")
@@ -1156,6 +1166,7 @@ Partial Public Class Frm_Sales
         End If
         Panel_Tender.Tender_Split_Count = Val(Panel_Ticket.Split_Count)
         Panel_Tender.Tender_Total_Amount = Val(Panel_Ticket.Ticket_Net_Amount)
+        Collect_EditBill_Payments()
         Panel_Tender.BringToFront()
     End Sub
 

@@ -610,8 +610,11 @@ Public Class PrintTests
                      Add(Main, Sale_Fixture.Tea)
                      ' 210.00 now, of which the 189.00 in cash is collected.
                      Assert.Equal("21.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
+                     ' F10 Settle builds the full panel anew, with the bill's payment on it too.
+                     Search(Main, "", Keys.F10)
+                     Assert.Equal("21.00", CType(Field(Tender(Main), "Txt_Balance"), Label).Text)
                      Tender_Key(Main, "21", "4")
-                     Search(Main, "", Keys.F6)
+                     Tender_Key(Main, "", "Btn_Close")
                      Assert.Equal("1:189.00/189.00/0.00 4:21.00/0.00/0.00", Payments(No))
                      Assert.Matches("Card +21.00", Take_Print("BillPrint.txt"))
                      Sale_Fixture.Delete_Bill(No)
