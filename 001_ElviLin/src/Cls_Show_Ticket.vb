@@ -323,7 +323,7 @@ Inherits Panel
                 Tbl_Name = "Tran_Sales_Head"
                 Show_Bills = "Tran_Sales_Dtl"
                 Sql_Join = " inner join ("
-                Sql_Join &= " Select Bill_Paym_Tran_No from tran_paym_dtl with (nolock)"
+                Sql_Join &= " Select distinct Bill_Paym_Tran_No from tran_paym_dtl with (nolock)"
                 Sql_Join &= " inner join Tran_Session_Head with (nolock) on sess_code = bill_paym_sess_code and year(Sess_Closing_Time) = 1900"
                 Sql_Join &= " where Bill_Paym_Tran_Type = 15"
                 Sql_Join &= " ) s on Bill_Paym_Tran_No = Bill_No"

@@ -617,6 +617,10 @@ Public Class PrintTests
                      Tender_Key(Main, "", "Btn_Close")
                      Assert.Equal("1:189.00/189.00/0.00 4:21.00/0.00/0.00", Payments(No))
                      Assert.Matches("Card +21.00", Take_Print("BillPrint.txt"))
+                     ' Paid by two tenders, the bill is listed once.
+                     Click(Button(Field(Board, "Panel_Function_TakeAway"), "1510"))
+                     Assert.True(Action(Main, 1526))
+                     Assert.Single(CType(Field(Sales(Main), "Panel_Show_Ticket"), Control).Controls.Find("Pan_Hold", True).Where(Function(C) CLng(C.Tag) = CLng(No)))
                      Sale_Fixture.Delete_Bill(No)
                  End Sub)
         Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
