@@ -136,25 +136,18 @@ Namespace Relax_Dll
             Return On_Connection(Function() New_Command(Rewrite(Sql)).ExecuteNonQuery())
         End Function
 
-        ''' <summary>First column of the first row; Nothing when no row comes back or it is NULL.</summary>
-        Public Function GetValue(ByVal Sql As String) As Object
-            Return On_Connection(Function()
-                                     Using Reader = New_Command(Rewrite(Sql)).ExecuteReader()
-                                         If Reader.Read() AndAlso Not Reader.IsDBNull(0) Then Return Reader.GetValue(0)
-                                     End Using
-                                     Return Nothing
-                                 End Function)
-        End Function
-
-        ''' <summary>GetValue with Values passed as the parameters @p0, @p1, ... of Sql.</summary>
+        ''' <summary>First column of the first row; Nothing when no row comes back or it is NULL. Values, when
+        ''' given, are passed as the parameters @p0, @p1, ... of Sql.</summary>
         Public Function GetValue(ByVal Sql As String, ByVal ParamArray Values() As Object) As Object
             Return On_Connection(Function()
                                      Dim Command As NpgsqlCommand = New_Command(Rewrite(Sql))
                                      For i As Integer = 0 To Values.Length - 1
                                          Command.Parameters.AddWithValue("p" & i, Values(i))
                                      Next
-                                     Dim Value As Object = Command.ExecuteScalar()
-                                     Return If(IsDBNull(Value), Nothing, Value)
+                                     Using Reader = Command.ExecuteReader()
+                                         If Reader.Read() AndAlso Not Reader.IsDBNull(0) Then Return Reader.GetValue(0)
+                                     End Using
+                                     Return Nothing
                                  End Function)
         End Function
 
