@@ -148,17 +148,18 @@ Public Class Cls_BtnPanel
 #Region "Load Page"
 
             With Flp_Page
-                .Controls.Clear()
-                ' The page bar is hidden only when the page count is switched off, all rows fit on
-                ' one page and the bar is still visible. Nothing in this class sets it visible
-                ' again.
+                Clear_Dispose(.Controls)
+                ' The page bar is hidden only when the page count is switched off and all rows fit
+                ' on one page. Otherwise it is shown again at its full height.
                 If Prop_Show_PageCount = False And Prop_DView.Count <=
-                    (Prop_Rows_Count * Prop_Columns_Count) And _
-                    .Visible = True Then
+                    (Prop_Rows_Count * Prop_Columns_Count) Then
                     .Visible = False
                     ' A 3-pixel strip remains where the page bar was, and the item area takes the
                     ' rest.
                     .Height = 3
+                Else
+                    .Visible = True
+                    .Height = Button_Height + 4
                 End If
             End With
 
@@ -167,7 +168,7 @@ Public Class Cls_BtnPanel
 #Region "Load Item"
 
             With Flp_Item
-                .Controls.Clear()
+                Clear_Dispose(.Controls)
                 ' This must follow the page bar step, because the bar's height may just have
                 ' changed to 3.
                 .Height = Me.ClientSize.Height - Flp_Page.Height
@@ -223,8 +224,8 @@ Public Class Cls_BtnPanel
             Prop_Page_Count = ModKeyPress.Get_Int_From_Double(Prop_Tmp_Dv.Count / (Prop_Rows_Count * Prop_Columns_Count), True)
 
             ' This is the start X for the page buttons. Example: width 600 and 3 pages gives (600
-            ' - (120 + 8)) / 2 = 236. Assigning the Double to an Integer rounds it.
-            Middle_X = (Flp_Page.ClientSize.Width - ((Button_Height * Prop_Page_Count) + (2 * (Prop_Page_Count + 1)))) / 2
+            ' - (120 + 20)) / 2 = 230. Assigning the Double to an Integer rounds it.
+            Middle_X = (Flp_Page.ClientSize.Width - ((Button_Height * Prop_Page_Count) + (Buttons_Height * (Prop_Page_Count - 1)))) / 2
 
             'Fill Page button
             For Page_Count = 1 To Prop_Page_Count
@@ -338,7 +339,7 @@ Public Class Cls_BtnPanel
             Start_Loop = (Middle_Button * (_CurPage - 1))
             End_Loop = Start_Loop + (Middle_Button - 1)
 
-            Flp_Item.Controls.Clear()
+            Clear_Dispose(Flp_Item.Controls)
             For current_button = Start_Loop To End_Loop
 
                 Btn_Cls = New Cls_Button
@@ -517,5 +518,14 @@ Public Class Cls_BtnPanel
         Catch exp As Exception
             ShowErrorMsg(exp.Message, "Panel-Fill_Buttons")
         End Try
+    End Sub
+
+    Private Sub Clear_Dispose(ByVal Ctls As Control.ControlCollection)
+        Dim Old(Ctls.Count - 1) As Control
+        Ctls.CopyTo(Old, 0)
+        Ctls.Clear()
+        For Each Ctl As Control In Old
+            Ctl.Dispose()
+        Next
     End Sub
 End Class
