@@ -386,7 +386,7 @@ Public Class Cls_Button
                     ' For example, a 100 px Product button with Item_Height 30 and a 25 px price
                     ' label leaves 45 px for the image. This reads Lbl_Selling, which exists only
                     ' for the types On_CreateControl adds it for.
-                    .Height = Me.ClientSize.Height - (Lbl_Item.Height + Lbl_Selling.Height)
+                    If Not Lbl_Selling Is Nothing Then .Height = Me.ClientSize.Height - (Lbl_Item.Height + Lbl_Selling.Height)
                     If Prop_ImageFile = "" Then
                         ' With no image the caption is centred over the whole button.
                         Prop_Item_Position = Enum_Item_Position.Middle
@@ -491,7 +491,9 @@ Public Class Cls_Button
             Dim Letter_Size As SizeF = G.MeasureString("A", Obj.Font)
             While (True)
                 x = x + 0.5
-                Dim Item_Len As SizeF = G.MeasureString(Obj.Text, New Font(Obj.Font.Name, x, Obj.Font.Style))
+                Dim Item_Font As New Font(Obj.Font.Name, x, Obj.Font.Style)
+                Dim Item_Len As SizeF = G.MeasureString(Obj.Text, Item_Font)
+                Item_Font.Dispose()
                 ' Fact_1 is how many lines of the measured height fit in the label.
                 Dim Fact_1 As Single = Obj.Height / Item_Len.Height
                 Dim Fact_2 As Single = Obj.Width / Item_Len.Width
@@ -506,6 +508,7 @@ Public Class Cls_Button
                     Obj.Font = New Font(Obj.Font.FontFamily, x, Obj.Font.Style)
                 End If
             End While
+            G.Dispose() : MyNewImage.Dispose()
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(ex.Message, "Button-ManageFontSize")
         End Try
@@ -524,10 +527,10 @@ Public Class Cls_Button
             If Val(Prop_Item_Code) = -99 Or Me.Name.ToUpper = "<<Empty>>".ToUpper Then Exit Sub
 
             ' Change(-1, -1) stops the timer while the button is held, so a tick can't recolour it
-            ' mid-press. Precondition: ThreadTimer was created in _Lbl_Time.
-            If Prop_Button_Type = Enum_ButtonType.Table Or _
+            ' mid-press. Skipped when no ThreadTimer was created in _Lbl_Time.
+            If (Prop_Button_Type = Enum_ButtonType.Table Or _
                     Prop_Button_Type = Enum_ButtonType.Delivery_Order Or _
-                        Prop_Button_Type = Enum_ButtonType.Takeaway_Order Then ThreadTimer.Change(-1, -1)
+                        Prop_Button_Type = Enum_ButtonType.Takeaway_Order) AndAlso Not ThreadTimer Is Nothing Then ThreadTimer.Change(-1, -1)
             Dim Border As Int32, First_Colour As Color, Sec_Colour As Color
             Dim scaleBtn As Boolean = Nothing
             If Prop_IsOnOff Then
@@ -539,9 +542,9 @@ Public Class Cls_Button
                 If Me.BorderStyle = BorderStyle.FixedSingle Then
                     ' FixedSingle marks the pressed look. The two back colours are swapped while
                     ' pressed and put back on release.
-                    Border = BorderStyle.None : First_Colour = BackColour_2 : Sec_Colour = BackColour_1 : scaleBtn = True
+                    Border = BorderStyle.None : First_Colour = If(Prop_IsGradient, BackColour_2, BackColour_1) : Sec_Colour = BackColour_1 : scaleBtn = True
                 Else
-                    Border = BorderStyle.FixedSingle : First_Colour = BackColour_1 : Sec_Colour = BackColour_2 : scaleBtn = False
+                    Border = BorderStyle.FixedSingle : First_Colour = BackColour_1 : Sec_Colour = If(Prop_IsGradient, BackColour_2, BackColour_1) : scaleBtn = False
                 End If
                 With Me
                     .BorderStyle = Border : .BackColour1 = Sec_Colour : .BackColour2 = First_Colour
@@ -582,9 +585,9 @@ Public Class Cls_Button
             If Val(Prop_Item_Code) = -99 Or Me.Name.ToUpper = "<<Empty>>".ToUpper Then Exit Sub
             ' Restarts ticking at once. From here on the period is 1000 ms rather than the 5000 ms
             ' set at creation.
-            If Prop_Button_Type = Enum_ButtonType.Table Or _
+            If (Prop_Button_Type = Enum_ButtonType.Table Or _
                     Prop_Button_Type = Enum_ButtonType.Delivery_Order Or _
-                        Prop_Button_Type = Enum_ButtonType.Takeaway_Order Then ThreadTimer.Change(0, 1000)
+                        Prop_Button_Type = Enum_ButtonType.Takeaway_Order) AndAlso Not ThreadTimer Is Nothing Then ThreadTimer.Change(0, 1000)
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(ex.Message, "Button-Obj_MouseUp")
         End Try
@@ -622,6 +625,7 @@ Public Class Cls_Button
         End If
         _Trigger_Event = True
         Obj_MouseDown(Me, New System.Windows.Forms.MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        If Block_KeyDown = False AndAlso Not ThreadTimer Is Nothing Then ThreadTimer.Change(0, 1000)
         _Trigger_Event = False
     End Sub
     ''' <summary>
