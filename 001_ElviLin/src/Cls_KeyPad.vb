@@ -147,6 +147,13 @@ Public Class Cls_KeyPad
         AddHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
         AddHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
     End Sub
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            RemoveHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
+            RemoveHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
 #End Region
 #Region " OnCreateControl "
     ''' <summary>
@@ -226,7 +233,7 @@ Public Class Cls_KeyPad
             Me.Controls.Add(Me._Button(Keys.P, "p", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.OemOpenBrackets, "[", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.OemCloseBrackets, "]", _Height, _width)) : Btn_Key.On_CreateControl()
-            Me.Controls.Add(Me._Button(Keys.OemBackslash, "\", _Height, _width)) : Btn_Key.On_CreateControl()
+            Me.Controls.Add(Me._Button(Keys.OemPipe, "\", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.Delete, "Delete", _Height, CInt(_width * 0.8))) : Btn_Key.On_CreateControl()
 
             Me.Controls.Add(Me._Button(Keys.Capital, "CapsLock", _Height, CInt(_width * 1.8))) : Btn_Key.On_CreateControl()
@@ -253,7 +260,7 @@ Public Class Cls_KeyPad
             Me.Controls.Add(Me._Button(Keys.N, "n", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.M, "m", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.Oemcomma, ",", _Height, _width)) : Btn_Key.On_CreateControl()
-            Me.Controls.Add(Me._Button(Keys.Decimal, ".", _Height, _width)) : Btn_Key.On_CreateControl()
+            Me.Controls.Add(Me._Button(Keys.OemPeriod, ".", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.OemQuestion, "/", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.RShiftKey, "Shift", _Height, CInt(_width * 2.5 + _MarginSpace * 3))) : Btn_Key.On_CreateControl()
             Me.Controls.Add(Me._Button(Keys.LControlKey, "Ctrl", _Height, CInt(_width * 2.5))) : Btn_Key.On_CreateControl()
@@ -350,14 +357,18 @@ Public Class Cls_KeyPad
                 RaiseEvent Keypad_Text(sender.name, " ")
             ElseIf sender.name = Keys.Delete.ToString Then
                 RaiseEvent Keypad_Text(sender.name, "")
-            ElseIf _IsLShiftKeyboardOn = False And _IsRShiftKeyboardOn = False And (_IsLShiftOn Or _IsRShiftOn) Then
-                RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.ToUpper)
+            ElseIf _IsLShiftKeyboardOn = False And _IsRShiftKeyboardOn = False And _IsCapsOn Then
+                RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.Replace("&&", "&").ToUpper)
             Else
-                RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.ToLower)
+                RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.Replace("&&", "&").ToLower)
             End If
             AddHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
             AddHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
         Catch ex As Exception
+            RemoveHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
+            RemoveHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
+            AddHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
+            AddHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
             ShowErrorMsg(ex.Message, Me.Name & " - Obj_Button_Selected")
         End Try
     End Sub
@@ -497,13 +508,13 @@ Public Class Cls_KeyPad
                 CType(Me.Controls(Keys.Oemplus.ToString), Cls_Button).Label_Text = "+"
                 CType(Me.Controls(Keys.OemOpenBrackets.ToString), Cls_Button).Label_Text = "{"
                 CType(Me.Controls(Keys.OemCloseBrackets.ToString), Cls_Button).Label_Text = "}"
-                CType(Me.Controls(Keys.OemBackslash.ToString), Cls_Button).Label_Text = "|"
+                CType(Me.Controls(Keys.OemPipe.ToString), Cls_Button).Label_Text = "|"
                 CType(Me.Controls(Keys.OemSemicolon.ToString), Cls_Button).Label_Text = ":"
                 CType(Me.Controls(Keys.OemQuotes.ToString), Cls_Button).Label_Text = Chr(34)
                 CType(Me.Controls(Keys.Oemcomma.ToString), Cls_Button).Label_Text = "<"
-                ' The "." key is created as Keys.Decimal on the Alpha pad too, so it is looked up
+                ' The "." key is created as Keys.OemPeriod on the Alpha pad, so it is looked up
                 ' under that name.
-                CType(Me.Controls(Keys.Decimal.ToString), Cls_Button).Label_Text = ">"
+                CType(Me.Controls(Keys.OemPeriod.ToString), Cls_Button).Label_Text = ">"
                 CType(Me.Controls(Keys.OemQuestion.ToString), Cls_Button).Label_Text = "?"
             Else
                 CType(Me.Controls(Keys.Oemtilde.ToString), Cls_Button).Label_Text = "`"
@@ -521,11 +532,11 @@ Public Class Cls_KeyPad
                 CType(Me.Controls(Keys.Oemplus.ToString), Cls_Button).Label_Text = "="
                 CType(Me.Controls(Keys.OemOpenBrackets.ToString), Cls_Button).Label_Text = "["
                 CType(Me.Controls(Keys.OemCloseBrackets.ToString), Cls_Button).Label_Text = "]"
-                CType(Me.Controls(Keys.OemBackslash.ToString), Cls_Button).Label_Text = "\"
+                CType(Me.Controls(Keys.OemPipe.ToString), Cls_Button).Label_Text = "\"
                 CType(Me.Controls(Keys.OemSemicolon.ToString), Cls_Button).Label_Text = ";"
                 CType(Me.Controls(Keys.OemQuotes.ToString), Cls_Button).Label_Text = "'"
                 CType(Me.Controls(Keys.Oemcomma.ToString), Cls_Button).Label_Text = ","
-                CType(Me.Controls(Keys.Decimal.ToString), Cls_Button).Label_Text = "."
+                CType(Me.Controls(Keys.OemPeriod.ToString), Cls_Button).Label_Text = "."
                 CType(Me.Controls(Keys.OemQuestion.ToString), Cls_Button).Label_Text = "/"
             End If
         Catch ex As Exception
