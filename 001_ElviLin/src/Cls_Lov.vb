@@ -635,8 +635,10 @@ Public Class Cls_Lov : Inherits Form
 
       ' Black text at (10,5) under white text at (9,4) gives a one-pixel drop shadow. The white
       ' pass must stay second.
-      e.Graphics.DrawString(Splitted_Text, New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.Black), 10, 5, Str_Format)
-      e.Graphics.DrawString(Splitted_Text, New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.White), 9, 4, Str_Format)
+      Using Title_Font As New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), Shadow_Brush As New SolidBrush(Color.Black), Text_Brush As New SolidBrush(Color.White)
+        e.Graphics.DrawString(Splitted_Text, Title_Font, Shadow_Brush, 10, 5, Str_Format)
+        e.Graphics.DrawString(Splitted_Text, Title_Font, Text_Brush, 9, 4, Str_Format)
+      End Using
     End Using
   End Sub
 
