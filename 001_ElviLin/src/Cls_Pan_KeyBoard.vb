@@ -132,10 +132,15 @@ Public Class Cls_Pan_KeyBoard
                     .Name = "Txt_Search"
                     .Dock = DockStyle.Top
                     .Font = New Font("Verdana", 12, FontStyle.Regular)
-                    ' Height is the space above the keypad at creation. E.g. client height 600,
-                    ' KeyPad_Height 300 and the visible 60-pixel close button put Key_Alpha.Top at
-                    ' 240, so the box is 240 high.
-                    .Height = Key_Alpha.Top - .Top
+                    ' Height is the space above the keypad at creation, less the title and, when
+                    ' shown, the notes panel. E.g. client height 600, KeyPad_Height 300 and the
+                    ' visible 60-pixel close button put Key_Alpha.Top at 240, so without notes the
+                    ' box is 240 less the 36-pixel title, 204 high.
+                    Dim Space_Above As Integer = Key_Alpha.Top - CType(Me._Lbl_Title, Label).Height
+                    If Prop_Show_KitchenNotes = True Then
+                        Space_Above -= CType(Me._Pan_KitchenNotes, Cls_BtnPanel).Height
+                    End If
+                    .Height = Math.Max(0, Space_Above)
                     .Multiline = Prop_Multiline
                     .Format = Bp_TextBox.Bp_Text_Format.Alpha_Numeric
                     .EnterKey_Move_NextControl = False
