@@ -40,14 +40,12 @@ Partial Public Class Cls_Print
 
             '-- 標題
             Rptstr = String.Empty
-            For Idx_Printer = 0 To Session_Print_Ini.Top_Skip
+            For Idx_Printer = 1 To Session_Print_Ini.Top_Skip
                 Rptstr += ControlChars.NewLine
             Next
 
-            Rptstr = ""
-
             '-- 標題
-            Rptstr += ControlChars.NewLine & Space(CInt(Print_Width / 2 - Len(Prop_CompName) / 2)) & Prop_CompName
+            Rptstr += ControlChars.NewLine & Space(Math.Max(0, CInt(Print_Width / 2 - Len(Prop_CompName) / 2))) & Prop_CompName
 
             Rpt_Line = "Session Report"
             ' For example, "Session Report" has 14 characters, so (40 - 14) / 2 = 13 leading
@@ -57,7 +55,7 @@ Partial Public Class Cls_Print
 
             '-- 期間
             Rpt_Line = Prop_Print_Period_Title
-            Rpt_Line = Space(CInt((Print_Width - Len(Rpt_Line)) / 2)) & Rpt_Line
+            Rpt_Line = Space(Math.Max(0, CInt((Print_Width - Len(Rpt_Line)) / 2))) & Rpt_Line
             Rptstr = Rptstr & ControlChars.NewLine & Rpt_Line
 
             If Dv_Head.Count > 0 Then
