@@ -246,8 +246,10 @@ Partial Public Class Cls_Print
 
         If ConfirmToPrint = True Then
             ' The typed value replaces the computed count, and the original is still added after
-            ' it. Input that is not a number fails on conversion.
-            GetNoofBillCopiestoPrint = InputBox("Enter no of duplicate copies to print", "Duplicate Print", GetNoofBillCopiestoPrint)
+            ' it. A blank answer (Cancel) keeps the computed count; other input that is not a
+            ' number fails on conversion.
+            Dim CopiesText As String = InputBox("Enter no of duplicate copies to print", "Duplicate Print", GetNoofBillCopiestoPrint)
+            If CopiesText <> "" Then GetNoofBillCopiestoPrint = CopiesText
         End If
         GetNoofBillCopiestoPrint += 1
 
@@ -611,6 +613,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_WinPrint_Job_01(Doc, New PrintPageEventArgs(GrfBuff, GrfBuffRectangle, bUBuffRectangle, setup))
             Doc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
+        GrfBuff.Dispose()
+        bi.Dispose()
 
 
         ' Kitchen printing draws through the token handler, and every other case draws through the
