@@ -46,6 +46,8 @@ Partial Public Class Cls_Print
         End With
 
 
+        PrnGrf.Dispose()
+        Prn_Image.Dispose()
         Return PrintDoc
 
     End Function
