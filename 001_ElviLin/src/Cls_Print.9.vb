@@ -153,6 +153,7 @@ Partial Public Class Cls_Print
             R1 = New Rectangle(I_Space, I1, L1 * 0.35, R)
             P1.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
             P1.Color = Color.Black
+            e.Graphics.DrawString(StrLine, N1, Brushes.Black, R1, StrF)
             StrUnStock = Trim(Dv_Head(0).Item("Bill_Ref_No").ToString())
             StrLine = StrUnStock.Trim
             N1 = New Font(F1, F2, FontStyle.Regular)
@@ -450,7 +451,9 @@ Partial Public Class Cls_Print
                             If IT_LngProductName <> "" Then
                                 ' The regional name uses Language_Font_Size and the default style,
                                 ' not the custom description font.
-                                e.Graphics.DrawString(IT_LngProductName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, N1.Style), Brushes.Black, Print_Desc, StrF)
+                                Using Lng_Font As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, N1.Style)
+                                    e.Graphics.DrawString(IT_LngProductName, Lng_Font, Brushes.Black, Print_Desc, StrF)
+                                End Using
                             Else
                                 e.Graphics.DrawString(ProductDetails1, Print_Font_Item_Desc, Brushes.Black, Print_Desc, StrF)
                             End If
@@ -465,12 +468,20 @@ Partial Public Class Cls_Print
                                 If_Text = Format(_Free_Qty, IIf(ProductDtlDec = 0, "#0", "#0." & New String("0"c, ProductDtlDec)))
 
                                 If IT_LngProductName <> "" Then
-                                    e.Graphics.DrawString(IT_LngProductName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Print_Desc, StrF)
+                                    Using Lng_Bold_Font As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(IT_LngProductName, Lng_Bold_Font, Brushes.Black, Print_Desc, StrF)
+                                    End Using
                                 Else
-                                    e.Graphics.DrawString(ProductDetails1, New Font(Print_Font_Item_Desc.Name, Print_Font_Item_Desc.Size, FontStyle.Bold), Brushes.Black, Print_Desc, StrF)
+                                    Using Desc_Bold_Font As New Font(Print_Font_Item_Desc.Name, Print_Font_Item_Desc.Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(ProductDetails1, Desc_Bold_Font, Brushes.Black, Print_Desc, StrF)
+                                    End Using
                                 End If
-                                e.Graphics.DrawString(If_Text, New Font(Print_Font_Item_Qty.Name, Print_Font_Item_Qty.Size, FontStyle.Bold), Brushes.Black, Print_Qty, strR)
-                                e.Graphics.DrawString("Free", New Font(Print_Font_Item_Amt.Name, Print_Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Print_Amt, strR)
+                                Using Qty_Bold_Font As New Font(Print_Font_Item_Qty.Name, Print_Font_Item_Qty.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString(If_Text, Qty_Bold_Font, Brushes.Black, Print_Qty, strR)
+                                End Using
+                                Using Amt_Bold_Font As New Font(Print_Font_Item_Amt.Name, Print_Font_Item_Amt.Size + 1, FontStyle.Bold)
+                                    e.Graphics.DrawString("Free", Amt_Bold_Font, Brushes.Black, Print_Amt, strR)
+                                End Using
                             End If
 
                         End If
@@ -485,8 +496,12 @@ Partial Public Class Cls_Print
                             Print_Amt = New Rectangle(Print_Amt.Left, Print_Qty.Top, Print_Amt.Width, 15)
                             StrLine = "Free Qty"
 
-                            e.Graphics.DrawString(StrLine, New Font(Print_Font_Item_Desc.Name, Print_Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Print_Desc, StrF)
-                            e.Graphics.DrawString(If_Text, New Font(Print_Font_Item_Qty.Name, Print_Font_Item_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Print_Qty, strR)
+                            Using Free_Desc_Font As New Font(Print_Font_Item_Desc.Name, Print_Font_Item_Desc.Size + 1, FontStyle.Bold)
+                                e.Graphics.DrawString(StrLine, Free_Desc_Font, Brushes.Black, Print_Desc, StrF)
+                            End Using
+                            Using Free_Qty_Font As New Font(Print_Font_Item_Qty.Name, Print_Font_Item_Qty.Size + 1, FontStyle.Bold)
+                                e.Graphics.DrawString(If_Text, Free_Qty_Font, Brushes.Black, Print_Qty, strR)
+                            End Using
 
                         End If
 
