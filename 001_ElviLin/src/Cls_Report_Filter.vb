@@ -355,7 +355,7 @@ Public Class Cls_Report_Filter
 
                         ' Typed text that matches no list entry gives -1, so only real entries
                         ' with a code can be added.
-                        If MyCmb.SelectedIndex >= 0 Then
+                        If MyCmb.SelectedIndex >= 0 AndAlso MyCmb.Text <> "" Then
                             Con_Item_Exist = False
                             For Idx As Integer = 0 To Clb_Filter.Items.Count - 1
                                 ' Matches by display text. Pressing Enter on an entry that is
