@@ -117,9 +117,10 @@ Inherits Panel
                 .BackColour_2 = Color.FromArgb(155, 155, 155)
                 .ForeColour = MyTheme.UserColourTextBackColor
                 .Font = New Font("Verdana", 16, FontStyle.Regular)
-                ' Reading _Pan_Bot resets this label, so a Ticket_Type set before On_CreateControl
-                ' loses its custom label text.
+                ' The label is then set again from the current Ticket_Type, so a Ticket_Type set
+                ' before On_CreateControl keeps its custom label text.
                 .Label_Text = "Merge Ticket"
+                Ticket_Type = Prop_Show_Ticket_Type
                 .IsGradient = True
                 .Enabled = False
                 AddHandler .Button_Selected, AddressOf Obj_Button_Selected
@@ -380,6 +381,7 @@ Inherits Panel
             ElseIf Prop_Order_Type = 2 Or Prop_Order_Type = 3 Then
                 Top_Lbl_Table.Text = Prop_Table_Dv.Item(0).Item("Bill_Cust_Name") & ""
             End If
+            Call Dispose_Rows()
             Pan_Fill.Controls.Clear()
             For i = 0 To dv.Count - 1
                 ' The top total is the sum of the listed tickets' net amounts.
@@ -404,6 +406,18 @@ Inherits Panel
         Catch ex As Exception
             Call ShowErrorMsg(ex.Message, Me.Name & " - Show_Ticket_Details")
         End Try
+    End Sub
+    Private Sub Dispose_Rows()
+        For r = Pan_Fill.Controls.Count - 1 To 0 Step -1
+            Dim Old_Row As Control = Pan_Fill.Controls(r)
+            For c = Old_Row.Controls.Count - 1 To 0 Step -1
+                Dim Old_Item As Control = Old_Row.Controls(c)
+                Dim Old_Font As Font = Old_Item.Font
+                Old_Item.Dispose()
+                Old_Font.Dispose()
+            Next c
+            Old_Row.Dispose()
+        Next r
     End Sub
     Private Sub MergeTicket()
         ' Bill_Nos is held as "#no$" blocks. This turns "#12$#15$" into "12,15": removing "#"
