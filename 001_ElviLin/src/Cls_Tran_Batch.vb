@@ -716,7 +716,7 @@ Public Class Cls_Tran_Batch
                         End If
                     Next
                     If Val(Math.Abs(Cmp_RecdQty)) > 0 Then
-                        Sql_InsertQuery = "Select top 1 BatchDtl_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt, BatchDtl_Cur_Stock as BatchDtl_Batch_Cur_Stock"
+                        Sql_InsertQuery = "Select top 1 BatchDtl_Code, BatchDtl_Item_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt, BatchDtl_Cur_Stock as BatchDtl_Batch_Cur_Stock"
                         Sql_InsertQuery += " from Mast_Item_Batch_Dtl"
                         Sql_InsertQuery += " where " & StrWhereCon
                         Sql_InsertQuery += " Order by BatchDtl_Code Desc"
@@ -885,6 +885,7 @@ Public Class Cls_Tran_Batch
         Dim Parent_Id As String
         Dim Cmp_RecdQty As Double
         Dim Chd_RecdQty As Double
+        Dim Dtl_RecdQty As Double = Prop_Dtl_Recd_Qty
 
         Try
             If Prop_Dtl_ItemType = ClsMain.ItemType.ComboItem Then
@@ -927,13 +928,13 @@ Public Class Cls_Tran_Batch
                     ModConnect.Con.Fill_DataSet(Sql_InsertQuery, "Stock_Update_Batch_Detail_Tmp", False)
                     dvBatch = New DataView(ModConnect.Con.Con_DataSet.Tables("Stock_Update_Batch_Detail_Tmp"), "", "", DataViewRowState.CurrentRows)
                 End If
-                Cmp_RecdQty = Prop_Dtl_Recd_Qty
+                Cmp_RecdQty = Dtl_RecdQty
                 If Prop_Dtl_ItemType = ClsMain.ItemType.ComboItem Then
                     ' From here on, the detail item code is the parent item, so the batch update
                     ' and the ledger row go to the parent. After return it holds the last parent's
                     ' code.
                     Prop_Dtl_Item_Code = Val(dvBatchDtl(Chd)("Parent_Item_Code") & "")
-                    Cmp_RecdQty = Prop_Dtl_Recd_Qty * Val(dvBatchDtl(Chd)("Parent_Qty") & "")
+                    Cmp_RecdQty = Dtl_RecdQty * Val(dvBatchDtl(Chd)("Parent_Qty") & "")
                 End If
                 ' Each batch takes the smaller of its own stock and the quantity still to post.
                 ' Example: 10 to post over batches holding 4 and 8 gives 4 to the first, 6 to the
