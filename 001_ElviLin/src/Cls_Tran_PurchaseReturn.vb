@@ -515,26 +515,26 @@ Public Class Cls_Tran_PurchaseReturn
             ' read it in that format.
             Sql_FullQuery += ", " & "'" & Prop_Head_Date & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Dist_Code)
-            Sql_FullQuery += ", " & Val(Prop_Head_Net_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Basic_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Item_Disc_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Item_Disc2_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Vat_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc1_Perc)
-            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc1_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc2_Perc)
-            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc2_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Freight_Amt)
+            Sql_FullQuery += ", " & Val(Prop_Head_Net_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Basic_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Item_Disc_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Item_Disc2_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Vat_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc1_Perc).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc1_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc2_Perc).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Cash_Disc2_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Freight_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             ' Round-off comes here, before the manual discounts, because that is where
             ' PurRet_Round_Off_Amt sits in the column list. This order differs from the order of
             ' the field declarations.
-            Sql_FullQuery += ", " & Val(Prop_Head_Round_Off_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc1_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc2_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc3_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add1_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add2_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add3_Amt)
+            Sql_FullQuery += ", " & Val(Prop_Head_Round_Off_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc1_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc2_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Disc3_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add1_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add2_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Head_Manual_Add3_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery += ", " & Val(Prop_Head_PurchaseReturn_Type)
             ' Each single quote is doubled so that a remark containing an apostrophe stays inside
             ' the SQL string literal. For example, O'Neil becomes 'O''Neil'.
