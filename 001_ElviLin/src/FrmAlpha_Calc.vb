@@ -250,6 +250,7 @@ Public Class FrmAlpha_Calc
                         If Convert_Aplha_Numeric(Cfg_Ten_Digit_Word, .Item("Denom", Intloop).Value) <> "" Then
                             .Item("Amount", Intloop).Value = Format(Val(Convert_Aplha_Numeric(Cfg_Ten_Digit_Word, .Item("Denom", Intloop).Value)) * Val(.Item("Count", Intloop).Value), "#0.00")
                             Lbl_total_Txt.Text = Format(Val(Lbl_total_Txt.Text) + Val(.Item("Amount", Intloop).Value), "#0.00")
+                            .Rows(Intloop).DefaultCellStyle.BackColor = Color.Empty
                         ElseIf Trim(.Item("Denom", Intloop).Value) <> "" Then
                             ' At the first row that cannot be converted, the row is marked red and
                             ' the loop stops, so the total covers only the rows above it.
@@ -374,7 +375,7 @@ Public Class FrmAlpha_Calc
             With Coup_Dgv
                 For i = 0 To .RowCount - 1
                     If i = RowIndex Then Continue For
-                    If UCase(CheckString) = UCase(Trim(.Item("Denom", i).Value)) Then
+                    If UCase(CheckString) = UCase(Trim(.Item("Denom", i).Value)) OrElse (IsNumeric(CheckString) AndAlso IsNumeric(Trim(.Item("Denom", i).Value)) AndAlso Val(CheckString) = Val(Trim(.Item("Denom", i).Value))) Then
                         Return True
                     End If
                 Next
