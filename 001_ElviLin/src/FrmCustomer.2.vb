@@ -46,12 +46,11 @@ Partial Public Class FrmCustomer
                 ChkCustAllowCredit.Checked = Not (Val(.Item(.Columns("Cust_Credit_Allowed").Index, .CurrentRow.Index).Value & "") = 0)
                 TxtCustCreditLimit.Text = .Item(.Columns("Cust_Credit_Limit").Index, .CurrentRow.Index).Value & ""
                 TxtCustCreditDays.Text = .Item(.Columns("Cust_Credit_Days").Index, .CurrentRow.Index).Value & ""
-                ' An empty or non-date value throws here, so the remark and phone fields below
-                ' keep their previous contents.
-                DtpDOB.Value = .Item(.Columns("Cust_DOB").Index, .CurrentRow.Index).Value & ""
-                DtpMD.Value = .Item(.Columns("Cust_MD").Index, .CurrentRow.Index).Value & ""
                 TxtCustRemark.Text = .Item(.Columns("Cust_Emotion_Remark").Index, .CurrentRow.Index).Value & ""
                 TxtCustPhoneRes.Text = .Item(.Columns("Cust_Phone_Res").Index, .CurrentRow.Index).Value & ""
+                ' An empty or non-date value shows 01/01/1900, the blank date that ClearAll sets.
+                If IsDate(.Item(.Columns("Cust_DOB").Index, .CurrentRow.Index).Value & "") Then DtpDOB.Value = CDate(.Item(.Columns("Cust_DOB").Index, .CurrentRow.Index).Value & "") Else DtpDOB.Value = "01/01/1900"
+                If IsDate(.Item(.Columns("Cust_MD").Index, .CurrentRow.Index).Value & "") Then DtpMD.Value = CDate(.Item(.Columns("Cust_MD").Index, .CurrentRow.Index).Value & "") Else DtpMD.Value = "01/01/1900"
 
             End With
         Catch ex As Exception
