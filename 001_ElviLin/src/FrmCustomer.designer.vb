@@ -351,7 +351,7 @@ Partial Class FrmCustomer
         Me.TxtCustRemark.EnterKey_Move_NextControl = True
         Me.TxtCustRemark.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TxtCustRemark.ForeColor = System.Drawing.Color.Gray
-        Me.TxtCustRemark.Format = Relax_Dll.Bp_TextBox.Bp_Text_Format.Numeric
+        Me.TxtCustRemark.Format = Relax_Dll.Bp_TextBox.Bp_Text_Format.Title_Case
         Me.TxtCustRemark.Format_Hour = Relax_Dll.Bp_TextBox.Bp_Text_HourFormat._24Hrs
         Me.TxtCustRemark.Format_Year = Relax_Dll.Bp_TextBox.Bp_Text_YearFormat.Full
         Me.TxtCustRemark.Location = New System.Drawing.Point(114, 74)
