@@ -20,10 +20,11 @@ Partial Public Class FrmDistributor
                 TxtDistId.Text = .Item(.Columns("Dist_Id").Index, .CurrentRow.Index).Value & ""
                 TxtDistName.Text = .Item(.Columns("Dist_Name").Index, .CurrentRow.Index).Value & ""
                 TxtDistPayName.Text = .Item(.Columns("Dist_Payable_Name").Index, .CurrentRow.Index).Value & ""
-                ' A zero or blank value fails this test, so the box keeps whatever text it already
-                ' held instead of being cleared.
+                ' A zero or blank value fails this test and clears the box, as ClearAll does.
                 If Val(.Item(.Columns("Dist_Credit_Days").Index, .CurrentRow.Index).Value & "") Then
                     TxtDistCreditDays.Text = .Item(.Columns("Dist_Credit_Days").Index, .CurrentRow.Index).Value & ""
+                Else
+                    TxtDistCreditDays.Text = ""
                 End If
                 CmbPurcType.Text = .Item(.Columns("Purc_Type_Name").Index, .CurrentRow.Index).Value & ""
                 CmbDistDefPayment.Text = .Item(.Columns("Dist_Paym_Name").Index, .CurrentRow.Index).Value & ""
