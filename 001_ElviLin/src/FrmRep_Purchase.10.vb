@@ -289,7 +289,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Add("Purc_Date", "Purc Date", 80, , "dd/MM/yyyy")
             MyRep.Add("Purc_Ref_No", "Purc No", 70)
             MyRep.Add("Purc_Sno", "Purc_Sno", 0, True)
-            MyRep.Add("Purc_Item_Code", "Item Code", 0, True)
+            MyRep.Add("Item_Code", "Item Code", 0, True)
             MyRep.Add("Item_Id", "Item Id", 80)
             MyRep.Add("Item_Name", "Item Name", 250, , , , , True)
             MyRep.Add("Purc_Recd_Qty", "Qty", 100, , , , "R")
