@@ -211,6 +211,7 @@ Partial Public Class FrmRep_Purchase
             Sql = "Select AudNo"
             Sql += ",Aud_Tran_No"
             Sql += ",Aud_Tran_Id"
+            Sql += ",Aud_Tran_Action"
             Sql += ",Aud_Action"
             Sql += ",Item_Id"
             Sql += ",Item_Name"
@@ -277,7 +278,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Add("Aud_Tran_Id", "Tran Id", 100)
             MyRep.Add("Aud_Tran_Action", "Action Type", 100)
             MyRep.Add("Aud_Action", "Action", 100)
-            MyRep.Add("Item_Code", "Item Id", 100)
+            MyRep.Add("Item_Id", "Item Id", 100)
             MyRep.Add("Item_Name", "Item Name", 250)
             MyRep.Add("Aud_Qty", "Qty", 100, , , , "R")
             MyRep.Add("Aud_Old_Qty", "Old Qty", 100, , , , "R")
