@@ -91,6 +91,7 @@ Partial Public Class FrmRep_Purchase
             Sql = "Select AudNo"
             Sql += ",Aud_Tran_No"
             Sql += ",Aud_Tran_Id"
+            Sql += ",Aud_Tran_Action"
             Sql += ",Aud_Action"
             Sql += ",Item_Id"
             Sql += ",Item_Name"
@@ -163,7 +164,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Add("Aud_Tran_Id", "Tran Id", 100I, , , , "L")
             MyRep.Add("Aud_Tran_Action", "Action Type", 100I, , , , "L")
             MyRep.Add("Aud_Action", "Action", 100I, , , , "L")
-            MyRep.Add("Item_Code", "Item Id", 100I, , , , "L")
+            MyRep.Add("Item_Id", "Item Id", 100I, , , , "L")
             MyRep.Add("Item_Name", "Item Name", 250I, , , , "L")
             MyRep.Add("Aud_Qty", "Qty", 100I, , , , "R")
             MyRep.Add("Aud_Old_Qty", "Old Qty", 100I, , , , "R")
