@@ -619,7 +619,7 @@ Partial Public Class FrmRep_Purchase
                     Sql &= " Left outer join (Select Var_Code, Var_Id, Brand_Name as Var_Brand_Name, Style_Name as Var_Style_Name, Var_Design_Code, Colour_Name as Var_Colour_Name, Size_Name as Var_Size_Name, Var_BatchSum_Code from View_item_variant_Dtl) Var on Var_BatchSum_Code = PurRet_Batch_Code"
                 End If
                 If Filter <> "" Then
-                    Sql &= " And (" & Filter & ")"
+                    Sql &= " where (" & Filter & ")"
                 End If
                 Con.Execute(Sql)
 
@@ -867,11 +867,11 @@ Partial Public Class FrmRep_Purchase
                 ' their rows are left out.
                 Sql &= " Where Aud_Tran_Name in ('Purchase Entry','Purchase Return','Receipt Note')"
                 If DtpFromDt.Value <> DtpToDt.Value Then
-                    ' Style 101 turns Aud_Date into mm/dd/yyyy text and drops the time part. The
-                    ' comparison with the picker text is then made as strings.
-                    Sql &= " And CONVERT(VARCHAR(10), Aud_Date, 101) between '" & DtpFromDt.Value & "' and '" & DtpToDt.Value & "'"
+                    ' Aud_Date is compared as a date from the start of the first day up to the
+                    ' start of the day after the last, so the time part does not matter.
+                    Sql &= " And Aud_Date >= '" & DtpFromDt.Value & "' and Aud_Date < '" & DtpToDt.Value.AddDays(1) & "'"
                 Else
-                    Sql &= " And CONVERT(VARCHAR(10), Aud_Date, 101) = '" & DtpFromDt.Value & "'"
+                    Sql &= " And Aud_Date >= '" & DtpFromDt.Value & "' and Aud_Date < '" & DtpFromDt.Value.AddDays(1) & "'"
                 End If
                 Con.Execute(Sql)
             ElseIf Prop_Tran_Type = Report_Purchase.Purchase_Statistics Then
