@@ -180,6 +180,7 @@ Partial Public Class FrmRep_Sales
                 Else
                     Sql += " where bill_date = '" & DtpFromDt.Value & "'"
                 End If
+                Sql += " and Bill_Status = 1"
                 Sql += Get_MCL_Filt("and", "Bill_Comp", Prop_Multiple_Company_Code)
 
                 Sql += " ) Head on Head.Bill_No = Dtl.Bill_no"
