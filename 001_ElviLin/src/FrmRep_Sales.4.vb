@@ -87,12 +87,12 @@ Partial Public Class FrmRep_Sales
                 'Order Type SalQty 
                 .Nodes("OrderTypeSalQty").Nodes.Add("OTQProdSum", "Product Summary")
                 .Nodes("OrderTypeSalQty").Nodes.Add("OTQMajorSum", "Major Summary")
-                .Nodes("OrderTypeSalQty").Nodes.Add("OTQMajorGrpSum", "Major Summary")
+                .Nodes("OrderTypeSalQty").Nodes.Add("OTQMajorGrpSum", "Major Group Summary")
 
                 'Order Type Sales 
                 .Nodes("OrderTypeSalAmt").Nodes.Add("OTAProdSum", "Product Summary")
                 .Nodes("OrderTypeSalAmt").Nodes.Add("OTAMajorSum", "Major Summary")
-                .Nodes("OrderTypeSalAmt").Nodes.Add("OTAMajorGrpSum", "Major Summary")
+                .Nodes("OrderTypeSalAmt").Nodes.Add("OTAMajorGrpSum", "Major Group Summary")
 
 
                 ' This runs after all children are added so every submenu opens fully expanded.
