@@ -73,7 +73,7 @@ Partial Public Class FrmRoleRights
                     ' on Insert.
                     If Trim(.Item(FlexCfg_Data_Type, .CurrentRow.Index).value).ToUpper = "SelFolder".ToUpper Then
                         If e.KeyCode = Keys.Insert Then
-                            Dim file_path As New FolderBrowserDialog
+                            Using file_path As New FolderBrowserDialog
                             With file_path
                                 .RootFolder = Environment.SpecialFolder.Desktop
                                 ' The dialog starts at the root of the drive that holds MyappPath.
@@ -88,10 +88,12 @@ Partial Public Class FrmRoleRights
                                         ' The new path is stored through Dgv_CellValueChanged,
                                         ' which saves only when the current cell is in the value
                                         ' column.
+                                        DirectCast(sender, Bp_Dgv).CurrentCell = DirectCast(sender, Bp_Dgv).Item(FlexCfg_Value, DirectCast(sender, Bp_Dgv).CurrentRow.Index)
                                         DirectCast(sender, Bp_Dgv).Item(FlexCfg_Value, DirectCast(sender, Bp_Dgv).CurrentRow.Index).value = file_path.SelectedPath
                                     End If
                                 End If
                             End With
+                            End Using
                         End If
                     End If
                 ElseIf Prop_Security_type = Role_Security_Type.UserManager Then
