@@ -228,7 +228,7 @@ Partial Public Class FrmRoleRights
             Call ShowErrorMsg(Name, "Fill_Screen", ex)
 
         Finally
-            Con.Remove_DataTable("Role_Rights_Mast")
+            Con.Remove_DataTable("Role_Rights_Screen_Mast")
             Dv.Dispose()
 
         End Try
