@@ -110,9 +110,8 @@ Partial Public Class FrmSubMaster
                         .Visible = True
                     End With
                     With TxtMajMobile
-                        ' Takes its row from LblMajOrder.Top, which this branch does not set. It
-                        ' follows wherever LblMajOrder already sits, not LblMajMobile.
-                        .Top = LblMajOrder.Top
+                        ' Takes its row from LblMajMobile.Top, so it sits beside its own label.
+                        .Top = LblMajMobile.Top
                         .Left = TxtMajId.Left
                         .Width = TxtMajId.Width
                         .Height = TxtMajId.Height
@@ -128,8 +127,8 @@ Partial Public Class FrmSubMaster
                         .Visible = True
                     End With
                     With TxtMajDiscount
-                        ' Takes its row from LblMajOrder.Top, which this branch does not set.
-                        .Top = LblMajOrder.Top
+                        ' Takes its row from LblMajDiscount.Top.
+                        .Top = LblMajDiscount.Top
                         .Left = TxtMajId.Left
                         .Width = TxtMajId.Width
                         .Height = TxtMajId.Height
@@ -206,8 +205,8 @@ Partial Public Class FrmSubMaster
                         .Visible = True
                     End With
                     With TxtMajPrintName
-                        ' Takes its row from LblMajOrder.Top, which this branch does not set.
-                        .Top = LblMajOrder.Top
+                        ' Takes its row from LblMajPrintName.Top.
+                        .Top = LblMajPrintName.Top
                         .Left = TxtMajId.Left
                         .Width = TxtMajId.Width
                         .Height = TxtMajId.Height
