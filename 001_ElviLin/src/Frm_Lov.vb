@@ -687,7 +687,7 @@ Public Class Frm_Lov
                 Obj_MyLov = Cust_Lov
                 Lov_Dv = Cust_Lov.Get_DataView
                 '--- Mobile Number Search
-                Lov_Dv.RowFilter = "Cust_Mobile like '" & Txt_Search.Text & "%'"
+                Lov_Dv.RowFilter = "Cust_Mobile like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Mobile".ToUpper Then Lov_Dv.Sort = "Cust_Mobile"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -695,7 +695,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Phone Number Search
-                Lov_Dv.RowFilter = "Cust_Phone_Res like '" & Txt_Search.Text & "%'"
+                Lov_Dv.RowFilter = "Cust_Phone_Res like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Phone_Res".ToUpper Then Lov_Dv.Sort = "Cust_Phone_Res"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -703,7 +703,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Customer Id Search
-                Lov_Dv.RowFilter = "Cust_ID like '" & Txt_Search.Text & "%'"
+                Lov_Dv.RowFilter = "Cust_ID like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_ID".ToUpper Then Lov_Dv.Sort = "Cust_ID"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -711,7 +711,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Customer Name Search
-                Lov_Dv.RowFilter = "Cust_Name like '" & Txt_Search.Text & "%'"
+                Lov_Dv.RowFilter = "Cust_Name like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Name".ToUpper Then Lov_Dv.Sort = "Cust_Name"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -884,6 +884,7 @@ Public Class Frm_Lov
         Dim TmpStr As String = ""
         Try
             If Not Validate_Customer() Then Exit Sub
+            St_Cust_Id = Txt_ID.Text
             Con.Open()
             Con.BeginTransaction()
 
@@ -970,6 +971,10 @@ Public Class Frm_Lov
         Catch Ex As Exception
             Con.RollBack()
             Con.Close()
+            If Obj_Identity <> 0 Then
+                Txt_Code.Text = ""
+                Txt_ID.Text = St_Cust_Id
+            End If
             Call ShowErrorMsg(Ex.Message, Me.Name & " - Update_Customer")
         Finally
             ' The connection is closed on every path, including after a successful commit.
@@ -1090,6 +1095,7 @@ Public Class Frm_Lov
         Try
             Obj_GridView = Cust_Lov.Mast_Lov
             If Obj_GridView.CurrentRow Is Nothing Then
+                Exit Sub
             Else
                 Dv = New DataView(Cust_Lov.Get_DataView.ToTable, "Cust_Code = " & Val(Obj_GridView.Item("Cust_Code", Obj_GridView.CurrentRow.Index).Value & ""), "", DataViewRowState.CurrentRows)
             End If
@@ -1107,7 +1113,7 @@ Public Class Frm_Lov
                 ' when the controls are built during Load.
                 .Lov_Screen_Type = Lov_Type.Customer_Quick_Add
                 .LOV_Cust_Code = Val(Dv(0)("Cust_Code") & "")
-                .LOV_Cust_Id = Val(Dv(0)("Cust_ID") & "")
+                .LOV_Cust_Id = Trim(Dv(0)("Cust_ID") & "")
                 .LOV_Cust_Name = Trim(Dv(0)("Cust_Name") & "")
                 .LOV_Cust_Addr1 = Trim(Dv(0)("Cust_Address_1") & "")
                 .LOV_Cust_Addr2 = Trim(Dv(0)("Cust_Address_2") & "")
