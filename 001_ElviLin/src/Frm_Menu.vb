@@ -44,11 +44,13 @@ Public Class Frm_Menu
                 ' Only the first row's Menu_ID decides the action: 4 opens About as a modal
                 ' dialog, 5 goes straight to the host, and anything else reloads the sub grid.
                 If Val(tmp_dv.Item(0)("Menu_ID")) = 4 Then    'About
-                    With New Relax_Dll.FrmAbout
-                        .Database_Name = "Elvilin"
-                        .About_Connection = Con
-                        .ShowDialog()
-                    End With
+                    Using Frm_About As New Relax_Dll.FrmAbout
+                        With Frm_About
+                            .Database_Name = "Elvilin"
+                            .About_Connection = Con
+                            .ShowDialog()
+                        End With
+                    End Using
                 ElseIf Val(tmp_dv.Item(0)("Menu_ID")) = 5 Then 'ExitDirect
                     RaiseEvent Menu_Selected(tmp_dv)
                 Else
