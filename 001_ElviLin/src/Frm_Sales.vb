@@ -949,7 +949,7 @@ Partial Public Class Frm_Sales
                 Qty = Val(Ary(1))
             End If
             If Ary.Length > 2 Then
-                Qty = Val(Ary(1)) & "." & Val(Ary(2))
+                Qty = Val(Ary(1) & "." & Ary(2))
             End If
             ' Single quotes are doubled so the code can sit inside the quoted RowFilter literal.
             Sql = "Item_Id = '" & Replace(Ary(0) & "", "'", "''") & "'"
