@@ -148,7 +148,7 @@ Public Class Frm_Table
         Try
             Prop_Stew_Dv = New DataView
             Btn_Steward.Label_Text = ""
-            If Btn_Steward.ForeColor = Color.Red Then Btn_Steward.ForeColor = Color.Black
+            If Btn_Steward.ForeColor = Color.Brown Then Btn_Steward.ForeColor = Color.Black
         Catch ex As Exception
             Call ShowErrorMsg(ex.Message, Me.Name & " - Obj_RemoveSteward_Button_Selected")
         End Try
@@ -762,10 +762,10 @@ Public Class Frm_Table
                     .Name = "Pan_Delivery"
                     Call CreateDelvieryTable(0, "")
                     .DView = Con.Con_DataSet.Tables("Delivery_Bills_Cust").DefaultView
-                    ' Uses the dine-in panel and steward column for its size, so those must be
-                    ' created before this panel.
+                    ' Uses the dine-in panel and steward button for its size, so those must be
+                    ' created before this panel. It starts right of the delivery title column.
                     .Top = Btn_Steward.Top
-                    .Left = Pan_Steward.Left + Pan_Steward.Width
+                    .Left = Pan_Order_Delivery.ClientSize.Width * 0.2
                     .Width = Pan_Order_DineIn.ClientSize.Width - .Left
                     .Height = Pan_Order_DineIn.ClientSize.Height - .Top
                     .Panel_Type = Enum_ButtonType.Delivery_Order
@@ -792,7 +792,7 @@ Public Class Frm_Table
                     ' one table matches.
                     .DView = Con.Con_DataSet.Tables("Takeaway_Bills_Cust").DefaultView
                     .Top = Btn_Steward.Top
-                    .Left = Pan_Steward.Left + Pan_Steward.Width
+                    .Left = Pan_Order_TakeAway.ClientSize.Width * 0.2
                     .Width = Pan_Order_DineIn.ClientSize.Width - .Left
                     .Height = Pan_Order_DineIn.ClientSize.Height - .Top
                     .Panel_Type = Enum_ButtonType.Takeaway_Order
