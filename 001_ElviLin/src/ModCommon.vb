@@ -189,7 +189,6 @@ TryAgain:
 TryAgain:
                 s_Password = Bp_UserInput("Enter Password : ", MessageBoxIcon.Warning, "Menu Password", True)
                 If s_Password = String.Empty Then Return False
-                If s_Password = "MENU_MASTER_PASSWORD" Then GoTo Completed
                 dv = New DataView(Dt, "Menu_Password = '" & Replace(s_Password, "'", "''") & "' and Menu_Id = " & Val(Menu_Code), "", DataViewRowState.CurrentRows)
                 If dv.Count = 0 Then
                     Bp_Confirm("Invalid Password", "Menu Password", MessageBoxIcon.Error)
@@ -198,7 +197,6 @@ TryAgain:
             End If
         End If
 
-Completed:
         RR_Dv.RowFilter = ""
         dv.Dispose()
         Dt.Dispose()
