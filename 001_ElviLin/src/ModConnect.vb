@@ -326,10 +326,10 @@ Module ModConnect
     Public Sub Get_KOT_Print_Config()
         Dim Is_Unicode As Boolean = False
         Try
-            ' The guard tests BillPrint.Ini, not KotPrint.Ini, so the kitchen-order layout is
-            ' loaded only when the sales file exists.
-            If Not (System.IO.File.Exists(MyappPath & "\BillPrint.Ini")) Then
-                ShowMsg("", "Sales Print", "Sales Print configuration file missing", MsgBoxStyle.Critical)
+            ' The guard tests KotPrint.Ini, so the kitchen-order layout is loaded only when its
+            ' own file exists.
+            If Not (System.IO.File.Exists(MyappPath & "\KotPrint.Ini")) Then
+                ShowMsg("", "KOT Print", "KOT Print configuration file missing", MsgBoxStyle.Critical)
                 Exit Sub
             End If
 
@@ -397,7 +397,7 @@ Module ModConnect
                 .Print_Tax_Prefix = ""
                 .Print_Delivery_Prefix = ""
                 ' KotPrint.Ini is always read through the plain-text reader, never the Unicode
-                ' one. Its presence is not checked beforehand; if it is missing,
+                ' one. Its presence is checked at the start of this routine; if reading fails,
                 ' Assign_Print_Config logs the error and these defaults stay.
                 Assign_Print_Config(KOT_Print_Ini, MyappPath & "\KotPrint.Ini")
 
@@ -790,6 +790,8 @@ Module ModConnect
             End With
         Catch ex As Exception
             ShowErrorMsg("ModConnect", "Assign_Print_Config", ex)
+        Finally
+            FileClose(9)
         End Try
 
     End Sub
@@ -803,7 +805,7 @@ Module ModConnect
         Dim Aarray As Array
         Dim Field_Name As String
         Dim Field_Value As String
-        Dim MyFile As System.IO.StreamReader
+        Dim MyFile As System.IO.StreamReader = Nothing
 
         Try
             With Print_Cfg
@@ -1066,6 +1068,8 @@ Module ModConnect
             End With
         Catch ex As Exception
             ShowErrorMsg("ModConnect", "Assign_Print_Config_Unicode", ex)
+        Finally
+            If MyFile IsNot Nothing Then MyFile.Close()
         End Try
 
     End Sub
