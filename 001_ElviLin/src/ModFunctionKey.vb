@@ -34,8 +34,8 @@ Module ModFunctionKey
 
         If ShowMessage = True Then
 
-            ' The message button is added only once, so calling this again does not grow the panel
-            ' a second time.
+            ' The message button is added only once; the panel, reset to 36 above, is grown on
+            ' every call.
             If MyPanel.Controls.Contains(CType(MyPanel.Controls("FuncKey_Msg"), Button)) = False Then
                 Dim B As New Button
                 With B
@@ -45,12 +45,15 @@ Module ModFunctionKey
 
                 With MyPanel
                     .Controls.Add(B)
-                    ' Grows the panel by one button row less the one shared pixel (34 - 1 = 33, so
-                    ' 36 becomes 69) and moves it up by the same amount so its bottom stays put.
-                    .Height = MyPanel.Height + CType(MyPanel.Controls("FuncKey_Type"), Button).Height - 1
-                    .Top = MyPanel.Top - CType(MyPanel.Controls("FuncKey_Type"), Button).Height + 1
                 End With
             End If
+
+            With MyPanel
+                ' Grows the panel by one button row less the one shared pixel (34 - 1 = 33, so
+                ' 36 becomes 69) and moves it up by the same amount so its bottom stays put.
+                .Height = MyPanel.Height + CType(MyPanel.Controls("FuncKey_Type"), Button).Height - 1
+                .Top = MyPanel.Top - CType(MyPanel.Controls("FuncKey_Type"), Button).Height + 1
+            End With
 
             With CType(MyPanel.Controls("FuncKey_Msg"), Button)
                 .Left = 0
