@@ -25,6 +25,8 @@ Module ModGridView
             If FieldDataType = "String" Then
                 ' Doubles single quotes so the text stays one literal inside the filter.
                 SearchStr = Replace(SearchStr, "'", "''")
+                ' LIKE patterns also need wildcard and bracket characters taken literally.
+                If Get_Exact_Filter = False Then SearchStr = Escape_Like_Text(SearchStr)
                 If Get_Exact_Filter = True Then
                     Dv.RowFilter = Default_Filter_Str & OS & " = '" & SearchStr & "'"
                 Else
@@ -73,6 +75,18 @@ Module ModGridView
             ShowErrorMsg("ModGridView", "Get_RowIndex", ex)
             Return -1
         End Try
+    End Function
+
+    Private Function Escape_Like_Text(ByVal Text As String) As String
+        Dim Sb As New System.Text.StringBuilder
+        For Each C As Char In Text
+            If C = "["c Or C = "]"c Or C = "*"c Or C = "%"c Then
+                Sb.Append("[").Append(C).Append("]")
+            Else
+                Sb.Append(C)
+            End If
+        Next
+        Return Sb.ToString
     End Function
 
     ''' <summary>
