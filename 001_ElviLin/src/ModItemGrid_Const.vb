@@ -748,7 +748,7 @@ Module ModItemGrid_Const
 
                                             TmpdivAmt = Math.Round(TmpdivAmt, 2) - Val(Get_Item_Grid_Value(Sender, RowIndex, CurrentcolName, EditingText, i, FormulaContent(TmpCount, Formula_CalculatedAmt)))
 
-                                            If .RowCount = i Then
+                                            If i = .RowCount - 1 OrElse Val(.Item(Flex_SNo, i + 1).Value) = 0 OrElse Val(.Item(Flex_code, i + 1).Value) = 0 Then
                                                 .Item(FormulaContent(TmpCount, Formula_CalculatedAmt), i).Value = Val(Get_Item_Grid_Value(Sender, RowIndex, CurrentcolName, EditingText, i, FormulaContent(TmpCount, Formula_CalculatedAmt))) + (Math.Round(TmpdivAmt, 2))
                                                 TmpdivAmt = 0
                                             End If
