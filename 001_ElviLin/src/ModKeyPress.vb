@@ -131,9 +131,9 @@ Module ModKeyPress
 
                 End If
 
-                ' Runs only when text exists, so the first character is never checked against
-                ' MaxValue.
-                If checkingstring.Length > 0 Then
+                ' Runs when text exists or a maximum is set, so the first character is also checked
+                ' against MaxValue.
+                If checkingstring.Length > 0 Or MaxValue > 0 Then
 
                     ' Builds the text as it would read after the key. E.g. "99", cursor 2, key 9
                     ' gives "999", refused when MaxValue is 500.
@@ -393,8 +393,8 @@ Module ModKeyPress
     End Function
 
     ''' <summary>
-    ''' Same overwrite scheme as ChkDateValue on the mask "__:__"; hours are capped at 24 and
-    ''' minutes at 60.
+    ''' Same overwrite scheme as ChkDateValue on the mask "__:__"; hours are capped at 23 and
+    ''' minutes at 59.
     ''' </summary>
     Function ChkTimeValue(ByVal sender As Object, ByVal Key As Keys, ByVal checkingstring As String) As Boolean
         Dim cursor_Position As Integer = sender.SelectionStart
@@ -467,13 +467,13 @@ Module ModKeyPress
                 End If
 
 
-                ' E.g. 7 typed at 3 before "_" gives 70, over 60, refused.
-                If Val(Textchar1) > 24 Then
+                ' E.g. 7 typed at 3 before "_" gives 70, over 59, refused.
+                If Val(Textchar1) > 23 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
 
-                ElseIf Val(Textchar2) > 60 Then
+                ElseIf Val(Textchar2) > 59 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
