@@ -348,6 +348,8 @@ Module ModTender
                 Paym_Tender_Amt = 0
                 Paym_Tender_Excess = 0
                 authcode = 0        '2240204
+                eftPOS_ApproveCode = 0
+                eftPOS_SlipNumber = 0
                 ' Index 2 is FlexTender_Type.
                 If Arr_Paym(2) = TenderType.Cash Then   '2281221
                     ' A cash row stores the net amount and the handed-over amount. For example,
