@@ -137,9 +137,9 @@ Partial Module ModTransaction
                         ' With ActionType blank every line is NEW. Otherwise a line with no
                         ' Old_Details was never saved (ADD), and one with Old_Details is EDIT.
                         ActionName = "NEW"
-                        If ActionType <> "" And Trim(Bp_Item.Item("Old_Details", I).Value) = "" Then
+                        If ActionType <> "" And Trim(old_det_tp) = "" Then
                             ActionName = "ADD"
-                        ElseIf ActionType <> "" And Trim(Bp_Item.Item("Old_Details", I).Value) <> "" Then
+                        ElseIf ActionType <> "" And Trim(old_det_tp) <> "" Then
                             ActionName = "EDIT"
                         End If
                     Else
@@ -147,9 +147,9 @@ Partial Module ModTransaction
                     End If
                     '------------------------------------- Old ------------------
                     Dim Is_New_Aud As Boolean = True
-                    ' Only an EDIT with no operation and saved details is filtered. Any other line
+                    ' Only a grid-mode EDIT with no operation and saved details is filtered. Any other line
                     ' gets a row, and its old values stay 0.
-                    If ActionType.ToUpper = "EDIT" And _Aud_Operation = "" And old_det_tp <> "" Then
+                    If ActionType.ToUpper = "EDIT" And _Aud_Operation = "" And _Aud_Old_Details = "" And old_det_tp <> "" Then
                         Is_New_Aud = False
                         For oidv As Integer = 0 To Col_arry.Length - 1
                             Dim ole_col_arry As Array = Split(Col_arry(oidv), "<<AUD=>>")
