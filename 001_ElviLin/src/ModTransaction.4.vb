@@ -53,7 +53,7 @@ Partial Module ModTransaction
             Filter_Data = Replace(Cell_Data, "'", "''")
 
             ' A separate view is used so the list's own filter and row positions stay unchanged.
-            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), "Dist_Id = '" & Filter_Data & "'", "Dist_Id", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), If(orgFilter <> "", "(" & orgFilter & ") and ", "") & "Dist_Id = '" & Filter_Data & "'", "Dist_Id", DataViewRowState.CurrentRows)
 
             If Tmp_Dv.Count > 0 Then
                 If Tmp_Dv.Count > 1 Then
