@@ -27,9 +27,9 @@ Partial Module ModTransaction
         Dim CodeView, RefNoView As New DataView
         RefNoView = New DataView
 
-        ' Only a TranDt equal to 01/01/1900 is replaced by the server date; any other value is
-        ' used as passed.
-        If TranDt = "01/01/1900" Then TranDt = GetSqlDate()
+        ' A TranDt left at its default or equal to 01/01/1900 is replaced by the server date; any
+        ' other value is used as passed.
+        If TranDt = #00:00:00# Or TranDt = "01/01/1900" Then TranDt = GetSqlDate()
 
         '===========
         'Get Tran_Ref_Master data
@@ -157,14 +157,14 @@ Partial Module ModTransaction
                         End If
                     ElseIf CodeView.Item(0)("Tran_Ref_Gen_Seq").ToString & "" = "M" Then
                         If ChkOffline() Then
-                            ' Only the month is compared here, not the year.
-                            If Month(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Month(TranDt) Then
+                            ' The month and the year are both compared here.
+                            If Month(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Month(TranDt) Or Year(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Year(TranDt) Then
                                 Seq = 0
                             Else
                                 Seq = Val(RefNoView.Item(0)("Tran_Ref_No").ToString & "")
                             End If
                         Else
-                            If Month(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Month(TranDt) Then
+                            If Month(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Month(TranDt) Or Year(RefNoView.Item(0)("Tran_Ref_Date").ToString & "") <> Year(TranDt) Then
                                 If Trim(GetSeqTableName) <> "" Then
                                     TempStr = TempStr & " and month(" & GetSeqDateFieldName & ")=" & Month(TranDt) & " and " & "year(" & GetSeqDateFieldName & ")=" & Year(TranDt)
                                     Seq = Val(Con.GetValue("select isnull(Max(" & GetSeqSeqFieldName & "),0) FROM " & GetSeqTableName & TempStr))
