@@ -176,7 +176,7 @@ Partial Module ModTransaction
                 Return -1
             End If
         Catch Excep As Exception
-            Check_Eancode = Cell_Data
+            Check_Eancode = -1
             ShowErrorMsg("ModTransaction", "Check_Eancode", Excep)
         Finally
             Con.Remove_DataTable("Item_EanCode")
