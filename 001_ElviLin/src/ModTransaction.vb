@@ -160,8 +160,13 @@ Partial Module ModTransaction
                     If Hold_Seq_No = 0 Then
                         ' A new hold number is taken from the 'Hold Transaction' counter only when
                         ' the caller did not pass one.
-                        Hold_Seq_No = CInt(Con.GetValue("Select isnull(ref_number, 0) + 1 from Ref_Number where Ref_Type = 'Hold Transaction'"))
-                        Con.Execute("Update Ref_Number set ref_number = " & Hold_Seq_No & " where Ref_Type = 'Hold Transaction'")
+                        ' The counter row stays locked from Get_RefNum to the commit, so a second till
+                        ' waits and takes the next number.
+                        Con.Open()
+                        Con.BeginTransaction()
+                        Hold_Seq_No = Get_RefNum("Hold Transaction", True)
+                        Set_RefNum("Hold Transaction", Hold_Seq_No)
+                        Con.CommitTransaction()
                     End If
 
                     If Not_Bp_Item = False Then
@@ -213,7 +218,7 @@ Partial Module ModTransaction
                     Sql += ", '" & Replace(Till_Name, "'", "''") & "'"
                     Sql += ", " & Hold_Seq_No
                     Sql += ", '" & Hold_Date & "'"
-                    Sql += ", " & Hold_Amount
+                    Sql += ", " & Hold_Amount.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Sql += ", '" & Replace(Hold_Ref_Name, "'", "''") & "'"
                     Sql += ", '" & Replace(Hold_All_Control_Data, "'", "''") & "'"
                     Sql += ", getdate()"
@@ -224,9 +229,11 @@ Partial Module ModTransaction
 
             Hold_Recall_Data = True
         Catch ex As Exception
+            Con.RollBack()
             ShowErrorMsg("ModTransaction", "Hold_Recall_Data", ex)
             Hold_Recall_Data = False
         Finally
+            Con.Close()
             DtTran.Dispose()
         End Try
     End Function
@@ -301,9 +308,9 @@ Partial Module ModTransaction
                         If TypeOf (ctrl) Is TextBox Or TypeOf (ctrl) Is ComboBox Or TypeOf (ctrl) Is Label Then
                             ctrl.Text = Ss(1).ToString
                         ElseIf TypeOf (ctrl) Is CheckBox Then
-                            ' The stored value goes into Tag. Checked and CheckState are not
-                            ' changed here.
-                            ctrl.Tag = Ss(1).ToString
+                            ' The stored value is the saved CheckState. Tag is not changed
+                            ' here.
+                            CType(ctrl, CheckBox).CheckState = CType(CInt(Ss(1).ToString), CheckState)
                         End If
                         If TypeOf (ctrl) Is DataGridView Then
                             Dim Dgv As DataGridView = ctrl
