@@ -217,8 +217,8 @@ Next_Row:
                     Sql += " inner join ("
                     Sql += " Select Item_Code, Item_Stock"
                     Sql += " from Mast_Item with (nolock)"
-                    Sql += " where (" & Allow_Neg_Stock_Comma & ")"
-                    Sql += " ) batch on Item_Code = ItemCode"
+                    Sql += " where (" & FreeDelNote & ") or Item_Code in (Select Item_Bulk_Code from Mast_Item with (nolock) where (" & FreeDelNote & "))"
+                    Sql += " ) batch on Item_Code = Proc_Item_Code"
 
                     If ActionType.ToUpper = "" Then
                         Sql += " left outer join ("
@@ -432,9 +432,9 @@ Next_Row:
 
         Dim SqlStr As String
         Try
-            ' Val reads only the leading digits of the whole string. "15,'12'" passes this test,
-            ' but a list that starts with a quote or with 0 is skipped entirely.
-            If Val(Rn_No) <> 0 Then
+            ' Val reads only the leading digits of the whole string, after any leading quotes.
+            ' "15,'12'" passes this test, but a list that starts with 0 is skipped entirely.
+            If Val(Trim(Rn_No).Trim("'"c)) <> 0 Then
                 Dim Rn_List As New System.Collections.Generic.List(Of String)
                 For Each Rn_Part As String In Rn_No.Split(","c)
                     Dim Rn_Value As Long
