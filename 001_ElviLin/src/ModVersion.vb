@@ -27,11 +27,12 @@ Module ModVersion
         Dim Memory_Stream As New MemoryStream
         Dim Psi As New ProcessStartInfo
         Dim Pss As New Process
+        Dim fs1 As FileStream = Nothing
 
         Try
             If Directory.Exists(MyappPath & "\ElviLin_Updates") = False Then Directory.CreateDirectory(MyappPath & "\ElviLin_Updates")
 
-            Dim fs1 As FileStream = File.Create(MyappPath & "\ElviLin_Updates\ElviLinUpdates.zip")
+            fs1 = File.Create(MyappPath & "\ElviLin_Updates\ElviLinUpdates.zip")
             Show_Message_Status("Downloading ElviLin supported files")
             Sql = "select name from master..sysdatabases where name='ElviLinUpdates'"
             Con.Remove_DataTable("ElviLin_Updates", False)
@@ -67,6 +68,7 @@ Module ModVersion
                 End
             End If
         Catch ex As Exception
+            If fs1 IsNot Nothing Then fs1.Dispose()
             ShowMsg("", "AutoElviLinUpdate", ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
