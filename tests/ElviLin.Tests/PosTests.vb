@@ -743,4 +743,28 @@ Public Class PosTests
     End Sub
 #End Region
 
+#Region "Hold and recall (J61, no POS action calls it)"
+    <Fact>
+    Public Sub Hold_Takes_The_Next_Number_And_Recall_Ticks_The_Held_Box_Again()
+        Dim Head As String = "", Dtl As String = "", Data As String = ""
+        Messages.Clear()
+        Using Pan As New Panel, Tmr As New Timer With {.Interval = 50}
+            AddHandler Tmr.Tick, AddressOf Answer_Messages
+            Tmr.Start()
+            Dim Txt As New TextBox With {.Name = "TxtHoldRef", .Text = "Table 5"}
+            Dim Chk As New CheckBox With {.Name = "ChkHoldParcel", .Tag = "ENABLEHOLDDATA", .Checked = True}
+            Pan.Controls.AddRange({Txt, Chk})
+            Collect_All_Control_Value_2_Hold(Pan, Data)
+            Dim No As Long = Counter("Hold Transaction") + 1
+            Assert.True(Hold_Recall_Data(ClsTransaction.Transaction.nt_sales, 0, Nothing, "", Head, Dtl, Now, 12.5, "", Data, True))
+            Assert.Equal(No, Counter("Hold Transaction"))
+            Txt.Text = "" : Chk.Checked = False
+            Check_Temp_Save(Head, Dtl, ClsTransaction.Transaction.nt_sales)
+            Fill_Hold_Data(Pan, Nothing, No, Head, Dtl, Data)
+            Assert.Equal("Table 5/True/ENABLEHOLDDATA", Txt.Text & "/" & Chk.Checked & "/" & Chk.Tag)
+        End Using
+        Assert.Empty(Messages)
+    End Sub
+#End Region
+
 End Class
