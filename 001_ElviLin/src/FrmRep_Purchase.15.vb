@@ -144,9 +144,9 @@ Partial Public Class FrmRep_Purchase
 			' distributor per invoice keeps one row per item.
 			Sql &= ", Dist_code,Dist_Id, Dist_Name"
 			Sql &= " From " & TmpSqlTable
-			Sql &= " Where"
+			Sql &= " Where 1=1"
 			If Drill_Down_Report_Book_Type > 0 Then
-				Sql &= " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+				Sql &= " and Purc_Book_Type = " & Drill_Down_Report_Book_Type
 			End If
 			If Drill_Down_Report_Query <> String.Empty Then
 				Sql &= " and " & Drill_Down_Report_Query
@@ -237,9 +237,9 @@ Partial Public Class FrmRep_Purchase
 			Sql &= ", Isnull(Sum(closing_Stock),0) as Closing_stock"
 			Sql &= ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
 			Sql &= " From " & TmpSqlTable
-			Sql &= " Where"
+			Sql &= " Where 1=1"
 			If Drill_Down_Report_Book_Type > 0 Then
-				Sql &= " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+				Sql &= " and Purc_Book_Type = " & Drill_Down_Report_Book_Type
 			End If
 			If Drill_Down_Report_Query <> String.Empty Then
 				Sql &= " and " & Drill_Down_Report_Query
@@ -306,9 +306,9 @@ Partial Public Class FrmRep_Purchase
 			Sql &= ", Isnull(Sum(closing_Stock),0) as Closing_stock"
 			Sql &= ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
 			Sql &= " From " & TmpSqlTable
-			Sql &= " Where"
+			Sql &= " Where 1=1"
 			If Drill_Down_Report_Book_Type > 0 Then
-				Sql &= " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+				Sql &= " and Purc_Book_Type = " & Drill_Down_Report_Book_Type
 			End If
 			If Drill_Down_Report_Query <> String.Empty Then
 				Sql &= " and " & Drill_Down_Report_Query
