@@ -24,11 +24,11 @@ Partial Public Class FrmRep_Purchase
             Sql += ", Isnull(Sum(closing_Stock),0) as Closing_stock"
             Sql += ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
             Sql += " From " & TmpSqlTable
-            Sql += " Where"
+            Sql += " Where 1=1"
             ' A book type of 0 or less adds no book-type filter, so every purchase book is
             ' included.
             If Drill_Down_Report_Book_Type > 0 Then
-                Sql += " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+                Sql += " and Purc_Book_Type = " & Drill_Down_Report_Book_Type
             End If
             ' Drill_Down_Report_Query holds the filter passed down from a parent report row. It is
             ' appended with "and" to the book-type condition.
@@ -111,9 +111,9 @@ Partial Public Class FrmRep_Purchase
             Sql += ", Isnull(Sum(closing_Stock),0) as Closing_stock"
             Sql += ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
             Sql += " From " & TmpSqlTable
-            Sql += " Where"
+            Sql += " Where 1=1"
             If Drill_Down_Report_Book_Type > 0 Then
-                Sql += " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+                Sql += " and Purc_Book_Type = " & Drill_Down_Report_Book_Type
             End If
             If Drill_Down_Report_Query <> String.Empty Then
                 Sql += " and " & Drill_Down_Report_Query
