@@ -743,6 +743,27 @@ Public Class PosTests
     End Sub
 #End Region
 
+#Region "Stock check of the save (J43)"
+    ''' <summary>8 of a loose item (type 9) weighing 250 draw 2 of its parent of 1000, which holds 1.</summary>
+    <Fact>
+    Public Sub Stock_Check_Lists_The_Parent_Short_Of_What_A_Loose_Item_Draws()
+        Dim Child As Integer = D.Items(3) - 1, Parent As Integer = D.Items(3) - 2
+        Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Type, Item_Weight, Item_Bulk_Code, Item_Allow_Neg, Item_Stock, Item_Status) values (" &
+                    Child & ", 'C" & D.Tag & "', 'Loose " & D.Tag & "', 9, 250, " & Parent & ", 1, 0, 1), (" & Parent & ", 'B" & D.Tag & "', 'Bulk " & D.Tag & "', 5, 1000, 0, 0, 1, 1)")
+        Try
+            Using Grid As New Bp_Panel.Bp_dataGridView
+                For Each Col As String In {"Sno", "UD_Id", "Name", "Code", "Item_Type", "Qty"}
+                    Grid.Columns.Add(Col, Col)
+                Next
+                Grid.Rows.Add(1, "C" & D.Tag, "Loose " & D.Tag, Child, 9, 8)
+                Assert.Matches("(?s)Stock not available.*Bulk " & D.Tag & " : Qty <B>2", Check_Stock_Exist(ClsTransaction.FromTransaction.Nt_None, Grid, "", 15, 0, ""))
+            End Using
+        Finally
+            Con.Execute("Delete from Mast_Item where Item_Code in (" & Child & ", " & Parent & ")")
+        End Try
+    End Sub
+#End Region
+
 #Region "Hold and recall (J61, no POS action calls it)"
     <Fact>
     Public Sub Hold_Takes_The_Next_Number_And_Recall_Ticks_The_Held_Box_Again()
