@@ -72,7 +72,7 @@ Partial Module ModTransaction
                 End If
             End If
 
-            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), "Dist_GST_Number = '" & Filter_Data & "'", "Dist_GST_Number", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), If(orgFilter <> "", "(" & orgFilter & ") and ", "") & "Dist_GST_Number = '" & Filter_Data & "'", "Dist_GST_Number", DataViewRowState.CurrentRows)
 
             If Tmp_Dv.Count > 0 Then
                 If Tmp_Dv.Count > 1 Then
@@ -89,7 +89,7 @@ Partial Module ModTransaction
                 End If
             End If
 
-            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), "Dist_name like '" & Filter_Data & "%'", "Dist_name", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), If(orgFilter <> "", "(" & orgFilter & ") and ", "") & "Dist_name like '" & Filter_Data & "%'", "Dist_name", DataViewRowState.CurrentRows)
 
             If Tmp_Dv.Count > 0 Then
                 If Tmp_Dv.Count > 1 Then
