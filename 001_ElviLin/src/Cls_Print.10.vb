@@ -31,22 +31,21 @@ Partial Public Class Cls_Print
 
             Line = String.Empty
 
-            For i As Integer = 0 To Session_Print_Ini.Top_Skip
+            For i As Integer = 1 To Session_Print_Ini.Top_Skip
                 Line &= vbNewLine
             Next
 
-            Line = ""
             ' Centring takes half the free width. VB "/" yields a Double and Space rounds it, e.g.
-            ' (40 - 14) / 2 = 13 spaces for "Session Report". A text longer than 40 gives a
-            ' negative count, Space throws and the catch ends the print.
-            Line &= vbNewLine & Space(PageWidth / 2 - Len(Prop_CompName) / 2) & Prop_CompName
+            ' (40 - 14) / 2 = 13 spaces for "Session Report". A name or period longer than 40 gets
+            ' no spaces.
+            Line &= vbNewLine & Space(Math.Max(0, PageWidth / 2 - Len(Prop_CompName) / 2)) & Prop_CompName
 
             Temp_Line = "Session Report"
             Temp_Line = Space((PageWidth - Len(Temp_Line)) / 2) & Temp_Line
             Line &= vbNewLine & Temp_Line
 
             Temp_Line = Prop_Print_Period_Title
-            Temp_Line = Space((PageWidth - Len(Temp_Line)) / 2) & Temp_Line
+            Temp_Line = Space(Math.Max(0, (PageWidth - Len(Temp_Line)) / 2)) & Temp_Line
             Line &= vbNewLine & Temp_Line
 
             If Dv_Head.Count > 0 Then
