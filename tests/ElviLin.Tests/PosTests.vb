@@ -724,6 +724,15 @@ Public Class PosTests
     End Sub
 
     <Fact>
+    Public Sub Quantity_Keeps_A_Fraction_That_Starts_With_Zero()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     Search(Main, D.Item_Id(3) & ".2.05", Keys.Enter)
+                     Assert.Equal("2.05", Grid(Main).Item("Qty", 0).Value)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Saving_A_Ticket_Again_Keeps_Its_Numbers_And_Gives_The_New_Lines_A_New_Order()
         With_Pos(Sub(Main)
                      Dim Bill_No As Long = Save_Ticket(Main, 0, 0)

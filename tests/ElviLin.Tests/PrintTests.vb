@@ -406,6 +406,23 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub J44_A_Ticket_Saved_After_A_Paid_One_Prints_Its_Kot()
+        With_Pos(Sub(Main)
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Tea)
+                     Search(Main, "50", Keys.F8)
+                     Search(Main, "", Keys.F6)
+                     Take_Print("BillPrint.txt")
+                     Open_Table(Main)
+                     Add(Main, Sale_Fixture.Soda)
+                     Search(Main, "", Keys.F6)
+                     Assert.False(IO.File.Exists(MyappPath & "\BillPrint.txt"))
+                     Assert.Matches("PT Soda +1", Take_Print("KotPrint.txt"))
+                 End Sub)
+        Assert.True(Messages.Count = 0, String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
     Public Sub J45_Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
         With_Pos(Sub(Main)
                      Open_Table(Main)

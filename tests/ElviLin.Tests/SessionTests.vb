@@ -166,6 +166,18 @@ Public Class SessionTests
     End Sub
 
     <Fact>
+    Public Sub Both_Reports_Print_A_Company_Name_Wider_Than_The_Slip()
+        Sale_Fixture.Connect()
+        Dim Name As String = "ElviLin Restaurant And Banquet Hall Private Limited"
+        For Each Report As Action(Of Cls_Print) In {Sub(P As Cls_Print) P.Print_Session_Settlement(), Sub(P As Cls_Print) P.Print_Session_Item_Report()}
+            IO.File.Delete(MyappPath & "\SesSettlement.txt")
+            Dim Print_Cls As New Cls_Print With {.Print_CompName = Name, .Print_RefNo = 0, .Print_FromDate = Report_Day, .Print_ToDate = Report_Day, .Print_Pending_Due = False, .Print_Preview = True, .DosMode_Print = True, .Print_Job_Id = 1}
+            Assert.Empty(Sale_Fixture.Answer_Messages(Sub() Report(Print_Cls)))
+            Assert.Contains(Name, Sale_Fixture.Printed_Text("SesSettlement.txt"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Session_Report_Of_A_Period_Without_Sales_Shows_No_Totals()
         With_Session_Form(Sub(F)
                               Dim Text As String = Preview(F, 0, New Date(1990, 1, 1), New Date(1990, 1, 1))
