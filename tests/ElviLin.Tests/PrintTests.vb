@@ -198,6 +198,21 @@ Public Class PrintTests
             Sale_Fixture.Delete_Bill(-9722)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Kot_Layout_Is_Read_From_Its_Own_File_And_A_Failed_Read_Leaves_The_Next_One_Readable()
+        Sale_Fixture.Connect()
+        MyappPath = IO.Path.Combine(IO.Path.GetTempPath(), "ElviLin.PrintTests")
+        IO.Directory.CreateDirectory(MyappPath)
+        IO.File.WriteAllText(MyappPath & "\KotPrint.Ini", "ProfileID=2" & vbNewLine)
+        IO.File.WriteAllText(MyappPath & "\SessionPrint.Ini", "RawPrint=1" & vbNewLine)
+        Assert.Empty(Sale_Fixture.Answer_Messages(Sub() Get_KOT_Print_Config()))
+        Assert.Equal(2, KOT_Print_Ini.Profile_Id)
+        IO.File.WriteAllText(MyappPath & "\KotPrint.Ini", "ProfileID=A" & vbNewLine)
+        Assert.Single(Sale_Fixture.Answer_Messages(Sub() Get_KOT_Print_Config()))
+        Assert.Empty(Sale_Fixture.Answer_Messages(Sub() Get_Session_Print_Config()))
+        Assert.True(Session_Print_Ini.RawPrint)
+    End Sub
 #End Region
 
 #Region "Sales screen"
