@@ -214,6 +214,24 @@ Public Class MasterTests
     End Sub
 
     <Fact>
+    Public Sub Customer_Master_Shows_A_Customer_Without_Dates_After_Another()
+        Dim Tag As String = Unique()
+        TestDb.Connect()
+        Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Phone_Res, Cust_DOB, Cust_MD, Cust_Emotion_Remark, Cust_Status) values (-7105, 'A" & Tag & "', 'Dob " & Tag & "', '111', '19900517', '20150210', 'Window', 1)")
+        Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Phone_Res, Cust_DOB, Cust_Emotion_Remark, Cust_Status) values (-7106, 'B" & Tag & "', 'Nodob " & Tag & "', '222', null, 'Aisle', 1)")
+        Try
+            With_Master(Of FrmCustomer)(2007,
+                Sub(F)
+                    Find(F, 71, F.Cust_Lov, "Dob " & Tag)
+                    Assert.Empty(Answer_Messages(Sub() Find(F, 71, F.Cust_Lov, "Nodob " & Tag)))
+                    Assert.Equal("Aisle/222/01/01/1900", F.TxtCustRemark.Text & "/" & F.TxtCustPhoneRes.Text & "/" & Format(F.DtpDOB.Value, "dd/MM/yyyy"))
+                End Sub)
+        Finally
+            Con.Execute("Delete from Mast_Customer where Cust_Code in (-7105, -7106)")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Customer_Master_Escape_Leaves_The_Search_Tab_Then_Closes()
         With_Master(Of FrmCustomer)(2007,
             Sub(F)
@@ -285,6 +303,24 @@ Public Class MasterTests
                 End Sub)
         Finally
             Con.Execute("Delete from Mast_Distributor where Dist_Code = -7104")
+        End Try
+    End Sub
+    <Fact>
+    Public Sub Distributor_Master_Clears_The_Credit_Days_Of_A_Distributor_Without_Them()
+        Dim Tag As String = Unique()
+        TestDb.Connect()
+        Con.Execute("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Credit_Days, Dist_Status) values (-7107, 'E" & Tag & "', 'Credit " & Tag & "', 30, 1)")
+        Con.Execute("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Credit_Days, Dist_Status) values (-7108, 'F" & Tag & "', 'Cash " & Tag & "', 0, 1)")
+        Try
+            With_Master(Of FrmDistributor)(2014,
+                Sub(F)
+                    Find(F, 61, F.Dist_Lov, "Credit " & Tag)
+                    Assert.Equal("30", F.TxtDistCreditDays.Text)
+                    Find(F, 61, F.Dist_Lov, "Cash " & Tag)
+                    Assert.Equal("", F.TxtDistCreditDays.Text)
+                End Sub)
+        Finally
+            Con.Execute("Delete from Mast_Distributor where Dist_Code in (-7107, -7108)")
         End Try
     End Sub
 #End Region
