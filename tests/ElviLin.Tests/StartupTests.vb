@@ -320,8 +320,8 @@ Public Class StartupTests
         Dim Seen As List(Of String) = Answer(Type_And_OK("secret"), Press(Bp_Message_Box.Dialog_Name, "Button1"), Type_And_OK("Secret"))
         Assert.True(Get_Menu_Approval(1001, Dv))
         Assert.Equal("Menu Password: Invalid Password", Seen(1))
-        Answer(Type_And_OK("MENU_MASTER_PASSWORD"))
-        Assert.True(Get_Menu_Approval(1001, Dv))
+        Answer(Type_And_OK("MENU_MASTER_PASSWORD"), Press(Bp_Message_Box.Dialog_Name, "Button1"), Type_And_OK(""))
+        Assert.False(Get_Menu_Approval(1001, Dv))
         Answer(Type_And_OK(""))
         Assert.False(Get_Menu_Approval(1001, Dv))
     End Sub
