@@ -687,7 +687,7 @@ Public Class Frm_Lov
                 Obj_MyLov = Cust_Lov
                 Lov_Dv = Cust_Lov.Get_DataView
                 '--- Mobile Number Search
-                Lov_Dv.RowFilter = "Cust_Mobile like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
+                Lov_Dv.RowFilter = "Cust_Mobile like '" & Escape_Like_Text(Replace(Txt_Search.Text, "'", "''")) & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Mobile".ToUpper Then Lov_Dv.Sort = "Cust_Mobile"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -695,7 +695,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Phone Number Search
-                Lov_Dv.RowFilter = "Cust_Phone_Res like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
+                Lov_Dv.RowFilter = "Cust_Phone_Res like '" & Escape_Like_Text(Replace(Txt_Search.Text, "'", "''")) & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Phone_Res".ToUpper Then Lov_Dv.Sort = "Cust_Phone_Res"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -703,7 +703,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Customer Id Search
-                Lov_Dv.RowFilter = "Cust_ID like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
+                Lov_Dv.RowFilter = "Cust_ID like '" & Escape_Like_Text(Replace(Txt_Search.Text, "'", "''")) & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_ID".ToUpper Then Lov_Dv.Sort = "Cust_ID"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text
@@ -711,7 +711,7 @@ Public Class Frm_Lov
                 End If
 
                 '--- Customer Name Search
-                Lov_Dv.RowFilter = "Cust_Name like '" & Replace(Txt_Search.Text, "'", "''") & "%'"
+                Lov_Dv.RowFilter = "Cust_Name like '" & Escape_Like_Text(Replace(Txt_Search.Text, "'", "''")) & "%'"
                 If Lov_Dv.Count > 0 Then
                     If Lov_Dv.Sort.ToUpper <> "Cust_Name".ToUpper Then Lov_Dv.Sort = "Cust_Name"
                     Obj_MyLov.TxtSearch.Text = Txt_Search.Text

@@ -321,12 +321,12 @@ TryAgain:
 
         For loop_i As Integer = 1 To UBound(ALLCategoryName_Split)
             If SearchStr <> "" Then SearchStr += " and "
-            SearchStr += "(" & Sort_Name & " like '" & Replace(ALLCategoryName_Split(loop_i), "'", "''") & "%' or " & Sort_Name & " like '% " & Replace(ALLCategoryName_Split(loop_i), "'", "''") & "%')"
+            SearchStr += "(" & Sort_Name & " like '" & Escape_Like_Text(Replace(ALLCategoryName_Split(loop_i), "'", "''")) & "%' or " & Sort_Name & " like '% " & Escape_Like_Text(Replace(ALLCategoryName_Split(loop_i), "'", "''")) & "%')"
         Next
         If SearchStr <> "" Then SearchStr = " and " & SearchStr
 
-        SearchStr = "(" & Sort_Name & " like '" & Replace(ALLCategoryName_Split(0), "'", "''") & "%' or " & _
-                    Sort_Name & " like '% " & Replace(ALLCategoryName_Split(0), "'", "''") & "%')" & _
+        SearchStr = "(" & Sort_Name & " like '" & Escape_Like_Text(Replace(ALLCategoryName_Split(0), "'", "''")) & "%' or " & _
+                    Sort_Name & " like '% " & Escape_Like_Text(Replace(ALLCategoryName_Split(0), "'", "''")) & "%')" & _
                     SearchStr
 
 

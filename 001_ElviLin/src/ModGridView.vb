@@ -77,9 +77,9 @@ Module ModGridView
         End Try
     End Function
 
-    Private Function Escape_Like_Text(ByVal Text As String) As String
+    Friend Function Escape_Like_Text(ByVal Text As String) As String
         Dim Sb As New System.Text.StringBuilder
-        For Each C As Char In Text
+        For Each C As Char In Text & ""
             If C = "["c Or C = "]"c Or C = "*"c Or C = "%"c Then
                 Sb.Append("[").Append(C).Append("]")
             Else

@@ -89,7 +89,7 @@ Partial Module ModTransaction
                 End If
             End If
 
-            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), If(orgFilter <> "", "(" & orgFilter & ") and ", "") & "Dist_name like '" & Filter_Data & "%'", "Dist_name", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con.Con_DataSet.Tables(tbl_name), If(orgFilter <> "", "(" & orgFilter & ") and ", "") & "Dist_name like '" & Escape_Like_Text(Filter_Data) & "%'", "Dist_name", DataViewRowState.CurrentRows)
 
             If Tmp_Dv.Count > 0 Then
                 If Tmp_Dv.Count > 1 Then
@@ -199,7 +199,7 @@ Partial Module ModTransaction
 
             If Search_Alias_Code_WildChar <> "" Then
                 ' With a wildcard of "%", typing AB matches every alias that starts with AB.
-                Tmp_Lov_Dv.RowFilter = searchFilter & "Item_Alias like '" & Filter_Data & Search_Alias_Code_WildChar & "'"
+                Tmp_Lov_Dv.RowFilter = searchFilter & "Item_Alias like '" & Escape_Like_Text(Filter_Data) & Search_Alias_Code_WildChar & "'"
             Else
                 Tmp_Lov_Dv.RowFilter = searchFilter & "Item_Alias = '" & Filter_Data & "'"
             End If
@@ -236,7 +236,7 @@ Partial Module ModTransaction
                 End If
             End If
 
-            Tmp_Lov_Dv.RowFilter = searchFilter & "Item_name like '" & Filter_Data & "%'"
+            Tmp_Lov_Dv.RowFilter = searchFilter & "Item_name like '" & Escape_Like_Text(Filter_Data) & "%'"
 
             If Tmp_Lov_Dv.Count > 0 Then
                 If Tmp_Lov_Dv.Count > 1 Then
