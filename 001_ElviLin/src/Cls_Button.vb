@@ -640,6 +640,14 @@ Public Class Cls_Button
             Me.ForeColor = Prop_ForeColour
         End If
     End Sub
+    ''' <summary>
+    ''' The status timer is released with the button, so a button the panel has disposed stops
+    ''' ticking.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing And Not ThreadTimer Is Nothing Then ThreadTimer.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
     Private Delegate Sub MyDelegate()
     Private Sub Sync_ElapsedTime()
         Try
