@@ -693,6 +693,41 @@ Public Class PosTests
     End Sub
 #End Region
 
+#Region "On-screen keys and button panels (J34, J41)"
+    <Fact>
+    Public Sub The_On_Screen_Caps_Lock_Types_Capitals_As_Its_Keys_Show()
+        Using Frm As New Form With {.ClientSize = New Size(800, 300)}
+            Dim Pad As New Cls_KeyPad With {.KeypadType = Cls_KeyPad.Enum_KeyPad_Type.Alpha, .Size = Frm.ClientSize}
+            Frm.Controls.Add(Pad)
+            Pad.On_CreateControl()
+            Dim Typed As String = ""
+            AddHandler Pad.Keypad_Text, Sub(Name As String, Data As String) Typed &= Data
+            For Each Key As Keys In {Keys.CapsLock, Keys.A, Keys.CapsLock, Keys.B}
+                Click(Pad.Controls(Key.ToString))
+            Next
+            Assert.Equal("Ab", Typed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_Button_Panel_Shows_Its_Pages_Again_When_More_Rows_Come_Than_Fit()
+        Dim Notes As New DataTable
+        Notes.Columns.Add("Kn_Code") : Notes.Columns.Add("Kn_Name")
+        Notes.Rows.Add("1", "One")
+        Using Frm As New Form With {.ClientSize = New Size(400, 300)}
+            Dim Pan As New Cls_BtnPanel With {.Panel_Type = Enum_ButtonType.Kitchen_Notes, .DView = Notes.DefaultView, .Rows_Count = 1, .Columns_Count = 2, .Show_PageCount = False, .Size = Frm.ClientSize}
+            Frm.Controls.Add(Pan)
+            Frm.Show()
+            Pan.On_CreateControl()
+            ' Three rows no longer fit the two buttons of a page: the page bar comes back.
+            Notes.Rows.Add("2", "Two") : Notes.Rows.Add("3", "Three")
+            Pan.Load_Controls()
+            Assert.True(Pan.Controls("Flp_Page").Visible)
+            Assert.Equal(2, Pan.Controls("Flp_Page").Controls.Count)
+        End Using
+    End Sub
+#End Region
+
 #Region "Rules: calculation, quantity, numbers"
     <Fact>
     Public Sub Calc_Total_Takes_Bill_Discount_Then_Adds_Exclusive_Tax_And_Service_Charge()
