@@ -593,8 +593,10 @@ Partial Public Class FrmMain
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
             Str = " " & Application.ProductName & " [" & InstComp_Name.ToUpper & "]"
-            e.Graphics.DrawString(Str, New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.Gray), ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
-            e.Graphics.DrawString(Str, New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.White), ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+            Using Title_Font As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), Shadow_Brush As New SolidBrush(Color.Gray), Text_Brush As New SolidBrush(Color.White)
+                e.Graphics.DrawString(Str, Title_Font, Shadow_Brush, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
+                e.Graphics.DrawString(Str, Title_Font, Text_Brush, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+            End Using
         End Using
     End Sub
 
