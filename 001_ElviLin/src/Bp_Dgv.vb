@@ -102,8 +102,8 @@ Public Class Bp_Dgv
             Dim Props = System.ComponentModel.TypeDescriptor.GetProperties(List_Item)
             Dim Item_Value As Object = Props.Find(Cell.ValueMember & "", True)?.GetValue(List_Item)
             Dim Item_Text As Object = If(Props.Find(Cell.DisplayMember & "", True)?.GetValue(List_Item), List_Item)
-            If CStr(Item_Value & "") = CStr(Value & "") Then Return Nothing
-            If Found Is Nothing And (List_Item Is Value Or CStr(Item_Text & "") = CStr(Value & "")) Then Found = Item_Value
+            If Item_Value & "" = Value & "" Then Return Nothing
+            If Found Is Nothing And (List_Item Is Value Or Item_Text & "" = Value & "") Then Found = Item_Value
         Next
         Return Found
     End Function
@@ -131,7 +131,7 @@ Public Class Bp_Dgv
     Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
         If e.ColumnIndex >= 0 And e.RowIndex >= 0 Then
             If Column_Tag(e.ColumnIndex).Contains("PASSWORD") And Not IsNothing(e.Value) Then
-                e.Value = New String("*"c, Len(CStr(e.Value & "")))
+                e.Value = New String("*"c, Len(e.Value & ""))
                 e.FormattingApplied = True
             End If
         End If
@@ -159,7 +159,7 @@ Public Class Bp_Dgv
                 End If
             End With
             If Column_Tag(e.ColumnIndex).Contains("PASSWORD") Then
-                Item(e.ColumnIndex, e.RowIndex).Tag = CStr(Item(e.ColumnIndex, e.RowIndex).Value & "")
+                Item(e.ColumnIndex, e.RowIndex).Tag = Item(e.ColumnIndex, e.RowIndex).Value & ""
             End If
         End If
         MyBase.OnCellValueChanged(e)
