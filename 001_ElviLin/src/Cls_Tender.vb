@@ -922,7 +922,7 @@ Public Class Cls_Tender
             With DgvTender
                 For Row = 0 To .RowCount - 1
                     If Val(.Item(2, Row).Value) = 0 Then Exit For
-                    Paid = Val(Con.GetValue("select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @p0 and Bill_Paym_TenderCode = @p1", CLng(Bill_No), CLng(Val(.Item(19, Row).Value))) & "")
+                    Paid = Val(Con.GetValue("select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @p0 and Bill_Paym_TenderCode = @p1", Bill_No, CLng(Val(.Item(19, Row).Value))) & "")
                     If Paid <> 0 Then
                         .Item(17, Row).Value = Format(Paid, "#0.00")
                         .Item(1, Row).Value = Format(Paid, "#0.00")
