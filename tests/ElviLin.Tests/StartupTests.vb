@@ -174,7 +174,7 @@ Public Class StartupTests
         Get_Session_Print_Config()
         Assert.True(Session_Print_Ini.RawPrint)
         Assert.Equal("Thank You - Visit Again", Sales_Print_Ini.Message_1)
-        Assert.Equal(1, CInt(KOT_Print_Ini.Profile_Id))
+        Assert.Equal(1, KOT_Print_Ini.Profile_Id)
     End Sub
 
     <Fact>
