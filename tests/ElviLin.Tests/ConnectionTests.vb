@@ -132,7 +132,7 @@ Public Class ConnectionTests
         End Try
     End Sub
 
-    ''' <summary>Result columns carry the spelling of the statement, else of the schema (G3), and
+    ''' <summary>Result columns carry the spelling of the statement, else of the schema, and
     ''' GetValue gives Nothing for no row.</summary>
     <Fact>
     Public Sub Columns_Come_Back_As_Spelled_And_No_Row_Is_Nothing()

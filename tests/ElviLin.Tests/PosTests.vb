@@ -87,7 +87,7 @@ Public Class PosData
 End Class
 
 ''' <summary>
-''' Point of sale, menu 3001 (jobs J32–J43, J51–J56, J60): the table screen and the sales screen with
+''' Point of sale, menu 3001: the table screen and the sales screen with
 ''' its ticket, opened and driven as FrmMain joins them (FrmMain.Mnu_Check_In, steward and table
 ''' buttons, product and action buttons, the search box), then the rules the ticket rests on.
 ''' </summary>
@@ -317,7 +317,7 @@ Public Class PosTests
     End Function
 #End Region
 
-#Region "Table screen and dine-in ticket (J32, J33, J38, J43, J60)"
+#Region "Table screen and dine-in ticket"
     <Fact>
     Public Sub Pos_Opens_The_Tables_And_A_Table_Opens_After_A_Steward_Is_Chosen()
         With_Pos(Sub(Main)
@@ -409,7 +409,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Search box, quantity and notes (J39, J40, J41, J42)"
+#Region "Search box, quantity and notes"
     <Fact>
     Public Sub Search_Box_Adds_By_Code_Dot_Quantity_And_A_Typed_Number_Is_The_Next_Quantity()
         With_Pos(Sub(Main)
@@ -483,7 +483,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Void and compliment (J51, J52)"
+#Region "Void and compliment"
     <Fact>
     Public Sub Cancel_Drops_A_New_Line_Void_Keeps_A_Saved_One_And_Cancel_Void_Restores_It()
         With_Pos(Sub(Main)
@@ -538,7 +538,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Several tickets, change table, merge (J37, J53, J55, J56)"
+#Region "Several tickets, change table, merge"
     <Fact>
     Public Sub Add_Ticket_Starts_A_Second_Ticket_And_The_Table_Then_Shows_Its_Tickets()
         With_Pos(Sub(Main)
@@ -624,7 +624,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Delivery and takeaway customers (J34, J35, J36, J54)"
+#Region "Delivery and takeaway customers"
     ''' <summary>The customer list of the table screen (Select Customer), searched for Text.</summary>
     Private Shared Function Customer_List(ByVal Main As FrmMain, ByVal Order_Button As String, ByVal Text As String) As Frm_Lov
         Click(Field(Tables(Main), Order_Button))

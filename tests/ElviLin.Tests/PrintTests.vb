@@ -157,7 +157,7 @@ Friend Module Sale_Fixture
 End Module
 
 ''' <summary>
-''' Point of sale printing and settling (J44-J50, J58, J59): the KOT, the bill in Windows and DOS
+''' Point of sale printing and settling: the KOT, the bill in Windows and DOS
 ''' mode, the payment rows and bill series of a settled bill, its stock, reprint and edit.
 ''' </summary>
 Public Class PrintTests
@@ -379,7 +379,7 @@ Public Class PrintTests
     End Function
 #End Region
 
-#Region "Ticket, pre-bill and tender (J44-J49)"
+#Region "Ticket, pre-bill and tender"
     <Fact>
     Public Sub J44_Saving_A_Ticket_Prints_The_Kot_Of_Its_New_Order()
         With_Pos(Sub(Main)
@@ -556,7 +556,7 @@ Public Class PrintTests
     End Sub
 #End Region
 
-#Region "Settled bills (J50, J58, J59)"
+#Region "Settled bills"
     <Fact>
     Public Sub J50_Settled_Bills_Take_The_Next_Numbers_Of_The_Bill_Series()
         With_Pos(Sub(Main)

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Purchase entry (menu 6001, J69) opened as FrmMain.Call_Menu opens it and driven through its
+''' Purchase entry (menu 6001) opened as FrmMain.Call_Menu opens it and driven through its
 ''' distributor box, item grid, totals grid and function keys (F6 Save), then the rules it rests on:
 ''' the totals of the purchase formula, the header and line inserts with the distributor's terms,
 ''' the stock a purchase line brings in, the refused entries and the text print. A distributor and
@@ -133,7 +133,7 @@ Public Class PurchaseTests
 
 #Region "Job"
     ''' <summary>
-    ''' J69: a purchase of three items (one with free quantity and a discount, a 2% cash discount
+    ''' A purchase of three items (one with free quantity and a discount, a 2% cash discount
     ''' over all) is saved in one go: header, lines, a batch per line and the stock.
     ''' </summary>
     <Fact>

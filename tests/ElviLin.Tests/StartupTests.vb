@@ -3,7 +3,7 @@ Imports System.Threading
 
 ''' <summary>
 ''' Start-up, registration, licence, print settings, main window, version and client checks, login
-''' by PIN, main menu, About and exit (jobs J01-J10), then the rules they rest on. The program is
+''' by PIN, main menu, About and exit, then the rules they rest on. The program is
 ''' opened as it opens itself: the default FrmMain is shown and its login, menu and dialogs are
 ''' driven through their own controls; every dialog a test reaches is answered by the test.
 ''' </summary>
