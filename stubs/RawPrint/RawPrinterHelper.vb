@@ -16,8 +16,4 @@ Namespace RawPrint
         End Function
     End Class
 
-    ''' <summary>Named by an Imports line of the program; it has no members of its own.</summary>
-    Public Module IRawPrinter
-    End Module
-
 End Namespace
