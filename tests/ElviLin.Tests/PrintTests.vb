@@ -171,7 +171,7 @@ Public Class PrintTests
     End Function
 
     <Fact>
-    Public Sub J44_Kot_Of_A_Saved_Ticket_Lists_Its_Items_And_Quantities()
+    Public Sub Kot_Of_A_Saved_Ticket_Lists_Its_Items_And_Quantities()
         Sale_Fixture.Connect()
         Sale_Fixture.Ticket(-9721, (Sale_Fixture.Tea, 2D), (Sale_Fixture.Paneer, 1D))
         Try
@@ -381,7 +381,7 @@ Public Class PrintTests
 
 #Region "Ticket, pre-bill and tender"
     <Fact>
-    Public Sub J44_Saving_A_Ticket_Prints_The_Kot_Of_Its_New_Order()
+    Public Sub Saving_A_Ticket_Prints_The_Kot_Of_Its_New_Order()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea, 2)
@@ -403,7 +403,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J44_A_Save_That_Sends_No_New_Line_Prints_No_Kot()
+    Public Sub A_Save_That_Sends_No_New_Line_Prints_No_Kot()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea)
@@ -421,7 +421,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J44_A_Ticket_Saved_After_A_Paid_One_Prints_Its_Kot()
+    Public Sub A_Ticket_Saved_After_A_Paid_One_Prints_Its_Kot()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea)
@@ -438,7 +438,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J45_Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
+    Public Sub Print_Bill_Saves_Prints_And_Locks_A_New_Ticket_And_Unlock_Frees_It()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea, 2)
@@ -459,7 +459,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J46_Quick_Cash_Saves_A_Bill_With_The_Change_Takes_The_Stock_And_Prints_It()
+    Public Sub Quick_Cash_Saves_A_Bill_With_The_Change_Takes_The_Stock_And_Prints_It()
         With_Pos(Sub(Main)
                      Dim Tea_Stock As Decimal = Stock(Sale_Fixture.Tea)
                      Open_Table(Main)
@@ -478,7 +478,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J47_Settle_Takes_A_Card_Payment_On_The_Full_Tender_Panel()
+    Public Sub Settle_Takes_A_Card_Payment_On_The_Full_Tender_Panel()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Paneer)
@@ -494,7 +494,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J48_J49_Split_Cash_And_Card_After_A_Ten_Percent_Discount()
+    Public Sub Split_Cash_And_Card_After_A_Ten_Percent_Discount()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea, 2)
@@ -523,7 +523,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J48_The_Next_Ticket_Starts_Without_The_Paid_Bills_Discount()
+    Public Sub The_Next_Ticket_Starts_Without_The_Paid_Bills_Discount()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Tea)
@@ -558,7 +558,7 @@ Public Class PrintTests
 
 #Region "Settled bills"
     <Fact>
-    Public Sub J50_Settled_Bills_Take_The_Next_Numbers_Of_The_Bill_Series()
+    Public Sub Settled_Bills_Take_The_Next_Numbers_Of_The_Bill_Series()
         With_Pos(Sub(Main)
                      For Each Amount As String In {"50", "50"}
                          Open_Table(Main)
@@ -575,7 +575,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J58_Reprint_Prints_A_Settled_Bill_As_Duplicate()
+    Public Sub Reprint_Prints_A_Settled_Bill_As_Duplicate()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      Add(Main, Sale_Fixture.Soda)
@@ -595,7 +595,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J59_Editing_A_Settled_Bill_Posts_Its_Stock_And_Payment_Again()
+    Public Sub Editing_A_Settled_Bill_Posts_Its_Stock_And_Payment_Again()
         With_Pos(Sub(Main)
                      Open_Table(Main)
                      ' Edit Bill is offered for dine-in when bills are paid first (no KOT).
@@ -624,7 +624,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J59_Editing_A_Paid_Takeaway_Bill_Asks_Only_What_Is_Still_Due()
+    Public Sub Editing_A_Paid_Takeaway_Bill_Asks_Only_What_Is_Still_Due()
         With_Pos(Sub(Main)
                      Dim Board As Frm_Table = Field(Main, "MyFrmTable")
                      Click(Field(Board, "Btn_TakeAway"))

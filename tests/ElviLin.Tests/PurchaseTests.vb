@@ -137,7 +137,7 @@ Public Class PurchaseTests
     ''' over all) is saved in one go: header, lines, a batch per line and the stock.
     ''' </summary>
     <Fact>
-    Public Sub J69_Purchase_Entry_Saves_Three_Lines_Into_Stock()
+    Public Sub Purchase_Entry_Saves_Three_Lines_Into_Stock()
         Dim Print_Setting As Integer = Config_Var_Print_Purchase_Value
         Config_Var_Print_Purchase_Value = 0
         Try

@@ -69,7 +69,7 @@ Public Class SessionTests
 
 #Region "Start and end"
     <Fact>
-    Public Sub J62_Start_Session_Opens_A_Session_With_The_1900_Sentinels()
+    Public Sub Start_Session_Opens_A_Session_With_The_1900_Sentinels()
         Sale_Fixture.Connect()
         Con.Execute("Update Tran_Session_Head set Sess_Closing_Time = getdate() where year(Sess_Closing_Time) = 1900")
         Dim Last As Long = Val(Con.GetValue("Select isnull(max(Sess_Code), 0) from Tran_Session_Head") & "")
@@ -86,7 +86,7 @@ Public Class SessionTests
     End Sub
 
     <Fact>
-    Public Sub J63_End_Session_Is_Refused_While_A_Ticket_Is_Open_And_Closes_The_Day_Once_Settled()
+    Public Sub End_Session_Is_Refused_While_A_Ticket_Is_Open_And_Closes_The_Day_Once_Settled()
         Sale_Fixture.Connect()
         If Check_Session_Exist().Count = 0 Then Create_Session(Now.Date, Till_Name, Login_Id)
         Sale_Fixture.Without_Other_Tickets(
@@ -124,7 +124,7 @@ Public Class SessionTests
     End Sub
 
     <Fact>
-    Public Sub J64_Session_Report_Previews_Sales_Discounts_Tenders_Users_And_Categories()
+    Public Sub Session_Report_Previews_Sales_Discounts_Tenders_Users_And_Categories()
         Sale_Fixture.Connect()
         Two_Bills()
         With_Session_Form(Sub(F)
@@ -142,7 +142,7 @@ Public Class SessionTests
     End Sub
 
     <Fact>
-    Public Sub J65_Item_Report_Previews_Categories_And_Items_With_Totals_And_Shares()
+    Public Sub Item_Report_Previews_Categories_And_Items_With_Totals_And_Shares()
         Sale_Fixture.Connect()
         Two_Bills()
         With_Session_Form(Sub(F)

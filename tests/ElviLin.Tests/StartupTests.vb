@@ -118,7 +118,7 @@ Public Class StartupTests
 
 #Region "Jobs"
     <Fact>
-    Public Sub J01_Date_Format_Changed_To_MMddyyyy_Passes_Check()
+    Public Sub Date_Format_Changed_To_MMddyyyy_Passes_Check()
         Dim Saved As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
         Try
             Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
@@ -133,19 +133,19 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J02_First_Start_Registers_And_Reads_Register_Ini()
+    Public Sub First_Start_Registers_And_Reads_Register_Ini()
         IO.File.Delete(Cls_RegisterIni.File_Path)
         Try
             Answer(Tuple.Create(Of String, Action(Of Form))("FrmRegister", Sub(F)
                                                                              F.Controls("Cmb_Installation_Type").Text = "Client"
-                                                                             F.Controls("Txt_Till_Name").Text = "Till_J02"
+                                                                             F.Controls("Txt_Till_Name").Text = "Till_Typed"
                                                                              F.Controls("Txt_Server").Text = "127.0.0.1"
                                                                              F.Controls("Txt_Password").Text = "elvilin"
                                                                              CType(F.Controls("Btn_OK"), Button).PerformClick()
                                                                          End Sub))
             Get_App_Details()
             Assert.Equal("Client", Instal_Type)
-            Assert.Equal("Till_J02", Till_Name)
+            Assert.Equal("Till_Typed", Till_Name)
             Assert.Equal("127.0.0.1", Server_DataSource)
             Assert.True(IO.File.Exists(IO.Path.Combine(MyappPath, "Register.ini")))
         Finally
@@ -154,7 +154,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J03_Connects_And_Runs_As_Demo_Without_Licence()
+    Public Sub Connects_And_Runs_As_Demo_Without_Licence()
         Write_Register()
         Get_App_Details()
         Assert.False(MyLic.Check_Validity())
@@ -164,7 +164,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J04_Print_Settings_Read_From_Shipped_Ini_Files()
+    Public Sub Print_Settings_Read_From_Shipped_Ini_Files()
         MyappPath = AppDir
         Session_Print_Ini.RawPrint = False
         Sales_Print_Ini.Message_1 = ""
@@ -178,7 +178,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J05_J06_J07_Main_Window_Loads_Masters_And_Passes_Start_Checks()
+    Public Sub Main_Window_Loads_Masters_And_Passes_Start_Checks()
         ' A Client installation with no other machine connected passes the client count as well.
         Dim Main As Form = Open_Program("Client")
         Try
@@ -198,7 +198,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J08_Login_By_Pin_Opens_Main_Menu()
+    Public Sub Login_By_Pin_Opens_Main_Menu()
         Dim Main As Form = Open_Program()
         Try
             Assert.Contains("Admin PIN : 1234", Find_Control(Find_Form("MyFrmLogin"), "Lbl_Pin").Text)
@@ -218,7 +218,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J09_Main_Buttons_Show_Sub_Menus_And_About()
+    Public Sub Main_Buttons_Show_Sub_Menus_And_About()
         Dim Main As Form = Open_Program()
         Try
             Login("1234")
@@ -243,7 +243,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J10_Exit_From_Menu_Asks_And_Closes()
+    Public Sub Exit_From_Menu_Asks_And_Closes()
         Dim Main As Form = Open_Program()
         Login("1234")
         Wait_For(Function() Find_Form("MyFrmMenu") IsNot Nothing)
@@ -257,7 +257,7 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub J10_Escape_On_Login_Keypad_Closes_Without_Asking()
+    Public Sub Escape_On_Login_Keypad_Closes_Without_Asking()
         Dim Main As Form = Open_Program()
         Touch(Find_Control(Find_Form("MyFrmLogin"), "Escape"))
         Assert.True(Main.IsDisposed)
