@@ -693,7 +693,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "On-screen keys and button panels (J34, J41)"
+#Region "On-screen keys and button panels"
     <Fact>
     Public Sub The_On_Screen_Caps_Lock_Types_Capitals_As_Its_Keys_Show()
         Using Frm As New Form With {.ClientSize = New Size(800, 300)}
@@ -787,7 +787,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Stock check of the save (J43)"
+#Region "Stock check of the save"
     ''' <summary>8 of a loose item (type 9) weighing 250 draw 2 of its parent of 1000, which holds 1.</summary>
     <Fact>
     Public Sub Stock_Check_Lists_The_Parent_Short_Of_What_A_Loose_Item_Draws()
@@ -808,7 +808,7 @@ Public Class PosTests
     End Sub
 #End Region
 
-#Region "Hold and recall (J61, no POS action calls it)"
+#Region "Hold and recall (no POS action calls it)"
     <Fact>
     Public Sub Hold_Takes_The_Next_Number_And_Recall_Ticks_The_Held_Box_Again()
         Dim Head As String = "", Dtl As String = "", Data As String = ""
