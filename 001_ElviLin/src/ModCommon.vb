@@ -316,17 +316,17 @@ TryAgain:
     Public Function Get_Search_Text(ByVal SearchStr As String, ByVal Sort_Name As String) As String
         'Search the combined category words in any order.
         Dim ALLCategoryName_Split As Array
-        ALLCategoryName_Split = Split(SearchStr.Trim(), " ")
+        ALLCategoryName_Split = Split(Escape_Like_Text(SearchStr.Trim()), " ")
         SearchStr = ""
 
         For loop_i As Integer = 1 To UBound(ALLCategoryName_Split)
             If SearchStr <> "" Then SearchStr += " and "
-            SearchStr += "(" & Sort_Name & " like '" & Escape_Like_Text(Replace(ALLCategoryName_Split(loop_i), "'", "''")) & "%' or " & Sort_Name & " like '% " & Escape_Like_Text(Replace(ALLCategoryName_Split(loop_i), "'", "''")) & "%')"
+            SearchStr += "(" & Sort_Name & " like '" & Replace(ALLCategoryName_Split(loop_i), "'", "''") & "%' or " & Sort_Name & " like '% " & Replace(ALLCategoryName_Split(loop_i), "'", "''") & "%')"
         Next
         If SearchStr <> "" Then SearchStr = " and " & SearchStr
 
-        SearchStr = "(" & Sort_Name & " like '" & Escape_Like_Text(Replace(ALLCategoryName_Split(0), "'", "''")) & "%' or " & _
-                    Sort_Name & " like '% " & Escape_Like_Text(Replace(ALLCategoryName_Split(0), "'", "''")) & "%')" & _
+        SearchStr = "(" & Sort_Name & " like '" & Replace(ALLCategoryName_Split(0), "'", "''") & "%' or " & _
+                    Sort_Name & " like '% " & Replace(ALLCategoryName_Split(0), "'", "''") & "%')" & _
                     SearchStr
 
 
