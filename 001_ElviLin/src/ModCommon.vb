@@ -437,14 +437,14 @@ TryAgain:
         Dim Password As String
         Try
             Password = InputBox(Message, Title, Default_Value)
-            If Password = Format(Date.Today, "yyyyMMdd") Then
+            If Password <> String.Empty And New DataView(Con.Con_DataSet.Tables("Mast_User"), "User_Password = '" & Replace(Password, "'", "''") & "' and User_Status = 1 and User_Admin = 1", "", DataViewRowState.CurrentRows).Count > 0 Then
                 Return True
             Else
                 Return False
             End If
         Catch ex As Exception
             Call ShowErrorMsg("", "Check_Runtime_Password", ex)
-            Return True
+            Return False
         End Try
     End Function
 

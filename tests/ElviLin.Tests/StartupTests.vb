@@ -306,6 +306,19 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub Check_Runtime_Password_Takes_An_Admin_Password_Not_The_Date()
+        Dim Password As String = Admin_Password()
+        Dim Type_In_Box = Function(Text As String) Tuple.Create(Of String, Action(Of Form))("Runtime", Sub(F)
+                                                                                                             F.Controls.OfType(Of TextBox).First.Text = Text
+                                                                                                             F.AcceptButton.PerformClick()
+                                                                                                         End Sub)
+        Answer(Type_In_Box(Format(Date.Today, "yyyyMMdd")))
+        Assert.False(Check_Runtime_Password("Runtime", "Password", ""))
+        Answer(Type_In_Box(Password))
+        Assert.True(Check_Runtime_Password("Runtime", "Password", ""))
+    End Sub
+
+    <Fact>
     Public Sub Get_Menu_Approval_Asks_The_Menu_Password()
         Dim Dt As New DataTable("Mast_Menu_Rights_Password")
         Dt.Columns.Add("Menu_Id", GetType(Integer))
