@@ -387,8 +387,8 @@ Module ModTender
                 ' here in order.
                 Sql = GetSql_Payment()
 
-                Sql = Sql & " values (" & Paym_RefNo & ","
-                Sql = Sql & CLng(Val(Arr_Paym(FlexTender_Type)))
+                Sql = Sql & " values (" & Paym_RefNo & "," & Val(Transaction_Type) & "," & bno & ","
+                Sql = Sql & CLng(Val(Arr_Paym(FlexTender_Type))) & "," & Val(Arr_Paym(FlexTender_Code))
 
 
                 Sql = Sql & "," & Paym_Amount & "," & Paym_Tender_Amt & "," & Paym_Tender_Excess
@@ -396,14 +396,14 @@ Module ModTender
 
 
                 Sql = Sql & "," & CLng(Val(Arr_Paym(FlexTender_AcctLedger))) & "," & Val(Arr_Paym(FlexTender_RefSerPer))
-                Sql = Sql & "," & Val(Arr_Paym(FlexTender_RefSerAmt)) & "," & Val(Arr_Paym(FlexTender_Code))          '2280127  '2280214
+                Sql = Sql & "," & Val(Arr_Paym(FlexTender_RefSerAmt))          '2280127  '2280214
 
 
+                Sql = Sql & ",'" & authcode & "'" '2240204
+                Sql = Sql & ",'" & eftPOS_ApproveCode & "'"
+                Sql = Sql & ",'" & eftPOS_SlipNumber & "'"
                 ' The timestamp comes from the database server's clock, not the till's.
                 Sql = Sql & ",Getdate()"       '2280929
-                Sql = Sql & "," & authcode '2240204
-                Sql = Sql & "," & eftPOS_ApproveCode
-                Sql = Sql & "," & eftPOS_SlipNumber
                 Sql = Sql & ")"
 
                 Con.Execute(Sql)                    '2281224

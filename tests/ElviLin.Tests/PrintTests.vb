@@ -750,6 +750,24 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub Insert_Payment_Details_Writes_Each_Tender_Under_Its_Transaction()
+        Sale_Fixture.Connect()
+        Sale_Fixture.Delete_Bill(-9745)
+        Paym_Result = Cash_And_Card()
+        Try
+            Insert_Payment_Details(-9745, 0, 0, 1, 580, 0, 0, 0, 0, "", 0, -9745, 1, "15", 0)
+            Con.Remove_DataTable("Print_Test_Paym", False)
+            Con.Fill_DataSet("Select * from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = -9745 Order by Bill_Paym_TenderType", "Print_Test_Paym", False)
+            Dim Rows As DataRowCollection = Con.Con_DataSet.Tables("Print_Test_Paym").Rows
+            Assert.Equal(2, Rows.Count)
+            Assert.Equal("1/1/480.00/500.00/20.00", String.Join("/", Rows(0)("Bill_Paym_TenderType"), Rows(0)("Bill_Paym_TenderCode"), Format(Rows(0)("Bill_Paym_Amount"), "0.00"), Format(Rows(0)("Bill_Paym_Tender"), "0.00"), Format(Rows(0)("Bill_Paym_Balance"), "0.00")))
+            Assert.Equal("4/4/102.00/2.00", String.Join("/", Rows(1)("Bill_Paym_TenderType"), Rows(1)("Bill_Paym_TenderCode"), Format(Rows(1)("Bill_Paym_Amount"), "0.00"), Format(Rows(1)("Bill_Paym_SrvAmt"), "0.00")))
+        Finally
+            Sale_Fixture.Delete_Bill(-9745)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Gst_Is_Split_Half_To_Sgst_And_The_Rest_To_Cgst()
         Assert.Equal(4.95, Get_GST_Amt(9.9), 6)
         Assert.Equal(4.95, Get_GST_Amt(9.9, True), 6)
