@@ -1529,6 +1529,7 @@ Public Class Cls_Ticket
                     New_Row(New DataView(Dv.Table, "Item_Code = " & Val(Dv(index)("Bill_Item_Code") & ""), "", DataViewRowState.CurrentRows), Val(Dv(index)("Bill_Qty") & ""), Ord_No, Ord_Time)
                     .Item("Pkd_Date", index).Value = Dv(index)("Bill_Ord_Time")
                     .Item("Return_Qty", index).Value = Val(Dv(index)("Bill_Void_Qty") & "")
+                    .Item("Return_Qty", index).Tag = .Item("Return_Qty", index).Value
 
                     .Item("Rate", index).Value = Val(Dv(index)("Bill_Selling") & "")
                     .Item("Item_Discount_Perc_1", index).Value = Format(Val(Dv(index)("Bill_Item_Disc_Perc") & ""), "#0.0000")
