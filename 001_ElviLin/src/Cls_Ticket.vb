@@ -1699,7 +1699,7 @@ Public Class Cls_Ticket
     ''' <summary>
     ''' Changes the quantity of the first marked row only.
     ''' </summary>
-    Public Sub Update_Qty(ByVal Qty As Integer, ByVal IsAdd As Boolean)
+    Public Sub Update_Qty(ByVal Qty As Double, ByVal IsAdd As Boolean)
         Dim Pan_Item_ As New Cls_ItemPanel
         Try
             With Bp_Item
