@@ -514,6 +514,23 @@ Public Class PosTests
     End Sub
 
     <Fact>
+    Public Sub A_Voided_Line_Stays_Void_When_The_Ticket_Is_Saved_Again()
+        With_Pos(Sub(Main)
+                     Dim Bill_No As Long = Save_Ticket(Main, 0, 0, 1)
+                     Open_Table(Main, 0)
+                     Tap(Main, 1)
+                     Action(Main, 1514)
+                     Search(Main, "", Keys.F6)
+                     Open_Table(Main, 0)
+                     Add_Item(Main, 2)
+                     Search(Main, "", Keys.F6)
+                     Dim Dtl As DataView = Lines(Bill_No)
+                     Assert.Equal(3, Dtl.Count)
+                     Assert.Equal("0/1/1", Val(Dtl(1)("Bill_Qty")) & "/" & Val(Dtl(1)("Bill_Void_Qty")) & "/" & Dtl(1)("Bill_is_Void"))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Item_Compliment_Frees_A_Line_And_Bill_Compliment_The_Whole_Ticket()
         With_Pos(Sub(Main)
                      Open_Table(Main, 0)
