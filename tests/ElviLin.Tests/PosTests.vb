@@ -454,6 +454,20 @@ Public Class PosTests
     End Sub
 
     <Fact>
+    Public Sub Plus_And_Qty_Keep_A_Decimal_Quantity()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     Search(Main, D.Item_Id(3) & ".2.5", Keys.Enter)
+                     Tap(Main, 0)
+                     Action(Main, 1511)
+                     Assert.Equal("3.5", Grid(Main).Item("Qty", 0).Value & "")
+                     Search(Main, "1.5")
+                     Action(Main, 1513)
+                     Assert.Equal("1.5", Grid(Main).Item("Qty", 0).Value & "")
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Item_Kitchen_Note_And_Ticket_Note_Are_Saved_With_The_Ticket()
         With_Pos(Sub(Main)
                      Open_Table(Main, 0)
