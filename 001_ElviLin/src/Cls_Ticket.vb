@@ -458,9 +458,13 @@ Public Class Cls_Ticket
         Tender_Type = ""
         Ticket_Paym_Result = ""
 
-        ' Removes all order and item panels. The grid is then emptied so row indexes and panel
-        ' names start again from 0.
+        ' Removes all order and item panels and disposes them, so their window handles and
+        ' handlers go too; Pan_Item no longer points at one of them. The grid is then emptied so
+        ' row indexes and panel names start again from 0.
+        Dim Old_Panels As List(Of Control) = Pan_Fill.Controls.Cast(Of Control).ToList
         Pan_Fill.Controls.Clear()
+        Old_Panels.ForEach(Sub(Old_Panel) Old_Panel.Dispose())
+        Pan_Item = Nothing
         Bp_Item.RowCount = 0
 
         Bot_Txt_Balance.Text = ""

@@ -407,6 +407,19 @@ Public Class PosTests
                      Assert.True(Main.IsDisposed, String.Join("|", Messages))
                  End Sub)
     End Sub
+
+    <Fact>
+    Public Sub A_New_Ticket_Disposes_The_Lines_Of_The_Ticket_Before()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     Add_Item(Main, 0)
+                     Add_Item(Main, 1)
+                     Dim Old As List(Of Control) = Ticket(Main).Controls("Pan_Fill").Controls.Cast(Of Control).ToList()
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(3, Old.Count)
+                     Assert.All(Old, Sub(Pan) Assert.True(Pan.IsDisposed, Pan.Name))
+                 End Sub)
+    End Sub
 #End Region
 
 #Region "Search box, quantity and notes"
