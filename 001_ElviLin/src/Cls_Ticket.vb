@@ -2778,6 +2778,13 @@ Public Class Cls_Ticket
             ' as failed.
             Con.RollBack()
             Con.Close()
+            ' The numbers drawn were rolled back too, so they are taken off the form again: a new
+            ' ticket shows no number, and the lines given this save's order number are unsaved
+            ' again. A retry then draws fresh numbers.
+            If Prop_Bill_No = 0 Then Top_lbl_OrdNo.Text = "" : Top_lbl_OrdNo.Tag = "" : Prop_Ticket_No = 0
+            For i = 0 To Bp_Item.RowCount - 1
+                If Ticket_Order_RefNo <> 0 And Val(Bp_Item.Item("RefNo", i).Value) = Ticket_Order_RefNo Then Bp_Item.Item("RefNo", i).Value = 0
+            Next
             FinalResult = ex.Message
 
         Finally

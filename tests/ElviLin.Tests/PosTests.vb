@@ -420,6 +420,28 @@ Public Class PosTests
                      Assert.All(Old, Sub(Pan) Assert.True(Pan.IsDisposed, Pan.Name))
                  End Sub)
     End Sub
+
+    <Fact>
+    Public Sub A_Save_That_Failed_Saves_When_Tried_Again_Once_The_Cause_Is_Gone()
+        With_Pos(Sub(Main)
+                     Open_Table(Main, 0)
+                     ' A quantity too large for the ticket tables: the save fails after the ticket
+                     ' numbers are drawn and is rolled back.
+                     Click(Button(Field(Sales(Main), "Panel_Cat"), CStr(D.Cat)))
+                     Search(Main, "1000000000000000")
+                     Click(Button(Field(Sales(Main), "Panel_Prod"), CStr(D.Items(0))))
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(0, Saved().Count)
+                     Assert.Equal("", Label(Main, "Top_lbl_OrdNo"))
+                     Tap(Main, 0)
+                     Search(Main, "1")
+                     Action(Main, 1513)
+                     Messages.Clear()
+                     Search(Main, "", Keys.F6)
+                     Assert.Equal(1, Saved().Count)
+                     Assert.Empty(Messages)
+                 End Sub)
+    End Sub
 #End Region
 
 #Region "Search box, quantity and notes"
