@@ -485,20 +485,14 @@ Public Class PosTests
                      ' Qty also ends the selection.
                      Assert.False(CType(Ticket(Main).Controls("Pan_Fill").Controls("Pan_Item_0"), Cls_ItemPanel).IsSelected)
                      Assert.Equal("128.00", Label(Main, "Bot_Txt_Total"))
-                 End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Plus_And_Qty_Keep_A_Decimal_Quantity()
-        With_Pos(Sub(Main)
-                     Open_Table(Main, 0)
+                     ' A decimal quantity is kept, not rounded to a whole one.
                      Search(Main, D.Item_Id(3) & ".2.5", Keys.Enter)
-                     Tap(Main, 0)
+                     Tap(Main, 1)
                      Action(Main, 1511)
-                     Assert.Equal("3.5", Grid(Main).Item("Qty", 0).Value & "")
+                     Assert.Equal("3.5", Grid(Main).Item("Qty", 1).Value & "")
                      Search(Main, "1.5")
                      Action(Main, 1513)
-                     Assert.Equal("1.5", Grid(Main).Item("Qty", 0).Value & "")
+                     Assert.Equal("1.5", Grid(Main).Item("Qty", 1).Value & "")
                  End Sub)
     End Sub
 
